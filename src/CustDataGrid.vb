@@ -1,0 +1,51 @@
+Option Strict On
+Imports System.Windows.Forms
+
+Public Class CustDataGrid
+    Inherits System.Windows.Forms.DataGrid
+    Private Const WM_KEYDOWN As Integer = &H100
+    Private Const WM_HSCROLL As Integer = &H114
+
+    ''' <summary>
+    ''' Only Delete, Shift+Delete and Ctrl+Delete with at least one selected row are intercepted.
+    ''' Any exception, such as no current row or an unparsable date, consumes the key.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        Dim bmgr As BindingManagerBase
+        Dim CI As System.Globalization.CultureInfo
+        Dim iRows As Integer
+        Dim bool_ = False
+        CI = New System.Globalization.CultureInfo("ru-RU")
+        Try
+            bmgr = Me.BindingContext(Me.DataSource)
+            Dim dr As DataRowView
+            dr = CType(bmgr.Current, DataRowView)
+            For iRows = 0 To bmgr.Count - 1
+                If Me.IsSelected(iRows) Then
+                    bool_ = True
+                    Exit For
+                End If
+            Next
+            If ((keyData = Keys.Delete) Or (keyData = (Keys.Delete Or Keys.Shift)) Or (keyData = (Keys.Delete Or Keys.Control))) And bool_ = True Then
+                If dr.Row.Table.TableName = "SprKoef" Then
+                    For iRows = 0 To bmgr.Count - 1
+                        ' Column 0 is parsed as a ru-RU date. A single selected 2010 or 2011 row
+                        ' blocks the whole deletion.
+                        If Me.IsSelected(iRows) And (DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2010 Or DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2011) Then
+                            MessageBox.Show("Коэффициенты на 2010-2011 г. удалять нельзя!", "Защита данных", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                            Return True
+                        End If
+                    Next
+                End If
+                Dim DR_ As DialogResult
+                ' No is the default button, so pressing Enter on this prompt keeps the rows.
+                DR_ = MessageBox.Show("Удалить выделенные записи?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+                If DR_ = System.Windows.Forms.DialogResult.No Then Return True
+            End If
+            Return MyBase.ProcessDialogKey(keyData)
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
+
+End Class

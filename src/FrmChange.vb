@@ -35,7 +35,7 @@ Public Class frmChange
         ElseIf Directory.Exists(chPath + "\Обмен") And File.Exists(chPath + "\Обмен\info.x") And Len(chPath) > 1 Then
             ' Adds the separator only when chPath does not already end with one, e.g. "D:\"
             ' becomes "D:\Обмен".
-            chPath = chPath & IIf(Right(chPath, 1) = "\", "Обмен", "\Обмен")
+            chPath = chPath & IIf(Strings.Right(chPath, 1) = "\", "Обмен", "\Обмен")
             Try
                 treeObn(chPath)
                 BtnDo.Enabled = True

@@ -1,0 +1,4 @@
+Public Class frmAddSm
+    Inherits System.Windows.Forms.Form
+    Public ResultValue As Object
+End Class

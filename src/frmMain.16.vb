@@ -105,6 +105,65 @@ Partial Public Class frmMain
         Exit Sub
     End Sub
 
+    ''' <summary>
+    ''' Start of the main window: a "P" root per store folder, "Корзина" last, each filled from its info.x.
+    ''' </summary>
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        frmM = Me
+        makeDGStyle()
+        readRF()
+        Dim ds As New DataSet
+        ds.ReadXmlSchema(sPath & "\dsFol.xsd")
+        Dim folders As New List(Of String)
+        For Each folder As String In System.IO.Directory.GetDirectories(smPath)
+            If System.IO.Path.GetFileName(folder) <> "Корзина" Then folders.Add(System.IO.Path.GetFileName(folder))
+        Next
+        folders.Sort()
+        folders.Add("Корзина")
+        For Each folder As String In folders
+            Dim tf As New TreeNode(folder, 0, 4)
+            tf.Tag = "P"
+            TreeDB.Nodes.Add(tf)
+            ds.Clear()
+            If System.IO.File.Exists(smPath & "\" & folder & "\info.x") Then EncryptXml(ds, smPath & "\" & folder & "\info.x")
+            FillFolder(tf, ds.Tables(0), IIf(folder = "Корзина", "x", ""))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Adds a folder's items as SaveStr and SaveOsm rebuild them; in the bin the tags get x & tag.
+    ''' </summary>
+    Private Sub FillFolder(ByVal tf As TreeNode, ByVal dt As DataTable, ByVal x As String)
+        For Each r As DataRowView In New DataView(dt, "Tip=0 or Tip=1 or Tip=5", "Tip,Nomer", DataViewRowState.CurrentRows)
+            If r("Tip") = 0 Then
+                AddItem(tf, r, x & "L", 2, 5)
+            ElseIf r("Tip") = 1 Then
+                AddItems(AddItem(tf, r, x & "O", 1, 9), dt, "Tip=2 and Ext=" & r("Nomer"), x & "L", 3, 10)
+            Else
+                Dim ts As TreeNode = AddItem(tf, r, x & "S", 11, 12)
+                AddItems(ts, dt, "Tip=4 and Ext=" & r("Nomer"), x & "L", 13, 5)
+                For Each tnd As TreeNode In AddItems(ts, dt, "Tip=3 and Ext=" & r("Nomer"), x & "O", 14, 9)
+                    AddItems(tnd, dt, "Tip=2 and Ext=" & Mid(tnd.Tag, Len(x) + 2), x & "L", 3, 10)
+                Next
+            End If
+        Next
+    End Sub
+
+    Private Function AddItem(ByVal parent As TreeNode, ByVal r As DataRowView, ByVal tag As String, ByVal img As Integer, ByVal selImg As Integer) As TreeNode
+        Dim tn As New TreeNode(r("Naim").ToString, img, selImg)
+        tn.Tag = tag & r("Nomer").ToString
+        parent.Nodes.Add(tn)
+        Return tn
+    End Function
+
+    Private Function AddItems(ByVal parent As TreeNode, ByVal dt As DataTable, ByVal filter As String, ByVal tag As String, ByVal img As Integer, ByVal selImg As Integer) As List(Of TreeNode)
+        Dim added As New List(Of TreeNode)
+        For Each r As DataRowView In New DataView(dt, filter, "Nomer", DataViewRowState.CurrentRows)
+            added.Add(AddItem(parent, r, tag, img, selImg))
+        Next
+        Return added
+    End Function
+
     Private Sub readRF()
         ' MaxDate and MinDate are both set to et_date, so the picker offers only that one date.
         RegD.MaxDate = et_date

@@ -222,11 +222,11 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub dgvLsm_SizeChanged(sender As Object, e As System.EventArgs) Handles DgSmeta.Resize, dgStr.Resize, dgvLsm.Resize
         If Me.PanLsm.Visible Then
-            naime.Width = dgvLsm.Width - 635
+            naime.Width = Math.Max(naime.MinimumWidth, dgvLsm.Width - 635)
         ElseIf Me.PanSm.Visible Then
-            NaimO.Width = DgSmeta.Width - 685
+            NaimO.Width = Math.Max(NaimO.MinimumWidth, DgSmeta.Width - 685)
         ElseIf Me.PanStr.Visible Then
-            Naim.Width = Me.dgStr.Width - 685
+            Naim.Width = Math.Max(Naim.MinimumWidth, Me.dgStr.Width - 685)
         End If
     End Sub
 

@@ -163,7 +163,7 @@ Partial Public Class frmBook
         Dim bx As BindingManagerBase
         If DgP.Visible = True Then
             If DgP.CurrentRowIndex <> -1 Then
-                DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+                DgP.EndEdit(DgP.TableStyles(0).GridColumnStyles("vv"), DgP.CurrentRowIndex, False)
                 DgP.CurrentRowIndex = DgP.CurrentRowIndex
                 DgP.Item(DgP.CurrentRowIndex, 0) = False
                 DgP.CurrentCell = New DataGridCell(DgP.CurrentRowIndex, 1)
@@ -239,7 +239,7 @@ Partial Public Class frmBook
 
         If DgP.Visible = True Then
             If DgP.CurrentRowIndex <> -1 Then
-                DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+                DgP.EndEdit(DgP.TableStyles(0).GridColumnStyles("vv"), DgP.CurrentRowIndex, False)
                 DgP.CurrentRowIndex = DgP.CurrentRowIndex
                 DgP.Item(DgP.CurrentRowIndex, 0) = False
                 DgP.CurrentCell = New DataGridCell(DgP.CurrentRowIndex, 1)
@@ -656,7 +656,7 @@ Partial Public Class frmBook
             Dim nSu As Integer = 1
             If DgP.Visible AndAlso Not DgP.DataSource Is Nothing Then
                 If DgP.CurrentRowIndex <> -1 Then
-                    DgP.EndEdit(Nothing, DgP.CurrentRowIndex, False)
+                    DgP.EndEdit(DgP.TableStyles(0).GridColumnStyles("vv"), DgP.CurrentRowIndex, False)
                     DgP.CurrentRowIndex = DgP.CurrentRowIndex
                     ' Moving the current cell to row 0 ends any pending checkbox edit, so the
                     ' "vv=true" filter sees the last click.

@@ -82,6 +82,8 @@ Partial Public Class frmMain
             Kf.Visible = False
             Kf.DataSource = mdsSpr.Tables("SprKf") 'kod таблице справочника = Таблице базы
             Kf.DisplayMember = "NaimKf" : Kf.ValueMember = "NomerKf"     'k таблице базы в грид берем из справочника kod 
+            ' .NET raises SelectedValueChanged when ValueMember is set; Mono does not, so it is called here.
+            Kf_SelectedValueChanged(Kf, EventArgs.Empty)
             ' The dn table must hold at least one row, or this read throws.
             Kf.SelectedValue = dvKf.Item(0).Item("k") 'kod таблице справочника устанавливаем = Таблице базы
             Kf.Visible = True

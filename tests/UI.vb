@@ -108,6 +108,9 @@ Public Module UI
         RC = check
         Seen.Clear()
         Unexpected.Clear()
+        SyncLock answers
+            answers.Clear()
+        End SyncLock
         Dim f As frmMain = Nothing
         Run(Sub()
                 For Each open In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot host).ToList()

@@ -449,8 +449,11 @@ Partial Public Class frmMain
             n2 = CByte(n2)
             dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells("Gl").Value = n2
         Else : n2 = CByte(n2)
+            ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+            ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
+            Dim curRow As DataRowView = dgStr.CurrentRow.DataBoundItem
             dgStr.Rows(dgStr.CurrentCellAddress.Y - 1).Cells(0).Value = n1
-            dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells(0).Value = n2
+            curRow("nom") = n2 : curRow.EndEdit()
 
         End If
         ' Focus moves up one row in both branches, whether numbers were swapped or the group
@@ -472,8 +475,11 @@ Partial Public Class frmMain
             dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells("Gl").Value = n2
             dgStr.CurrentCell = dgStr.Rows(cur + 1).Cells(0)
         Else : n2 = CByte(n2)
+            ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+            ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
+            Dim curRow As DataRowView = dgStr.CurrentRow.DataBoundItem
             dgStr.Rows(dgStr.CurrentCellAddress.Y + 1).Cells(0).Value = n1
-            dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells(0).Value = n2
+            curRow("nom") = n2 : curRow.EndEdit()
 
         End If
         ' Focus moves down one row in both branches.
@@ -488,8 +494,11 @@ Partial Public Class frmMain
 
         n1 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value
         n2 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y - 1).Cells(0).Value
+        ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+        ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
+        Dim curRow As DataRowView = DgSmeta.CurrentRow.DataBoundItem
         DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y - 1).Cells(0).Value = n1
-        DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value = n2
+        curRow("nom") = n2 : curRow.EndEdit()
         DgSmeta.CurrentCell = DgSmeta.Item(0, cur - 1)
 
         DgSmeta.Refresh()
@@ -500,8 +509,11 @@ Partial Public Class frmMain
 
         n1 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value
         n2 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y + 1).Cells(0).Value
+        ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+        ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
+        Dim curRow As DataRowView = DgSmeta.CurrentRow.DataBoundItem
         DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y + 1).Cells(0).Value = n1
-        DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value = n2
+        curRow("nom") = n2 : curRow.EndEdit()
         DgSmeta.CurrentCell = DgSmeta.Item(0, cur + 1)
 
         DgSmeta.Refresh()

@@ -424,7 +424,8 @@ Public Class frmSvod
             d = MessageBox.Show("Удалить текущую строку начислений?", "Удаление", MessageBoxButtons.YesNo, _
                                                   MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
             If d = DialogResult.Yes Then
-                dgDop.Rows.Remove(rDel)
+                ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
+                CType(rDel.DataBoundItem, DataRowView).Delete()
                 ' udal stops StrItog from restoring the old cell position after the row is gone.
                 udal = True
                 StrItog()
@@ -507,6 +508,8 @@ prov:
             r("n") = "Сметный расчет"
             r("pr") = 0
             r.EndEdit()
+            ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+            CType(dgDop.BindingContext(dv2), CurrencyManager).Refresh()
             ' When the row was added after an item row, the sorted view places it right below, at
             ' curi + 1.
             dgDop.CurrentCell = dgDop.Item(4, curi + 1)

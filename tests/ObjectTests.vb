@@ -80,4 +80,93 @@ Public Class ObjectTests
         Assert.Equal("1,1,2 / 2,2,2", Lines(New DataView(osm.Tables("OsmStroki"), "", "nom", DataViewRowState.CurrentRows), "nom", "Nomer", "Tip"))
         Assert.Equal("2,5,50,250", Lines(osm.Tables("dn").DefaultView, "k", "pr", "s1", "s2"))
     End Sub
+
+    <Fact>
+    Public Sub J18_StroykaAttachesIntoChaptersFreesMovesRenumbersAndSaves()
+        Dim f = Start("Osm")
+        Expect(Tick("01-01:3", "О-2"))
+        Run(Sub()
+                Open(f, Node(f, "S1"))
+                f.MStrAdd.PerformClick()
+                Assert.Equal("1,,Глава № 1 / 1,1,05-01 / 2,,Глава № 2 / 2,2,О-3 / 2,3,О-2 / 3,,Глава № 3 / 3,4,01-01", Lines(f.dgStr, "Gl", "nom", "Nomm"))
+                Assert.Equal("525,2625,200,800,100,600,825,4 025", String.Join(",", {f.StSMR1, f.StSMR2, f.StOB1, f.StOB2, f.StPR1, f.StPR2, f.TStIt1, f.TStIt2}.Select(Function(t) t.Text.Replace(ChrW(160), " "))))
+                Assert.Equal("8,1,10,,,52, / 13,1,11,4,2,54,12 / 14,1,,,153,,749 / 14,22,546,204,255,2731,1361", Dn(f, "kn=1 and Gl in (8,13,14) or Gl=14 and kn=22"))
+                f.dgStr.CurrentCell = f.dgStr(1, 0)
+                f.MStrDel.PerformClick()
+                Expect(Reply(DialogResult.Yes))
+                f.dgStr.CurrentCell = f.dgStr(1, 1)
+                f.MStrDel.PerformClick()
+                Assert.Equal("2,,Глава № 2 / 2,2,О-3 / 2,3,О-2 / 3,,Глава № 3 / 3,4,01-01", Lines(f.dgStr, "Gl", "nom", "Nomm"))
+                Assert.Equal("0", f.StPR1.Text)
+                f.dgStr.CurrentCell = f.dgStr(1, 4)
+                f.UpS.PerformClick()
+                Assert.EndsWith("2,4,01-01 / 3,,Глава № 3", Lines(f.dgStr, "Gl", "nom", "Nomm"))
+                f.DownS.PerformClick()
+                f.dgStr.CurrentCell = f.dgStr(1, 2)
+                f.UpS.PerformClick()
+                f.MStrRenum.PerformClick()
+                Assert.Equal("2,,Глава № 2 / 2,1,О-2 / 2,2,О-3 / 3,,Глава № 3 / 3,3,01-01", Lines(f.dgStr, "Gl", "nom", "Nomm"))
+                Press(f.BtnSave)
+                Assert.Equal("Смета Б Склад Гараж(Смета Е)", Tree(f.TreeDB.SelectedNode))
+                Assert.Equal("Смета А Смета В Смета Д Корпус(Смета Г) Квартал(Смета Б Склад Гараж(Смета Е))", Tree(f.TreeDB.Nodes(0)))
+            End Sub)
+        Assert.Equal({"Освободить смету/объект: Освободить текущую смету/объект?"}, Seen.Skip(1))
+        Assert.Equal("1.0 1.O 1.St 2.L1 3.0 3.O1 4.1 4.O1 5.0 6.4 info.x", Files())
+        Assert.StartsWith("Смета А,0,1,0 / Смета В,0,3,0 / Смета Д,0,5,0 / Корпус,1,1,0 / Смета Г,2,4,1 / Смета Е,2,6,4 / Склад,3,3,1 / Гараж,3,4,1 / Смета Б,4,2,1", Index())
+        Assert.Equal("2,,0,6 / 2,1,4,3 / 2,2,3,3 / 3,,0,6 / 3,3,2,4", Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "", "Gl,nom", DataViewRowState.CurrentRows), "Gl", "nom", "Nomer", "Tip"))
+    End Sub
+
+    <Fact>
+    Public Sub J19_ItogiTakesThePeriodAddsAndDeletesRowsAndTheDictionaryInTheChapterRules()
+        Dim f = Start("Osm")
+        Dim got As New List(Of String), kf As Form = Nothing
+        Expect(Later(Sub(d)
+                         Dim s = CType(d, frmSvod), g = s.dgDop
+                         Dim state = Sub() got.Add(s.TKf.Text & " " & s.TIt.Text.Replace(ChrW(160), " ") & " " & g.Rows.Count & " " & String.Join(",", f.mdsSm.Tables("Str").Rows(0).ItemArray.Skip(2).Take(3)))
+                         Dim rowOf = Function(gl As Integer, kn As Integer) g.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("Gl").Value = gl AndAlso r.Cells("kn").Value = kn).Index
+                         state()
+                         s.DT2R.Value = New Date(2015, 5, 1)
+                         state()
+                         s.DT1R.Value = New Date(2015, 6, 1)
+                         state()
+                         g.CurrentCell = g(4, rowOf(8, 1))
+                         s.MAdd.PerformClick()
+                         g.CurrentCell = g("o2", rowOf(8, 2))
+                         got.Add(g.BeginEdit(True).ToString)
+                         g.CurrentCell = g("s2", rowOf(8, 2))
+                         g.BeginEdit(True) : g.EditingControl.Text = "1000" : g.EndEdit()
+                         got.Add(Dn(f, "Gl=8 and kn>0 or Gl>12 and kn<>0"))
+                         state()
+                         Expect(Reply(DialogResult.Yes))
+                         s.MDel.PerformClick()
+                         For Each c In {rowOf(12, 1), rowOf(14, 1), rowOf(10, 1), rowOf(8, 21)}
+                             g.CurrentCell = g(4, c)
+                             If g.CurrentRow.Cells("kn").Value = 1 Then s.MAdd.PerformClick()
+                             If g.CurrentRow.Cells("Gl").Value <> 10 Then s.MDel.PerformClick()
+                             If g.CurrentRow.Cells("Gl").Value > 10 Then s.MSpr.PerformClick()
+                         Next
+                         state()
+                         Expect(Sub(k)
+                                    kf = k
+                                    Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
+                                    got.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Naim"))))
+                                    lb.SelectedIndex = 0 : lb.SetItemChecked(0, True)
+                                    CType(k.Controls("BtnOkAdd"), Button).PerformClick()
+                                End Sub)
+                         g.CurrentCell = g(4, rowOf(10, 1))
+                         s.MSpr.PerformClick()
+                         got.Add(Dn(f, "Gl=10 and kn=2"))
+                         s.BtnOk.PerformClick()
+                     End Sub))
+        Run(Sub()
+                Open(f, Node(f, "S1"))
+                f.BtnKfStr.PerformClick()
+                kf.Dispose() ' closed dialogs left to Mono's finalizer break on their owner's disposed fonts
+                frmS.Dispose()
+            End Sub)
+        Assert.Equal({"1 729 19 март 2015,март 2015,1", "1,006 733 19 март 2015,май 2015,1,006", "1,018 742 19 июнь 2015,июнь 2015,1,018", "False",
+                      "8,1,0,,,0, / 8,2,,,,1000, / 8,21,0,0,0,1000,0 / 8,22,0,0,100,1000,600 / 13,1,0,0,2,20,12 / 13,22,0,0,103,1020,628 / 14,1,,,19,,297 / 14,22,0,0,122,1020,925",
+                      "1,018 1 980 20 июнь 2015,июнь 2015,1,018", "1,018 742 19 июнь 2015,июнь 2015,1,018", "Строительный контроль", "10,2,,,1,,5"}, got)
+        Assert.Equal({"Удаление: Удалить текущую строку начислений?", " Содержание дирекции (технадзор): "}, Seen.Skip(1))
+    End Sub
 End Class

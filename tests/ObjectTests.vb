@@ -62,22 +62,22 @@ Public Class ObjectTests
                 f.DgSmeta.CurrentCell = f.DgSmeta(1, 0)
                 f.DownO.PerformClick()
                 Assert.Equal("Смета Б / Смета Г / Смета А", Lines(f.DgSmeta, "Naim"))
+                f.UpO.PerformClick()
+                Assert.Equal("Смета Г / Смета Б / Смета А", Lines(f.DgSmeta, "Naim"))
                 Expect(Reply(DialogResult.Yes))
                 f.MOsmDel.PerformClick()
-                Assert.Equal("Смета Б / Смета А", Lines(f.DgSmeta, "Naim"))
+                Assert.Equal("2,Смета Б / 3,Смета А", Lines(f.DgSmeta, "nom", "Naim"))
                 f.Kf.SelectedIndex = 2
                 Assert.Equal({"5", "50", "250", "1050", "1000", "1 250", "6 050"}, {f.ProcKf.Text, f.SumKf1.Text, f.SumKf2.Text, f.SumSMR1.Text, f._Smr1.Text, f.TIt1.Text.Replace(ChrW(160), " "), f.TIt2.Text.Replace(ChrW(160), " ")})
-                f.DgSmeta.CurrentCell = f.DgSmeta(1, 1)
-                f.UpO.PerformClick()
                 f.MOsmRenum.PerformClick()
-                Assert.Equal("1,Смета А / 2,Смета Б", Lines(f.DgSmeta, "nom", "Naim"))
+                Assert.Equal("1,Смета Б / 2,Смета А", Lines(f.DgSmeta, "nom", "Naim"))
                 Press(f.BtnSave)
                 Assert.Equal("Смета А(L1) Смета Б(L2)", String.Join(" ", Node(f, "O1").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & "(" & n.Tag & ")")))
             End Sub)
         Assert.Equal("1.1 1.O 1.St 2.1 2.O 3.0 3.O1 4.0 5.L1 6.2 info.x", Files())
         Assert.StartsWith("Смета В,0,3,0 / Смета Г,0,4,0 / Корпус,1,1,0 / Гараж,1,2,0 / Смета А,2,1,1 / Смета Б,2,2,1 / Смета Е,2,6,2", Index())
         Dim osm = Store("1.O", "dsOsm")
-        Assert.Equal("1,1,2 / 2,2,2", Lines(New DataView(osm.Tables("OsmStroki"), "", "nom", DataViewRowState.CurrentRows), "nom", "Nomer", "Tip"))
+        Assert.Equal("1,2,2 / 2,1,2", Lines(New DataView(osm.Tables("OsmStroki"), "", "nom", DataViewRowState.CurrentRows), "nom", "Nomer", "Tip"))
         Assert.Equal("2,5,50,250", Lines(osm.Tables("dn").DefaultView, "k", "pr", "s1", "s2"))
     End Sub
 
@@ -168,5 +168,88 @@ Public Class ObjectTests
                       "8,1,0,,,0, / 8,2,,,,1000, / 8,21,0,0,0,1000,0 / 8,22,0,0,100,1000,600 / 13,1,0,0,2,20,12 / 13,22,0,0,103,1020,628 / 14,1,,,19,,297 / 14,22,0,0,122,1020,925",
                       "1,018 1 980 20 июнь 2015,июнь 2015,1,018", "1,018 742 19 июнь 2015,июнь 2015,1,018", "Строительный контроль", "10,2,,,1,,5"}, got)
         Assert.Equal({"Удаление: Удалить текущую строку начислений?", " Содержание дирекции (технадзор): "}, Seen.Skip(1))
+    End Sub
+
+    <Fact>
+    Public Sub J20_EditionGatesAnswerNotInThisVersion()
+        Dim f = Start("Osm")
+        Expect(Reply(DialogResult.OK), Reply(DialogResult.OK), Reply(DialogResult.OK), Reply(DialogResult.OK))
+        Run(Sub()
+                f.TreeDB.SelectedNode = Node(f, "L1")
+                f.mReg.Checked = True
+                Assert.Equal({"True", "True", "Выберите БД для пересчета"}, {f.RegD.Enabled.ToString, f.BtnDo.Visible.ToString, f.lReg.Text})
+                f.BtnDo.PerformClick()
+                Handler(f, "RegD_KeyPress", f.RegD, New KeyPressEventArgs(ChrW(27)))
+                Assert.Equal({"False", "False", "Выпуск ТСН-2001.18"}, {f.mReg.Checked.ToString, f.BtnDo.Visible.ToString, f.lReg.Text})
+                f.MenuDB.PerformClick()
+                Open(f, Node(f, "O1"))
+                Press(f.BtnOpen)
+                f.MOsmVxod.PerformClick()
+                Assert.True(f.PanSm.Visible)
+            End Sub)
+        Assert.Equal({"Пересчет.", "Подключение БД.", "Открыть смету.", "Открыть смету."}.Select(Function(t) t & ": Недоступно в этой версии!"), Seen)
+    End Sub
+
+    <Fact>
+    Public Sub AttachOffersTheFolderFreeEstimatesAndObjectsNotYetInTheGrid()
+        Dim f = Start("Osm")
+        Expect(Tick("02-01"), Tick(), Reply(DialogResult.No))
+        Run(Sub()
+                Open(f, Node(f, "O1"))
+                f.MOsmAdd.PerformClick()
+                f.MOsmAdd.PerformClick()
+                Press(f.BtnClose)
+            End Sub)
+        Expect(Tick())
+        Run(Sub()
+                Open(f, Node(f, "S1"))
+                Press(f.BtnAccept)
+            End Sub)
+        Assert.Equal({"01-01 / 02-01 / 03-01", "01-01 / 03-01", "01-01 / 02-01 / 03-01 / О-1 / О-2"}, Log)
+    End Sub
+
+    <Fact>
+    Public Sub SavingAnObjectOfAStroykaRollsItsTotalsIntoTheStroyka()
+        Dim f = Start("Osm")
+        Expect(Tick("03-01"), Reply(DialogResult.Yes))
+        Run(Sub()
+                Open(f, Node(f, "S1").Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "O3"))
+                f.MOsmAdd.PerformClick()
+                Press(f.BtnClose)
+                Assert.Equal("Смета Д Склад(Смета В)", Tree(Node(f, "S1")))
+            End Sub)
+        Assert.Equal("1,3,2", Lines(Store("3.O1", "dsOsm").Tables("OsmStroki").DefaultView, "nom", "Nomer", "Tip"))
+        Dim st = Store("1.St", "dsStr")
+        Assert.Equal("300,1500", Lines(New DataView(st.Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2"))
+        Assert.Equal("8,1,6,30 / 8,22,306,1530", Lines(New DataView(st.Tables("dn"), "Gl=8 and kn in (1,22)", "kn", DataViewRowState.CurrentRows), "Gl", "kn", "s1", "s2"))
+    End Sub
+
+    <Fact>
+    Public Sub DictionaryForChapter8AddsOneEntryLeavingOutTheOnesThere()
+        Dim f = Start("Osm")
+        Dim kf As Form = Nothing
+        Expect(Later(Sub(s)
+                         Dim g = CType(s, frmSvod).dgDop
+                         Expect(Sub(k)
+                                    kf = k
+                                    Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
+                                    Log.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Kod"))))
+                                    For i = 0 To 1
+                                        lb.SelectedIndex = i : lb.SetItemChecked(i, True)
+                                    Next
+                                    CType(k.Controls("BtnOkAdd"), Button).PerformClick()
+                                End Sub)
+                         g.CurrentCell = g(4, 0)
+                         CType(s, frmSvod).MSpr.PerformClick()
+                         s.Close()
+                     End Sub))
+        Run(Sub()
+                Open(f, Node(f, "S1"))
+                f.BtnKfStr.PerformClick()
+                kf.Dispose()
+                frmS.Dispose()
+            End Sub)
+        Assert.Equal({"2,3"}, Log)
+        Assert.Equal("8,1,1,2 / 8,2,3,1,5", Lines(New DataView(f.mdsSm.Tables("dn"), "Gl=8 and kn<21 and kn>0", "kn", DataViewRowState.CurrentRows), "Gl", "kn", "k", "pr"))
     End Sub
 End Class

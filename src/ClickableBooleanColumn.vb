@@ -24,6 +24,8 @@ Public Class ClickableBooleanColumn
         Dim old As Object = GetColumnValueAtRow(source, hit.Row)
         Dim value As Boolean = Not CBool(IIf(IsDBNull(old), False, old))
         SetColumnValueAtRow(source, hit.Row, value)
+        ' Writing opens an edit of the row; ended here, so a filter on the column sees the click.
+        CType(source.List(hit.Row), System.ComponentModel.IEditableObject).EndEdit()
         grid.Invalidate(grid.GetCellBounds(hit.Row, col))
         RaiseEvent BoolValueChanged(Me, New BoolValueChangedEventArgs(hit.Row, col, value))
     End Sub

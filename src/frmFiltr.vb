@@ -158,6 +158,9 @@ Public Class frmFiltr
         TreeS.SelectedNode.EnsureVisible()
 
         DgvS.AutoGenerateColumns = False
+        ' Mono's check box cell shows and toggles only Boolean values (v is 0 or 1): a click sets v in
+        ' DgvS_CellContentClick and DgvS_CellPainting draws the box.
+        v.ReadOnly = True
         ' dtF was already filled by the AfterSelect raised when selnode was selected.
         dvS = New DataView(dtF)
         dvS.Sort = "kod0,kod1,kod2,kod3"
@@ -666,4 +669,17 @@ Public Class frmFiltr
             DgvS.CurrentCell = DgvS.Item("v", m)
         End If
     End Sub
+
+    Private Sub DgvS_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DgvS.CellContentClick
+        If e.ColumnIndex = 4 And e.RowIndex >= 0 Then DgvS.Item(4, e.RowIndex).Value = IIf(DgvS.Item(4, e.RowIndex).Value = 0, 1, 0)
+    End Sub
+
+    Private Sub DgvS_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles DgvS.CellPainting
+        If e.ColumnIndex = 4 And e.RowIndex >= 0 Then
+            e.PaintBackground(e.ClipBounds, True)
+            ControlPaint.DrawCheckBox(e.Graphics, e.CellBounds.X + (e.CellBounds.Width - 13) \ 2, e.CellBounds.Y + (e.CellBounds.Height - 13) \ 2, 13, 13, IIf(e.Value = 1, ButtonState.Checked, ButtonState.Normal))
+            e.Handled = True
+        End If
+    End Sub
 End Class
+

@@ -38,13 +38,13 @@ Public Class CatalogueTests
     End Function
 
     ''' <summary>A left click at a point of a control (in its client coordinates), then the UI settles.</summary>
-    Private Sub Click(ByVal c As Func(Of Control), ByVal at As Func(Of Drawing.Rectangle))
+    Private Sub Click(ByVal c As Func(Of Control), ByVal at As Func(Of Drawing.Rectangle), Optional ByVal times As Integer = 1)
         Dim p As Drawing.Point
         Run(Sub()
                 Dim r = at()
                 p = c().PointToScreen(New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
             End Sub)
-        Process.Start("xdotool", "mousemove " & p.X & " " & p.Y & " click 1").WaitForExit()
+        Process.Start("xdotool", "mousemove " & p.X & " " & p.Y & " click --repeat " & times & " 1").WaitForExit()
         Threading.Thread.Sleep(700) ' longer than a double click
         Run(Sub() Application.DoEvents())
     End Sub
@@ -80,6 +80,12 @@ Public Class CatalogueTests
                 Assert.Equal({"I - Объекты аналоги", "II - Комплексы работ", "III - Виды работ"}, Texts(b.TreeBB.Nodes))
                 b.TreeBB.SelectedNode = Node(b.TreeBB.Nodes, "P3")
                 Assert.Equal({"Земляные работы", "Бетонные работы"}, b.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+            End Sub)
+        Click(Function() frmBB.ListBB, Function() New Drawing.Rectangle(frmBB.ListBB.Items(1).Bounds.Location, New Drawing.Size(40, 16)), 2)
+        Run(Sub()
+                Dim b = frmBB
+                Assert.Equal("P3 H2", Path(b.TreeBB.SelectedNode))
+                Assert.Equal({"Фундаменты"}, b.ListBB.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
                 b.TreeBB.SelectedNode = Node(b.TreeBB.Nodes, "P2", "H1", "S1", "O1", "R1", "T2")
                 Assert.Equal({"2.1-1-2-1"}, Col(b.DgBB.DataSource, "obosn"))
                 Assert.False(b.DgP.Visible)

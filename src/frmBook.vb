@@ -903,9 +903,9 @@ Partial Public Class frmBook
             End If
         ElseIf e.Button Is BtnSb Then
             ' sbPath is left empty by Tex_Find whenever the button is disabled.
-            System.Diagnostics.Process.Start(sPath & "\Xml\" & sbPath)
+            OpenPage(sPath & "\Xml\" & sbPath)
         ElseIf e.Button Is BtnVved Then
-            System.Diagnostics.Process.Start(sPath & "\Xml\op.htm")
+            OpenPage(sPath & "\Xml\op.htm")
         ElseIf e.Button Is BtnInfo Then
             If DgBB.DataSource Is Nothing Then
                 Exit Sub
@@ -919,6 +919,15 @@ Partial Public Class frmBook
     End Sub
 
 #End Region
+
+    ' Mono on Linux hands no document to the desktop (Process.Start throws): there the page goes to xdg-open.
+    Private Sub OpenPage(ByVal page As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & page.Replace("\", "/") & """")
+        Else
+            System.Diagnostics.Process.Start(page)
+        End If
+    End Sub
 
 #Region "Tree_tab_List"
 

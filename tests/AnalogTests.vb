@@ -4,6 +4,7 @@ Imports System.Globalization
 Public Class AnalogTests
     ''' <summary>Opens the catalogue and picks the nodes with these tags as a person does: select, then expand.</summary>
     Private Function Book(ByVal f As frmMain, ByVal ParamArray tags() As String) As frmBook
+        frmBB = Nothing ' Start disposes the catalogue of an earlier test without closing it
         Press(f.BtnBook)
         Dim n As TreeNode = Nothing
         For Each t In tags

@@ -4,7 +4,7 @@ Imports System.Globalization
 Public Class AnalogTests
     ''' <summary>Opens the catalogue and picks the nodes with these tags as a person does: select, then expand.</summary>
     Private Function Book(ByVal f As frmMain, ByVal ParamArray tags() As String) As frmBook
-        frmBB = Nothing ' Start disposes the catalogue of an earlier test without closing it
+        If frmBB IsNot Nothing AndAlso frmBB.IsDisposed Then frmBB = Nothing ' Start disposes forms without closing them
         Press(f.BtnBook)
         Dim n As TreeNode = Nothing
         For Each t In tags
@@ -22,7 +22,7 @@ Public Class AnalogTests
             f.TreeDB.SelectedNode = nodes.Cast(Of TreeNode).First(Function(x) x.Text = t)
             nodes = f.TreeDB.SelectedNode.Nodes
         Next
-        If texts.Length > 1 Then Press(f.BtnOpen)
+        Press(f.BtnOpen)
     End Sub
 
     Private Function Line(ByVal ParamArray values() As Object) As String
@@ -148,6 +148,23 @@ Public Class AnalogTests
     End Sub
 
     <Fact>
+    Public Sub InformationOfAWorkComplexIsItsDescriptionOnly()
+        Dim f = Start()
+        Dim seen = ""
+        Expect(Sub(d)
+                   Dim i = CType(d, frmInfo)
+                   seen = i.LOpis.Text & "|" & i.TOpis.Text & "|" & i.BtnSvod.Visible & i.btnPrint.Visible
+                   d.Close()
+               End Sub)
+        Run(Sub()
+                Dim b = Book(f, "P3", "H1", "S1", "O1", "R1", "T1")
+                Assert.False(b.BtnInfo.Visible) ' part III has no information
+                Press(Book(f, "P2", "H1", "S1", "O1", "R1", "T1").BtnInfo)
+            End Sub)
+        Assert.Equal("Описание комплекса работ|Комплекс включает разработку грунта экскаватором с погрузкой в автосамосвалы, зачистку дна вручную и вывоз грунта.|FalseFalse", seen)
+    End Sub
+
+    <Fact>
     Public Sub TechPartAndGeneralProvisionsOpenTheirPagesInTheDesktopsBrowser()
         ' A stand-in for the desktop's opener (xdg-open) first in PATH notes the pages asked for; no browser starts.
         Dim bin = Path.Combine(Path.GetTempPath(), "wa2-" & Guid.NewGuid().ToString("N"))
@@ -159,6 +176,7 @@ Public Class AnalogTests
         Try
             Dim f = Start()
             Run(Sub()
+                    Assert.False(Book(f, "P1", "A1", "B1", "T5").BtnSb.Enabled)
                     Dim b = Book(f, "P3", "H2", "S1", "O1")
                     Assert.Equal("1-Фундаменты", b.BtnSb.ToolTipText)
                     Press(b.BtnSb)
@@ -205,6 +223,28 @@ Public Class AnalogTests
             End Sub)
         Assert.Equal("Полное совпадение!: Несоответствий не обнаружено." & vbCrLf & "Текущий объект идентичен выбранному объекту-аналогу ТСН-2001.18", Seen(1))
         Assert.Empty(Unexpected)
+    End Sub
+
+    <Fact>
+    Public Sub ObjectWithoutAnAnalogIsComparedWithOneChosenByHand()
+        Dim f = Start("Sample")
+        Dim prot As String() = Nothing
+        Expect(Reply(DialogResult.OK))
+        Run(Sub()
+                Open(f, "Объекты 2015", "Жилой дом")
+                f.MSrav.PerformClick()
+                Dim s = Application.OpenForms.OfType(Of frmSrav).Single()
+                s.dgvList.CurrentCell = s.dgvList.Rows(1).Cells(0)
+                Expect(Reply(DialogResult.Yes), Sub(d)
+                                                    prot = Lines(Grid(d, "protokol"), "", "", "sh", "L").Concat({d.Controls.Find("Objekt", True)(0).Text}).ToArray()
+                                                    d.Close()
+                                                End Sub)
+                s.BtnOk.PerformClick()
+            End Sub)
+        Assert.StartsWith("Ручной выбор!: Нет исходных данных для сравнения.", Seen(0))
+        ' The estimate holds only a section: every line of analog 7 is missing, under its sheets and chapters.
+        Assert.Equal({"1.007010000 ", "1.007010100 ", "1.007010200 ", "1.007010201 ", "1.007010300 ", "1.007010301 ", "1.007020000 ", "1.007020100 ",
+                      "1.007010101 ", "1.007020101 ", "Жилой дом"}, prot)
     End Sub
 
     <Fact>

@@ -310,6 +310,8 @@ Partial Public Class frmMain
         drNew.Item("n") = "Новый раздел" : drNew.Item("izm") = ""
         drNew.EndEdit()
         sam = False
+        ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+        CType(dgvLsm.BindingContext(dvRazdely), CurrencyManager).Refresh()
         dgvLsm.CurrentCell = dgvLsm(2, maxrnom) 'ставим на поле наименование
     End Sub
     Private Sub Ins_poz()
@@ -363,6 +365,8 @@ Partial Public Class frmMain
         drNew.Item("s2") = 0
         drNew.EndEdit()
         sam = False
+        ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+        CType(dgvLsm.BindingContext(dvPoz), CurrencyManager).Refresh()
         ' The new nom follows the current row's directly, so with the R,nom sort the new row lands
         ' just below it.
         dgvLsm.CurrentCell = dgvLsm(2, indx + 1) 'ставим на поле p
@@ -393,7 +397,8 @@ Partial Public Class frmMain
                                 dv(0).EndEdit()
                             Loop
                         End If
-                        dgvLsm.Rows.Remove(drv6)    'удаляем все выделенные строки
+                        ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
+                        CType(drv6.DataBoundItem, DataRowView).Delete() 'удаляем все выделенные строки
                     End If
                 Next
                 dv.RowFilter = "m=7"
@@ -413,7 +418,8 @@ Partial Public Class frmMain
                             dv(0).EndEdit()
                         Loop
                     End If
-                    dgvLsm.Rows.Remove(drv6)    'удаляем текущую строку
+                    ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
+                    CType(drv6.DataBoundItem, DataRowView).Delete() 'удаляем текущую строку
                     dv.RowFilter = "m=7"
                     Do While dv.Count > 0
                         dv(0).Delete()

@@ -115,6 +115,8 @@ Partial Public Class frmMain
                 drv.EndEdit()
             Next
             sam = False
+            ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+            CType(dgvLsm.BindingContext(myDV), CurrencyManager).Refresh()
             dgvLsm.CurrentCell = dgvLsm.Item(2, nRow + i2)
             dgvLsm.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders)
         End If
@@ -127,6 +129,10 @@ Partial Public Class frmMain
             copyStroki()
         ElseIf e.Control And e.KeyCode = Keys.V Then
             pasteStroki()
+        ElseIf e.Control And e.KeyCode = Keys.Z Then
+            ' Mono never registers MParam's Ctrl+Z (set after the item joined ContSm); .NET runs it and
+            ' the key never gets here
+            MParam.PerformClick()
         End If
 
     End Sub

@@ -32,7 +32,9 @@ Partial Public Class frmMain
             ' BtnNew is hidden only while Enter is sent to the toolbar, then shown again.
             BtnNew.Visible = False
             tBar.Focus()
-            SendKeys.Send("{ENTER}")
+            ' Mono's SendKeys reaches only an active X window (none under Xvfb): press BtnOpen, which this
+            ' Enter presses on Windows once the handler is done.
+            BeginInvoke(New MethodInvoker(Sub() tBar_ButtonClick(tBar, New ToolBarButtonClickEventArgs(BtnOpen))))
             BtnNew.Visible = True
         End If
 

@@ -146,12 +146,14 @@ Partial Public Class frmMain
         End If
         For j = 0 To Dv.Count - 1
             If PanLsm.Visible Then
-                Dv(j).BeginEdit()
                 ' Editing a sorted DataView moves rows at once, so this first pass only lifts each
                 ' number by R*100 (R=2, nom 5 becomes 205), which keeps the order inside each
-                ' section and leaves the row under index j in place.
-                Dv(j).Item("nom") = Dv(j).Item("nom") + Dv(j).Item("R") * 100
-                Dv(j).EndEdit()
+                ' section. Slip mended: it goes from the last row up, where a lifted row stays in
+                ' place; from the top each lifted row jumped below the rest of its section.
+                Dim drv As DataRowView = Dv(Dv.Count - 1 - j)
+                drv.BeginEdit()
+                drv.Item("nom") = drv.Item("nom") + drv.Item("R") * 100
+                drv.EndEdit()
             Else
                 ' The other two grids get plain sequential numbers in the order set above, with no
                 ' BeginEdit and no shift.
@@ -328,7 +330,8 @@ Partial Public Class frmMain
                     If res = Windows.Forms.DialogResult.Yes Then
                         For Each dgr In dgvLsm.Rows
                             ' Rows with m equal to 6 are left unchanged by the coefficient.
-                            If dgr.Cells("m").Value <> 6 Then
+                            ' Mono throws on a value set in the grid's new row (.NET keeps it in the cell): skip it
+                            If dgr.Cells("m").Value <> 6 And Not dgr.IsNewRow Then
                                 ' k is kept to four decimals and both sums to whole numbers, e.g.
                                 ' k 1.5 times 1.2 gives 1.8, and e1 1234 then gives s1 = 2221.
                                 ' Math.Round rounds halves to even by default.

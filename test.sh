@@ -5,10 +5,12 @@ cd "$(dirname "$0")"
 dotnet build tests/Tests.vbproj -v q -nologo || exit 1
 out=tests/bin/Debug/net48
 export MONO_IOMAP=all LANG=ru_RU.UTF-8
-n=90; while [ -e /tmp/.X$n-lock ] || [ -e /tmp/.X11-unix/X$n ]; do n=$((n+1)); done
-Xvfb :$n -screen 0 1280x1024x24 -ac -nolisten tcp >/dev/null 2>&1 & xvfb=$!
-trap 'kill $xvfb 2>/dev/null' EXIT
-for i in $(seq 50); do [ -e /tmp/.X11-unix/X$n ] && break; sleep 0.1; done
+rm -f $out/results.xml
+dfile=$(mktemp)
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -ac -nolisten tcp 3>"$dfile" >/dev/null 2>&1 & xvfb=$!
+trap 'kill $xvfb 2>/dev/null; rm -f "$dfile"' EXIT
+for i in $(seq 100); do [ -s "$dfile" ] && break; sleep 0.1; done
+n=$(head -1 "$dfile")
 DISPLAY=:$n mono "$(cat $out/runner.path)" $out/Tests.dll -noshadow -parallel none -xml $out/results.xml "$@"
 rc=$?
 python3 -c "import xml.etree.ElementTree as E,sys; a=E.parse(sys.argv[1]).getroot().find('assembly'); print(f\"{a.get('passed')} passed, {a.get('failed')} failed, {a.get('skipped')} skipped\")" $out/results.xml || exit 1

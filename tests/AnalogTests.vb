@@ -193,6 +193,7 @@ Public Class AnalogTests
             Assert.Contains("Общие положения", IO.File.ReadAllText(xml & "op.htm"))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
+            Directory.Delete(bin, True)
         End Try
     End Sub
 

@@ -116,6 +116,7 @@ Public Module UI
                 For Each open In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot host).ToList()
                     open.Dispose()
                 Next
+                frmBB = Nothing : frmA = Nothing : frmFindBB = Nothing : frmS = Nothing
                 f = New frmMain()
                 f.Show()
             End Sub)

@@ -5,14 +5,6 @@ Imports System.Globalization
 ''' (frmFind) and the autosearch (frmFiltr). Check boxes are clicked on the X display as a person does.
 ''' </summary>
 Public Class CatalogueTests
-    ''' <summary>Start, forgetting the single-instance windows an earlier test left (disposed, never closed).</summary>
-    Private Function Begin(ByVal store As String) As frmMain
-        frmBB = Nothing
-        frmA = Nothing
-        frmFindBB = Nothing
-        Return Start(store)
-    End Function
-
     ''' <summary>Expands the nodes with the given tags one below the other and returns the last.</summary>
     Private Function Node(ByVal nodes As TreeNodeCollection, ByVal ParamArray tags() As String) As TreeNode
         Dim n As TreeNode = Nothing
@@ -73,7 +65,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub BookShowsThePartsDownToTheTablesAndAHeadTicksItsGroup()
-        Dim f = Begin("Sample")
+        Dim f = Start("Sample")
         Run(Sub()
                 Press(f.BtnBook)
                 Dim b = frmBB
@@ -103,7 +95,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub BookTicksAHeadWithItsLastDetailAndUnticksItWithAnyAndAClickTogglesOnce()
-        Begin("Sample")
+        Start("Sample")
         Run(Sub()
                 Press(frmM.BtnBook)
                 frmBB.TreeBB.SelectedNode = Node(frmBB.TreeBB.Nodes, "P1", "A1", "B1", "T5")
@@ -121,7 +113,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub BookInsertsTheTickedPositionsAsSectionsIntoTheOpenEstimate()
-        Dim f = Begin("Sample")
+        Dim f = Start("Sample")
         Run(Sub()
                 Open(f, "L2")
                 Press(f.BtnBook)
@@ -143,7 +135,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub AutosearchInsertsATickedChapterIntoTheOpenEstimate()
-        Dim f = Begin("Book")
+        Dim f = Start("Book")
         Run(Sub()
                 Open(f, "L1")
                 f.dgvLsm.CurrentCell = f.dgvLsm(3, 1)
@@ -165,7 +157,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub FindLooksUpByCodeAndByWordsAndShowsThePositionInTheBook()
-        Begin("Sample")
+        Start("Sample")
         Run(Sub()
                 Press(frmM.BtnBook)
                 Press(frmBB.BtnFindBB)
@@ -198,7 +190,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub AutosearchOpensAtThePositionShowsHidesIndicatorsAndSorts()
-        Dim f = Begin("Book")
+        Dim f = Start("Book")
         Run(Sub()
                 Open(f, "L1")
                 f.dgvLsm.CurrentCell = f.dgvLsm(3, 1)
@@ -226,7 +218,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub AutosearchTicksAHeadWithItsOnlyDetailAndUnticksIt()
-        Dim f = Begin("Book")
+        Dim f = Start("Book")
         Run(Sub()
                 Open(f, "L1")
                 f.dgvLsm.CurrentCell = f.dgvLsm(3, 1)
@@ -244,7 +236,7 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub AutosearchFromASectionWithoutCatalogueCodesStartsAtTheFirstChapter()
-        Dim f = Begin("Sample")
+        Dim f = Start("Sample")
         Expect(Reply(DialogResult.OK))
         Run(Sub()
                 Open(f, "L2")

@@ -13,7 +13,8 @@ Public Class ClickableBooleanColumn
     End Sub
 
     ''' <summary>
-    ''' One press of the left button on a check cell of this column toggles it and raises the event once.
+    ''' One press of the left button on a check cell of this column toggles it and raises the event once (Mono
+    ''' calls Edit twice for a click, and again from the handler's BeginEdit while the button is down).
     ''' </summary>
     Private Sub grid_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grid.MouseDown
         If e.Button <> MouseButtons.Left OrElse Me.ReadOnly OrElse grid.ReadOnly Then Return

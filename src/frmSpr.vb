@@ -280,9 +280,12 @@ Public Class frmSpr
         If mdv.Count > 0 Then
             ' Ends the cell edit so a value still in the text box reaches the row before
             ' GetChanges. Skipped on an empty view, where CurrentRowIndex is -1.
-            dg.EndEdit(Nothing, dg.CurrentRowIndex, False)
+            ' Mono dereferences the column (.NET ignores it and ends the cell being edited): pass the current one.
+            dg.EndEdit(dg.TableStyles(mdv.Table.TableName).GridColumnStyles(dg.CurrentCell.ColumnNumber), dg.CurrentRowIndex, False)
             i = dg.CurrentRowIndex
             dg.CurrentRowIndex = i
+            ' .NET ends the row's edit on setting the same row; Mono's grid does not.
+            cm.EndCurrentEdit()
         End If
 
         ' GetChanges returns Nothing when nothing was edited, and then the file is not rewritten.
@@ -338,6 +341,8 @@ Public Class frmSpr
     End Sub
     Private Sub kol_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
+        ' Mono also validates the editors of cells never typed in when a form closes; .NET only the one left.
+        If Not tb.Modified Then Exit Sub
 
         ' The data use a comma as decimal separator, so a typed point becomes a comma before the
         ' check. Empty text fails IsNumeric too; e.Cancel keeps focus in the cell.

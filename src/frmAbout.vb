@@ -13,7 +13,12 @@ Public Class frmAbout
         e.Link.Visited = True
         ' LinkData is the address added in Load. Process.Start opens it with the system's default
         ' handler.
-        System.Diagnostics.Process.Start(e.Link.LinkData)
+        ' Mono on Linux hands no address to the desktop (Process.Start throws): there it goes to xdg-open.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", e.Link.LinkData)
+        Else
+            System.Diagnostics.Process.Start(e.Link.LinkData)
+        End If
 
     End Sub
 

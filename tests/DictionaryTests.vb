@@ -1,9 +1,9 @@
 ''' <summary>J31-J33: the six dictionaries of the Сервис menu (frmSpr), About, and closing the main window.</summary>
 Public Class DictionaryTests
     ''' <summary>Opens a dictionary from the Сервис menu; the modal frmSpr stays open for the test to work in.</summary>
-    Private Function Open(ByVal f As frmMain, ByVal menu As MenuItem) As frmSpr
-        Dim d As frmSpr = Nothing
-        Expect(Sub(x) d = CType(x, frmSpr))
+    Private Function Open(ByVal f As frmMain, ByVal menu As MenuItem) As Form
+        Dim d As Form = Nothing
+        Expect(Sub(x) d = x)
         Run(Sub() f.BeginInvoke(New MethodInvoker(AddressOf menu.PerformClick)))
         For i = 1 To 200
             If d IsNot Nothing Then
@@ -53,7 +53,7 @@ Public Class DictionaryTests
         Dim menus = {f.MenuVrem, f.MenuDop, f.MenuRezerv, f.MenuKf, f.MenuKoef, f.MenuDir}
         Dim seen As New List(Of String)
         For Each m In menus
-            Dim d = Open(f, m)
+            Dim d As frmSpr = Open(f, m)
             Run(Sub()
                     Dim dv = CType(d.dg.DataSource, DataView)
                     seen.Add(d.Text & "|" & dv.Table.TableName & "|" & dv.Count)
@@ -70,7 +70,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub J31_EditsAddsAndDeletesRowsSavesThemOnCloseAndReadsThemBack()
         Dim f = Start()
-        Dim d = Open(f, f.MenuDop)
+        Dim d As frmSpr = Open(f, f.MenuDop)
         Dim defaults As New List(Of String) ' the button that has the focus when the prompt opens
         Dim answer = Function(r As DialogResult) CType(Sub(box As Form)
                                                              defaults.Add(box.ActiveControl.Text)
@@ -106,7 +106,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub J31_ANewCoefficientTakesTheNextMonthAndThe2010To2011RowsAreProtected()
         Dim f = Start()
-        Dim d = Open(f, f.MenuKoef)
+        Dim d As frmSpr = Open(f, f.MenuKoef)
         Run(Sub()
                 Type(d.dg, 72, 1, "1,061")
                 Click(d.dg, 71, 1)
@@ -130,7 +130,7 @@ Public Class DictionaryTests
     <Fact>
     Public Sub J31_ANonNumberIsRefusedInTheCellAndAtOk()
         Dim f = Start()
-        Dim d = Open(f, f.MenuKf)
+        Dim d As frmSpr = Open(f, f.MenuKf)
         Run(Sub()
                 Expect(Reply(DialogResult.OK), Reply(DialogResult.OK))
                 Type(d.dg, 1, 2, "abc")
@@ -149,5 +149,75 @@ Public Class DictionaryTests
         Dim x = New DataSet
         x.ReadXml(sPath.Replace("\", "/") & "/SprKf.x")
         Assert.Equal("2", x.Tables("SprKf").Rows(1)("KfPr"))
+    End Sub
+
+    <Fact>
+    Public Sub J32_AboutShowsItsTextAsksTheDesktopToOpenTheLinkAndClosesWithOk()
+        ' A stand-in for the desktop's opener (xdg-open) first in PATH notes what it is asked to open; no browser starts.
+        Dim bin = Path.Combine(Path.GetTempPath(), "wa2-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$@"" > """ & bin & "/opened""" & vbLf)
+        Process.Start("chmod", "+x " & bin & "/xdg-open").WaitForExit()
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+        Try
+            Dim f = Start()
+            Dim about As frmAbout = Open(f, f.MenuAbout)
+            Run(Sub()
+                    Assert.StartsWith("Программа предназначена для составления сметной документации", about.TextBox.Text)
+                    Assert.Equal(1, about.lnkWebSite.Links.Count)
+                    Handler(about.lnkWebSite, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(about.lnkWebSite.Links(0)))
+                    about.BtnOk.PerformClick()
+                    Assert.False(about.Visible)
+                End Sub)
+            For i = 1 To 100
+                If File.Exists(bin & "/opened") AndAlso File.ReadAllText(bin & "/opened") <> "" Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("http://www.teosmeta.example", File.ReadAllText(bin & "/opened").Trim())
+            Assert.Empty(Unexpected)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+            Directory.Delete(bin, True)
+        End Try
+    End Sub
+
+    ''' <summary>The estimate "Смета на фундамент" of the object "Жилой дом" open, its name typed anew.</summary>
+    Private Function Changed() As frmMain
+        Dim f = Start("Sample")
+        Run(Sub()
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0).Nodes(1).Nodes(0)
+                Press(f.BtnOpen)
+                f.TNaimLsm.SelectAll()
+                f.TNaimLsm.SelectedText = "Смета на фундамент и цоколь"
+            End Sub)
+        Return f
+    End Function
+
+    ''' <summary>The estimate's file, the object's file and the folder's index.</summary>
+    Private Function Saved() As String
+        Dim dir = smPath.Replace("\", "/") & "/Объекты 2015/"
+        Return String.Concat({"1.1", "1.O", "info.x"}.Select(Function(n) File.ReadAllText(dir & n)))
+    End Function
+
+    <Fact>
+    Public Sub J33_ClosingAsksToEndAndSavesTheChangedEstimateAsBtnSaveDoes()
+        Dim f = Changed()
+        Run(Sub() Press(f.BtnSave))
+        Dim bySave = Saved()
+        f = Changed()
+        Dim before = Saved()
+        Expect(Reply(DialogResult.No))
+        Run(Sub() f.Close())
+        Assert.Equal(before, Saved())
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Run(Sub()
+                Assert.True(f.Visible)
+                f.Close()
+                Assert.False(f.Visible)
+            End Sub)
+        Assert.Equal({"Выход: Завершить работу?", "Выход: Завершить работу?", "Сохранение: Сохранить изменения в смете?"}, Seen)
+        Assert.Contains("Смета на фундамент и цоколь", Saved())
+        Assert.Equal(bySave, Saved())
     End Sub
 End Class

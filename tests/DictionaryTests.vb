@@ -1,6 +1,6 @@
 ''' <summary>J31-J33: the six dictionaries of the Сервис menu (frmSpr), About, and closing the main window.</summary>
 Public Class DictionaryTests
-    ''' <summary>Opens a dictionary from the Сервис menu; the modal frmSpr stays open for the test to work in.</summary>
+    ''' <summary>Opens a window from the Сервис menu; the modal window stays open for the test to work in.</summary>
     Private Function Open(ByVal f As frmMain, ByVal menu As MenuItem) As Form
         Dim d As Form = Nothing
         Expect(Sub(x) d = x)

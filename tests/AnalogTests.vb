@@ -188,7 +188,7 @@ Public Class AnalogTests
                 Threading.Thread.Sleep(100)
             Next
             Dim xml = sPath.Replace("\", "/") & "/Xml/"
-            Assert.Equal({xml & "2_1.htm", xml & "op.htm"}, IO.File.ReadAllLines(opened))
+            Assert.Equal({xml & "2_1.htm", xml & "op.htm"}, IO.File.ReadAllLines(opened).OrderBy(Function(l) l)) ' the two openers may finish in either order
             Assert.Contains("Бетонные работы", IO.File.ReadAllText(xml & "2_1.htm"))
             Assert.Contains("Общие положения", IO.File.ReadAllText(xml & "op.htm"))
         Finally

@@ -1,0 +1,101 @@
+''' <summary>J1-J9: the estimate store in the main window's tree.</summary>
+Public Class StoreTests
+    Private f As frmMain
+
+    Private Function Node(ByVal text As String, Optional ByVal nodes As TreeNodeCollection = Nothing) As TreeNode
+        For Each n As TreeNode In If(nodes, f.TreeDB.Nodes)
+            If n.Text = text Then Return n
+            Dim found = Node(text, n.Nodes)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    Private Sub Sel(ByVal text As String)
+        Run(Sub() f.TreeDB.SelectedNode = Node(text))
+    End Sub
+
+    ''' <summary>A file of the temp store, read by the test itself.</summary>
+    Private Function StoreFile(ByVal name As String) As String
+        Return (smPath & "\" & name).Replace("\", "/")
+    End Function
+
+    ''' <summary>The rows of a folder's info.x as "Tip Nomer Ext Naim".</summary>
+    Private Function Index(ByVal folder As String) As String()
+        Dim ds As New DataSet
+        ds.ReadXmlSchema(sPath.Replace("\", "/") & "/dsFol.xsd")
+        ds.ReadXml(StoreFile(folder & "\info.x"))
+        Return ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Tip") & " " & r("Nomer") & " " & r("Ext") & " " & r("Naim"))).ToArray()
+    End Function
+
+    ''' <summary>Types into TNaim as a person does, so the edit can be undone.</summary>
+    Private Sub Type(ByVal text As String)
+        f.TNaim.SelectAll()
+        f.TNaim.Paste(text)
+    End Sub
+
+    <Fact>
+    Public Sub J1_SelectingShowsNameNumberAndKind()
+        f = Start("Sample")
+        Sel("Смета на фундамент")
+        Run(Sub()
+                Assert.Equal("Смета на фундамент", f.TNaim.Text)
+                Assert.Equal("без номера", f.TNomer.Text)
+                Assert.Equal("СМР", f.VidLsm.Text)
+            End Sub)
+    End Sub
+
+    ''' <summary>Answers frmIns: the kind's radio button, the name, OK.</summary>
+    Private Function Create(ByVal kind As Func(Of frmIns, RadioButton), ByVal name As String) As Action(Of Form)
+        Return Sub(d)
+                   kind(CType(d, frmIns)).Checked = True
+                   CType(d, frmIns).TNaim.Text = name
+                   CType(d, frmIns).BtnOkIns.PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub J2_CreateFolderStroikaObjectAndEstimates()
+        f = Start("Sample")
+        Sel("Смета на фундамент")
+        Expect(Create(Function(d) d.rbP, "Новая папка"), Create(Function(d) d.rbS, "Стройка"), Create(Function(d) d.rbOb, "Объект"), Create(Function(d) d.rbLs, "Смета А"), Create(Function(d) d.rbLs, "Смета Б"))
+        For i = 1 To 4
+            Run(Sub() Press(f.BtnNew))
+        Next
+        Run(Sub() f.MCreate.PerformClick())
+        Assert.Empty(Unexpected)
+        Assert.Equal({"Объекты 2015", "Новая папка", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.True(File.Exists(StoreFile("Новая папка\info.x")))
+        Dim folder = f.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & " " & CStr(n.Tag)).ToArray()
+        Assert.Equal({"Смета на кровлю L2", "Жилой дом O1", "Квартал 5 S1", "Стройка S2", "Объект O2", "Смета А L3", "Смета Б L4"}, folder)
+        Assert.Equal({"5 2 0 Стройка", "1 2 0 Объект", "0 3 0 Смета А", "0 4 0 Смета Б"}, Index("Объекты 2015").Skip(4).ToArray())
+        For Each file In {"2.St", "2.O", "3.0", "4.0"}
+            Assert.True(IO.File.Exists(StoreFile("Объекты 2015\" & file)), file)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub J3_RenameAnItemAndAFolderAnEmptyNameGivesTheOldBack()
+        f = Start("Sample")
+        Sel("Смета на кровлю")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Run(Sub()
+                Type("Кровля")
+                f.BtnOk.PerformClick()
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
+                Type("Объекты 2016")
+                f.BtnOk.PerformClick()
+                f.TreeDB.SelectedNode = Node("Жилой дом")
+                Type("")
+                f.BtnOk.PerformClick()
+                Assert.Equal("Жилой дом", f.TNaim.Text)
+            End Sub)
+        Assert.Equal({"Переименовать смету?", "Переименовать папку?"}, Seen.Select(Function(s) s.Split(":"c)(1).Trim()).ToArray())
+        Assert.Equal("Кровля", f.TreeDB.Nodes(0).Nodes(0).Text)
+        Assert.Equal("Объекты 2016", f.TreeDB.Nodes(0).Text)
+        Assert.Contains("0 2 0 Кровля", Index("Объекты 2016"))
+        Assert.Contains("1 1 0 Жилой дом", Index("Объекты 2016"))
+        Assert.False(Directory.Exists(StoreFile("Объекты 2015")))
+        Assert.Contains("<Naim>Кровля</Naim>", File.ReadAllText(StoreFile("Объекты 2016\2.0")))
+    End Sub
+End Class

@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 ''' <summary>J1-J9: the estimate store in the main window's tree.</summary>
 Public Class StoreTests
     Private f As frmMain
@@ -97,5 +99,83 @@ Public Class StoreTests
         Assert.Contains("1 1 0 Жилой дом", Index("Объекты 2016"))
         Assert.False(Directory.Exists(StoreFile("Объекты 2015")))
         Assert.Contains("<Naim>Кровля</Naim>", File.ReadAllText(StoreFile("Объекты 2016\2.0")))
+    End Sub
+
+    ''' <summary>Holds Shift down or lets it go, in Mono's X11 key state that Control.ModifierKeys reads.</summary>
+    Private Sub Shift(ByVal down As Boolean)
+        Dim any = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static Or BindingFlags.Instance
+        Dim driver = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetField("driver", any).GetValue(Nothing)
+        Dim keyboard = driver.GetType().GetField("Keyboard", any).GetValue(driver)
+        CType(keyboard.GetType().GetField("key_state_table", any).GetValue(keyboard), Byte())(&H10) = If(down, &H80, 0)
+    End Sub
+
+    Private Function Files(ByVal folder As String) As String()
+        Return Directory.GetFiles(StoreFile(folder)).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray()
+    End Function
+
+    Private Function Texts() As String()
+        Return Seen.Select(Function(s) s.Substring(s.IndexOf(": ") + 2)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub J4_DeleteToTheBinForGoodInTheBinOrWithShiftAndEmptyFoldersOnly()
+        f = Start("Sample")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Create(Function(d) d.rbP, "Пустая"), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+        Run(Sub()
+                f.TreeDB.SelectedNode = Node("Жилой дом")
+                Press(f.BtnDel)
+                f.TreeDB.SelectedNode = Node("Старая смета")
+                Press(f.BtnDel)
+                f.TreeDB.SelectedNode = Node("Смета на кровлю")
+                Shift(True)
+                Try
+                    Press(f.BtnDel)
+                Finally
+                    Shift(False)
+                End Try
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
+                Press(f.BtnNew)
+                Press(f.BtnDel)
+                f.TreeDB.SelectedNode = Node("Пустая")
+                f.MDel.PerformClick()
+            End Sub)
+        Assert.Empty(Unexpected)
+        Assert.Equal({"Поместить - Жилой дом в корзину?", "Вы хотите удалить - Старая смета из корзины." & vbLf & "Продолжить?",
+                      "Вы хотите удалить - Смета на кровлю" & vbLf & "Продолжить?", "", "Удаление папки - Объекты 2015 невозможно." & vbLf & "Папка содержит данные!",
+                      "Вы хотите удалить - Пустая" & vbLf & "Продолжить?"}, Texts())
+        Assert.Equal({"Объекты 2015", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.False(Directory.Exists(StoreFile("Пустая")))
+        Dim bin = Node("Корзина")
+        Assert.Equal(1, bin.Nodes.Count)
+        Assert.Equal("xO1 xL1", bin.Nodes(0).Tag & " " & bin.Nodes(0).Nodes(0).Tag)
+        Assert.Equal({"1 1 0 Жилой дом", "2 1 1 Смета на фундамент"}, Index("Корзина"))
+        Assert.Equal({"5 1 0 Квартал 5"}, Index("Объекты 2015"))
+        Assert.Equal({"1.1", "1.O", "info.x"}, Files("Корзина"))
+        Assert.Equal({"1.St", "info.x"}, Files("Объекты 2015"))
+    End Sub
+
+    <Fact>
+    Public Sub J5_RestoreFromTheBinIntoItsFolderMadeAgainWhenGone()
+        f = Start("Sample")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Run(Sub()
+                f.TreeDB.SelectedNode = Node("Жилой дом")
+                Press(f.BtnDel)
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
+                Type("Объекты 2016")
+                f.BtnOk.PerformClick()
+                f.TreeDB.SelectedNode = Node("Жилой дом")
+                f.MUnDel.PerformClick()
+                f.TreeDB.SelectedNode = Node("Старая смета")
+                f.MUnDel.PerformClick()
+            End Sub)
+        Assert.Empty(Unexpected)
+        Assert.Equal({"Объекты 2016", "Объекты 2015", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Dim folder = f.TreeDB.Nodes(1)
+        Assert.Equal("Жилой дом O1 Смета на фундамент L1 Старая смета L3", String.Join(" ", folder.Nodes(0).Text, folder.Nodes(0).Tag, folder.Nodes(0).Nodes(0).Text, folder.Nodes(0).Nodes(0).Tag, folder.Nodes(1).Text, folder.Nodes(1).Tag))
+        Assert.Equal(0, Node("Корзина").Nodes.Count)
+        Assert.Equal({"1 1 0 Жилой дом", "2 1 1 Смета на фундамент", "0 3 0 Старая смета"}, Index("Объекты 2015"))
+        Assert.Empty(Index("Корзина"))
+        Assert.Equal({"1.1", "1.O", "3.0", "info.x"}, Files("Объекты 2015"))
     End Sub
 End Class

@@ -178,4 +178,35 @@ Public Class StoreTests
         Assert.Empty(Index("Корзина"))
         Assert.Equal({"1.1", "1.O", "3.0", "info.x"}, Files("Объекты 2015"))
     End Sub
+
+    ''' <summary>Right-clicks a node as a person opens its context menu.</summary>
+    Private Sub RightClick(ByVal n As TreeNode)
+        n.EnsureVisible()
+        Handler(f, "TreeDB_MouseDown", f.TreeDB, New MouseEventArgs(MouseButtons.Right, 1, n.Bounds.X + 2, n.Bounds.Y + 2, 0))
+    End Sub
+
+    ''' <summary>A node as "text tag" with its children in brackets.</summary>
+    Private Function Tree(ByVal n As TreeNode) As String
+        Return n.Text & " " & CStr(n.Tag) & If(n.Nodes.Count = 0, "", " [" & String.Join(", ", n.Nodes.Cast(Of TreeNode).Select(Function(c) Tree(c))) & "]")
+    End Function
+
+    <Fact>
+    Public Sub J6_CopyAndPasteAnEstimateAnObjectAndAStroikaWithNewNumbers()
+        f = Start("Store")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Run(Sub()
+                For Each item In {"Смета на забор", "Гараж", "Школа"}
+                    RightClick(Node(item))
+                    f.MCopy.PerformClick()
+                    RightClick(Node("Склад"))
+                    f.MPaste.PerformClick()
+                Next
+            End Sub)
+        Assert.Equal({"Вставить смету - Смета на забор в папку - Архив?", "Вставить объект - Гараж в папку - Архив?", "Вставить стройку - Школа в папку - Архив?"}, Texts())
+        Assert.Equal("Архив P [Старая смета L1, Склад O1, Двор S1, (копия) Смета на забор2 L2, (копия) Гараж2 O2 [Смета на ворота L2], " &
+                     "(копия) Школа2 S2 [Смета на стены L1, Корпус O3 [Смета на окна L3]]]", Tree(f.TreeDB.Nodes(0)))
+        Assert.Equal({"0 2 0 (копия) Смета на забор2", "1 2 0 (копия) Гараж2", "2 2 2 Смета на ворота", "5 2 0 (копия) Школа2", "4 1 2 Смета на стены", "3 3 2 Корпус", "2 3 3 Смета на окна"}, Index("Архив").Skip(3).ToArray())
+        Assert.Equal({"1.0", "1.L2", "1.O", "1.St", "2.0", "2.2", "2.O", "2.St", "3.3", "3.O2", "info.x"}, Files("Архив"))
+        Assert.Contains("<Naim>(копия) Школа2</Naim>", File.ReadAllText(StoreFile("Архив\2.St")))
+    End Sub
 End Class

@@ -209,4 +209,31 @@ Public Class StoreTests
         Assert.Equal({"1.0", "1.L2", "1.O", "1.St", "2.0", "2.2", "2.O", "2.St", "3.3", "3.O2", "info.x"}, Files("Архив"))
         Assert.Contains("<Naim>(копия) Школа2</Naim>", File.ReadAllText(StoreFile("Архив\2.St")))
     End Sub
+
+    <Fact>
+    Public Sub J7_SearchWithAndOrRepeatedToTheEndOfTheList()
+        f = Start("Sample")
+        Expect(Reply(DialogResult.OK), Reply(DialogResult.OK))
+        Dim found As New List(Of String)
+        Run(Sub()
+                Press(f.BtnFind)
+                Assert.Same(f.TabFind, f.Tab.SelectedTab)
+                f.tNaim1.Text = "СМЕТА"
+                f.tNaim2.Text = "фундамент"
+                f.usl.SelectedIndex = 0
+                For i = 1 To 2
+                    f.BtnStart.PerformClick()
+                    found.Add(f.TreeDB.SelectedNode.Text)
+                Next
+                f.usl.SelectedIndex = 1
+                f.tNaim1.Text = "кровл"
+                f.tNaim2.Text = "дом"
+                For i = 1 To 3
+                    f.BtnStart.PerformClick()
+                    found.Add(f.TreeDB.SelectedNode.Text)
+                Next
+            End Sub)
+        Assert.Equal({"Смета на фундамент", "Смета на фундамент", "Смета на кровлю", "Жилой дом", "Жилой дом"}, found)
+        Assert.Equal({"Поиск: Достигнут конец списка.", "Поиск: Достигнут конец списка."}, Seen)
+    End Sub
 End Class

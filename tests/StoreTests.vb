@@ -22,11 +22,11 @@ Public Class StoreTests
         Return (smPath & "\" & name).Replace("\", "/")
     End Function
 
-    ''' <summary>The rows of a folder's info.x as "Tip Nomer Ext Naim".</summary>
+    ''' <summary>The rows of a store folder's (or a Linux path's) info.x as "Tip Nomer Ext Naim".</summary>
     Private Function Index(ByVal folder As String) As String()
         Dim ds As New DataSet
         ds.ReadXmlSchema(sPath.Replace("\", "/") & "/dsFol.xsd")
-        ds.ReadXml(StoreFile(folder & "\info.x"))
+        ds.ReadXml(If(folder.StartsWith("/"), folder & "/info.x", StoreFile(folder & "\info.x")))
         Return ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Tip") & " " & r("Nomer") & " " & r("Ext") & " " & r("Naim"))).ToArray()
     End Function
 
@@ -235,5 +235,38 @@ Public Class StoreTests
             End Sub)
         Assert.Equal({"Смета на фундамент", "Смета на фундамент", "Смета на кровлю", "Жилой дом", "Жилой дом"}, found)
         Assert.Equal({"Поиск: Достигнут конец списка.", "Поиск: Достигнут конец списка."}, Seen)
+    End Sub
+
+    ''' <summary>A new empty folder outside the store, with its Linux path.</summary>
+    Private Function TempDir() As String
+        Dim d = Path.Combine(Path.GetTempPath(), "wa2-x-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Answers a Mono common dialog (folder or file chooser): sets what the person picks, then OK.</summary>
+    Private Function Choose(ByVal pick As Action(Of CommonDialog)) As Action(Of Form)
+        Return Sub(d)
+                   pick(CType(d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), CommonDialog))
+                   d.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub J8_ExportIntoTheChosenFolderObmen()
+        f = Start("Store")
+        Dim target = TempDir()
+        For Each item In {"Смета на забор", "Гараж", "Школа"}
+            Expect(Choose(Sub(d) CType(d, FolderBrowserDialog).SelectedPath = If(item = "Гараж", target & "/Обмен", target)), Reply(DialogResult.Yes), Reply(DialogResult.OK))
+            Run(Sub()
+                    RightClick(Node(item))
+                    f.MExp.PerformClick()
+                End Sub)
+        Next
+        Assert.Empty(Unexpected)
+        Assert.Equal({"Экспорт сметы - Смета на забор?", "Экспорт произведен!"}, Texts().Skip(1).Take(2).ToArray())
+        Dim exchange = target & "/Обмен"
+        Assert.Equal({"1.0", "1.L1", "1.O", "1.St", "2.1", "2.O1", "3.2", "info.x"}, Directory.GetFiles(exchange).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
+        Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна"}, Index(exchange))
     End Sub
 End Class

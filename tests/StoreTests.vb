@@ -269,4 +269,40 @@ Public Class StoreTests
         Assert.Equal({"1.0", "1.L1", "1.O", "1.St", "2.1", "2.O1", "3.2", "info.x"}, Directory.GetFiles(exchange).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
         Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна"}, Index(exchange))
     End Sub
+
+    <Fact>
+    Public Sub J9_ImportFromTheChosenExchangeFolderAndDeleteThere()
+        f = Start("Store")
+        Dim exchange = TempDir() & "/Обмен"
+        Directory.CreateDirectory(exchange)
+        For Each file In Directory.GetFiles(StoreFile("Стройки"))
+            IO.File.Copy(file, exchange & "/" & Path.GetFileName(file))
+        Next
+        chPath = ""
+        Dim imported As String = Nothing
+        Expect(Sub(d) d.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim c = CType(d, frmChange)
+                c.BtnFolder.PerformClick()
+                For Each item In {"Смета на забор", "Гараж", "Школа"}
+                    c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
+                    c.BtnDo.PerformClick()
+                Next
+                imported = String.Join(" ", c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.ImageIndex))
+                c.MDel.PerformClick()
+                c.Close()
+            End Sub)),
+            Choose(Sub(d) CType(d, OpenFileDialog).FileName = exchange & "/info.x"),
+            Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+        Run(Sub() Press(f.BtnImp))
+        Assert.Empty(Unexpected)
+        Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!",
+                      "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?"}, Texts().Skip(2).ToArray())
+        Assert.Equal("7 7 7", imported)
+        Assert.Equal("Импорт P [Смета на забор L1, Гараж O1 [Смета на ворота L2], Школа S1 [Смета на стены L1, Корпус O2 [Смета на окна L3]]]", Tree(f.TreeDB.Nodes(2)))
+        Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна"}, Index("Импорт"))
+        Assert.Equal({"1.0", "1.L1", "1.O", "1.St", "2.1", "2.O1", "3.2", "info.x"}, Files("Импорт"))
+        Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота"}, Index(exchange))
+        Assert.Equal({"1.0", "1.O", "2.1", "info.x"}, Directory.GetFiles(exchange).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
+    End Sub
 End Class

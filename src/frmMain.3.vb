@@ -144,6 +144,7 @@ Partial Public Class frmMain
         ' The schema is loaded first so Tip, Nomer and Ext are typed columns the row filter can
         ' compare as numbers.
         dsFol.ReadXmlSchema(sPath & "\dsFol.xsd")
+        TNaim.ClearUndo() ' Mono keeps the undo buffer when Text is set (.NET empties it), so a shown name would count as an edit
         If BtnDo.Visible = True Then mReg.Checked = False
         TNaim.Enabled = True
         LNomer.Visible = True

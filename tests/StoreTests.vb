@@ -77,10 +77,10 @@ Public Class StoreTests
     End Sub
 
     <Fact>
-    Public Sub J3_RenameAnItemAndAFolderAnEmptyNameGivesTheOldBack()
+    Public Sub J3_RenameAnItemAndAFolderAnEmptyNameOrNoGivesTheOldBack()
         f = Start("Sample")
         Sel("Смета на кровлю")
-        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.No))
         Run(Sub()
                 Type("Кровля")
                 f.BtnOk.PerformClick()
@@ -91,8 +91,12 @@ Public Class StoreTests
                 Type("")
                 f.BtnOk.PerformClick()
                 Assert.Equal("Жилой дом", f.TNaim.Text)
+                Type("Дом")
+                f.BtnOk.PerformClick()
+                Assert.Equal("Жилой дом", f.TNaim.Text)
+                f.TreeDB.SelectedNode = Node("Квартал 5")
             End Sub)
-        Assert.Equal({"Переименовать смету?", "Переименовать папку?"}, Seen.Select(Function(s) s.Split(":"c)(1).Trim()).ToArray())
+        Assert.Equal({"Переименовать смету?", "Переименовать папку?", "Переименовать объект?"}, Texts())
         Assert.Equal("Кровля", f.TreeDB.Nodes(0).Nodes(0).Text)
         Assert.Equal("Объекты 2016", f.TreeDB.Nodes(0).Text)
         Assert.Contains("0 2 0 Кровля", Index("Объекты 2016"))

@@ -37,14 +37,19 @@ Public Class StoreTests
     End Sub
 
     <Fact>
-    Public Sub J1_SelectingShowsNameNumberAndKind()
-        f = Start("Sample")
-        Sel("Смета на фундамент")
-        Run(Sub()
-                Assert.Equal("Смета на фундамент", f.TNaim.Text)
-                Assert.Equal("без номера", f.TNomer.Text)
-                Assert.Equal("СМР", f.VidLsm.Text)
-            End Sub)
+    Public Sub J1_EachKindShowsItsOwnIndexRowNameNumberAndKind()
+        f = Start("Store")
+        Dim shown As New List(Of String)
+        Dim walk As Action(Of TreeNode) = Sub(n)
+                                              f.TreeDB.SelectedNode = n
+                                              shown.Add(f.TNaim.Text & " " & If(f.TNomer.Visible, f.TNomer.Text, "-") & If(f.VidLsm.Visible, " " & f.VidLsm.Text, ""))
+                                              For Each c As TreeNode In n.Nodes
+                                                  walk(c)
+                                              Next
+                                          End Sub
+        Run(Sub() walk(Node("Стройки")))
+        Assert.Equal({"Стройки -", "Смета на забор 0-1-0 СМР", "Гараж 1-1-0", "Смета на ворота 2-2-1 СМР", "Школа 5-1-0", "Смета на стены 4-1-1 Оборудование",
+                      "Корпус 3-2-1", "Смета на окна 2-3-2 Прочие затраты"}, shown)
     End Sub
 
     ''' <summary>Answers frmIns: the kind's radio button, the name, OK.</summary>

@@ -555,7 +555,8 @@ Public Class frmChange
                         tablePn.Rows.Add(rowNew)
                     Next
 
-                    While File.Exists(tekfolder + "\" + nst.ToString & ".O")
+                    ' An object of a стройка ("n.O<s>") holds its number too, as Dir(".O*") counts it below.
+                    While Directory.GetFiles(tekfolder, nst.ToString & ".O*").Length > 0
                         nst = nst + 1
                         ima = ima + nst.ToString
                     End While

@@ -303,7 +303,8 @@ Public Class frmIns
                 Try
                     ' Objects are numbered separately from projects and estimates, by their own
                     ' ".O" files.
-                    Do While IO.File.Exists(smPath & "\" & newfolder & "\" & n.ToString & ".O")
+                    ' An object of a стройка ("n.O<s>") holds its number too, as Dir(".O*") counts it elsewhere.
+                    Do While IO.Directory.GetFiles(smPath & "\" & newfolder, n.ToString & ".O*").Length > 0
                         n += 1
                     Loop
                 Catch ex As Exception

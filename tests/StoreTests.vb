@@ -62,22 +62,22 @@ Public Class StoreTests
     End Function
 
     <Fact>
-    Public Sub J2_CreateFolderStroikaObjectAndEstimates()
-        f = Start("Sample")
-        Sel("Смета на фундамент")
+    Public Sub J2_CreateFolderStroikaObjectAndEstimatesWithFreeNumbers()
+        f = Start("Store")
+        Sel("Смета на окна")
         Expect(Create(Function(d) d.rbP, "Новая папка"), Create(Function(d) d.rbS, "Стройка"), Create(Function(d) d.rbOb, "Объект"), Create(Function(d) d.rbLs, "Смета А"), Create(Function(d) d.rbLs, "Смета Б"))
         For i = 1 To 4
             Run(Sub() Press(f.BtnNew))
         Next
         Run(Sub() f.MCreate.PerformClick())
         Assert.Empty(Unexpected)
-        Assert.Equal({"Объекты 2015", "Новая папка", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"Архив", "Стройки", "Новая папка", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
         Assert.True(File.Exists(StoreFile("Новая папка\info.x")))
-        Dim folder = f.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & " " & CStr(n.Tag)).ToArray()
-        Assert.Equal({"Смета на кровлю L2", "Жилой дом O1", "Квартал 5 S1", "Стройка S2", "Объект O2", "Смета А L3", "Смета Б L4"}, folder)
-        Assert.Equal({"5 2 0 Стройка", "1 2 0 Объект", "0 3 0 Смета А", "0 4 0 Смета Б"}, Index("Объекты 2015").Skip(4).ToArray())
-        For Each file In {"2.St", "2.O", "3.0", "4.0"}
-            Assert.True(IO.File.Exists(StoreFile("Объекты 2015\" & file)), file)
+        Dim folder = Node("Стройки").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text & " " & CStr(n.Tag)).ToArray()
+        Assert.Equal({"Смета на забор L1", "Гараж O1", "Школа S1", "Стройка S2", "Объект O3", "Смета А L2", "Смета Б L3"}, folder)
+        Assert.Equal({"5 2 0 Стройка", "1 3 0 Объект", "0 2 0 Смета А", "0 3 0 Смета Б"}, Index("Стройки").Skip(7).ToArray())
+        For Each file In {"2.St", "3.O", "2.0", "3.0"}
+            Assert.True(IO.File.Exists(StoreFile("Стройки\" & file)), file)
         Next
     End Sub
 
@@ -292,25 +292,27 @@ Public Class StoreTests
         Expect(Sub(d) d.BeginInvoke(New MethodInvoker(
             Sub()
                 Dim c = CType(d, frmChange)
+                Dim pick = Sub(item As String) c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
                 c.BtnFolder.PerformClick()
-                For Each item In {"Смета на забор", "Гараж", "Школа"}
-                    c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
+                For Each item In {"Смета на забор", "Школа", "Гараж", "Гараж"}
+                    pick(item)
                     c.BtnDo.PerformClick()
                 Next
                 imported = String.Join(" ", c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.ImageIndex))
+                pick("Школа")
                 c.MDel.PerformClick()
                 c.Close()
             End Sub)),
             Choose(Sub(d) CType(d, OpenFileDialog).FileName = exchange & "/info.x"),
-            Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+            Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
         Run(Sub() Press(f.BtnImp))
         Assert.Empty(Unexpected)
-        Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!",
-                      "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?"}, Texts().Skip(2).ToArray())
+        Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!",
+                      "Импорт объекта - Гараж?", "Импорт произведен!", "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?"}, Texts().Skip(2).ToArray())
         Assert.Equal("7 7 7", imported)
-        Assert.Equal("Импорт P [Смета на забор L1, Гараж O1 [Смета на ворота L2], Школа S1 [Смета на стены L1, Корпус O2 [Смета на окна L3]]]", Tree(f.TreeDB.Nodes(2)))
-        Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна"}, Index("Импорт"))
-        Assert.Equal({"1.0", "1.L1", "1.O", "1.St", "2.1", "2.O1", "3.2", "info.x"}, Files("Импорт"))
+        Assert.Equal("Импорт P [Смета на забор L1, Школа S1 [Смета на стены L1, Корпус O2 [Смета на окна L3]], Гараж O1 [Смета на ворота L2], Гараж23 O3 [Смета на ворота L2]]", Tree(f.TreeDB.Nodes(2)))
+        Assert.Equal({"0 1 0 Смета на забор", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна", "1 1 0 Гараж", "2 2 1 Смета на ворота", "1 3 0 Гараж23", "2 2 3 Смета на ворота"}, Index("Импорт"))
+        Assert.Equal({"1.0", "1.L1", "1.O", "1.St", "2.1", "2.3", "2.O1", "3.2", "3.O", "info.x"}, Files("Импорт"))
         Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота"}, Index(exchange))
         Assert.Equal({"1.0", "1.O", "2.1", "info.x"}, Directory.GetFiles(exchange).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
     End Sub

@@ -316,4 +316,24 @@ Public Class StoreTests
         Assert.Equal({"0 1 0 Смета на забор", "1 1 0 Гараж", "2 2 1 Смета на ворота"}, Index(exchange))
         Assert.Equal({"1.0", "1.O", "2.1", "info.x"}, Directory.GetFiles(exchange).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub AStroikaGoesToTheBinAndBackWithItsObjectsOnFreeNumbers()
+        f = Start("Store")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Run(Sub()
+                For Each item In {"Склад", "Гараж", "Школа"}
+                    f.TreeDB.SelectedNode = Node(item)
+                    Press(f.BtnDel)
+                Next
+                Assert.Equal("Корзина P [Склад xO1, Гараж xO2 [Смета на ворота xL2], Школа xS1 [Смета на стены xL1, Корпус xO3 [Смета на окна xL3]]]", Tree(Node("Корзина")))
+                Assert.Equal({"1.L1", "1.O", "1.St", "2.2", "2.O", "3.3", "3.O1", "info.x"}, Files("Корзина"))
+                f.TreeDB.SelectedNode = Node("Школа")
+                f.MUnDel.PerformClick()
+            End Sub)
+        Assert.Empty(Unexpected)
+        Assert.Equal("Стройки P [Смета на забор L1, Школа S1 [Смета на стены L1, Корпус O3 [Смета на окна L3]]]", Tree(Node("Стройки")))
+        Assert.Equal({"0 1 0 Смета на забор", "5 1 0 Школа", "4 1 1 Смета на стены", "3 3 1 Корпус", "2 3 3 Смета на окна"}, Index("Стройки"))
+        Assert.Equal({"1.0", "1.L1", "1.St", "3.3", "3.O1", "info.x"}, Files("Стройки"))
+    End Sub
 End Class

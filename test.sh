@@ -11,7 +11,7 @@ Xvfb -displayfd 3 -screen 0 1280x1024x24 -ac -nolisten tcp 3>"$dfile" >/dev/null
 trap 'kill $xvfb 2>/dev/null; rm -f "$dfile"' EXIT
 for i in $(seq 100); do [ -s "$dfile" ] && break; sleep 0.1; done
 n=$(head -1 "$dfile")
-DISPLAY=:$n mono "$(cat $out/runner.path)" $out/Tests.dll -noshadow -parallel none -xml $out/results.xml "$@"
+DISPLAY=:$n timeout 1800 mono "$(cat $out/runner.path)" $out/Tests.dll -noshadow -parallel none -xml $out/results.xml "$@"
 rc=$?
 python3 -c "import xml.etree.ElementTree as E,sys; a=E.parse(sys.argv[1]).getroot().find('assembly'); print(f\"{a.get('passed')} passed, {a.get('failed')} failed, {a.get('skipped')} skipped\")" $out/results.xml || exit 1
 exit $rc

@@ -115,7 +115,10 @@ Partial Public Class frmMain
                 drv.EndEdit()
             Next
             sam = False
+            ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+            CType(dgvLsm.BindingContext(myDV), CurrencyManager).Refresh()
             dgvLsm.CurrentCell = dgvLsm.Item(2, nRow + i2)
+            LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the pasted lines
             dgvLsm.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders)
         End If
     End Sub
@@ -127,6 +130,10 @@ Partial Public Class frmMain
             copyStroki()
         ElseIf e.Control And e.KeyCode = Keys.V Then
             pasteStroki()
+        ElseIf e.Control And e.KeyCode = Keys.Z Then
+            ' Mono never registers MParam's Ctrl+Z (set after the item joined ContSm); .NET runs it and
+            ' the key never gets here
+            MParam.PerformClick()
         End If
 
     End Sub

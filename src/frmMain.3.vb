@@ -32,7 +32,9 @@ Partial Public Class frmMain
             ' BtnNew is hidden only while Enter is sent to the toolbar, then shown again.
             BtnNew.Visible = False
             tBar.Focus()
-            SendKeys.Send("{ENTER}")
+            ' Mono's SendKeys reaches only an active X window (none under Xvfb): press BtnOpen, which this
+            ' Enter presses on Windows once the handler is done.
+            BeginInvoke(New MethodInvoker(Sub() tBar_ButtonClick(tBar, New ToolBarButtonClickEventArgs(BtnOpen))))
             BtnNew.Visible = True
         End If
 
@@ -144,6 +146,7 @@ Partial Public Class frmMain
         ' The schema is loaded first so Tip, Nomer and Ext are typed columns the row filter can
         ' compare as numbers.
         dsFol.ReadXmlSchema(sPath & "\dsFol.xsd")
+        TNaim.ClearUndo() ' Mono keeps the undo buffer when Text is set (.NET empties it), so a shown name would count as an edit
         If BtnDo.Visible = True Then mReg.Checked = False
         TNaim.Enabled = True
         LNomer.Visible = True

@@ -27,6 +27,8 @@ Public Class ObjectTests
                        Next
                    Next
                    CType(d.Controls("BtnOkAdd"), Button).PerformClick()
+                   ' a closed dialog left to Mono's finalizer breaks on its owner's disposed fonts
+                   d.BeginInvoke(New MethodInvoker(AddressOf d.Dispose))
                End Sub
     End Function
     Private ReadOnly Log As New List(Of String)
@@ -161,7 +163,7 @@ Public Class ObjectTests
         Run(Sub()
                 Open(f, Node(f, "S1"))
                 f.BtnKfStr.PerformClick()
-                kf.Dispose() ' closed dialogs left to Mono's finalizer break on their owner's disposed fonts
+                kf.Dispose() ' as in Tick
                 frmS.Dispose()
             End Sub)
         Assert.Equal({"1 729 19 март 2015,март 2015,1", "1,006 733 19 март 2015,май 2015,1,006", "1,018 742 19 июнь 2015,июнь 2015,1,018", "False",

@@ -37,6 +37,12 @@ Public Module UI
             t.SetApartmentState(ApartmentState.STA)
             t.Start()
             ready.WaitOne()
+            ' Mono's finalizers break on forms still alive when the test domain unloads: close them and end the UI thread first
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() host.Invoke(New MethodInvoker(Sub()
+                                                                                                 CloseForms()
+                                                                                                 host.Dispose()
+                                                                                                 Application.ExitThread()
+                                                                                             End Sub))
         End If
         Dim err As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
@@ -113,15 +119,21 @@ Public Module UI
         End SyncLock
         Dim f As frmMain = Nothing
         Run(Sub()
-                For Each open In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot host).ToList()
-                    open.Dispose()
-                Next
+                CloseForms()
                 frmBB = Nothing : frmA = Nothing : frmFindBB = Nothing : frmS = Nothing
                 f = New frmMain()
                 f.Show()
             End Sub)
         Return f
     End Function
+
+    ''' <summary>Disposes the answered dialogs (one left to Mono's finalizer breaks on its disposed owner's fonts), then the open forms.</summary>
+    Private Sub CloseForms()
+        For Each open In handled.Concat(Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot host)).ToList()
+            open.Dispose()
+        Next
+        handled.Clear()
+    End Sub
 
     Private Sub CopyDir(ByVal src As String, ByVal dst As String)
         Directory.CreateDirectory(dst)

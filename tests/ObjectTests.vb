@@ -27,8 +27,6 @@ Public Class ObjectTests
                        Next
                    Next
                    CType(d.Controls("BtnOkAdd"), Button).PerformClick()
-                   ' a closed dialog left to Mono's finalizer breaks on its owner's disposed fonts
-                   d.BeginInvoke(New MethodInvoker(AddressOf d.Dispose))
                End Sub
     End Function
     Private ReadOnly Log As New List(Of String)
@@ -121,7 +119,7 @@ Public Class ObjectTests
     <Fact>
     Public Sub J19_ItogiTakesThePeriodAddsAndDeletesRowsAndTheDictionaryInTheChapterRules()
         Dim f = Start("Osm")
-        Dim got As New List(Of String), kf As Form = Nothing
+        Dim got As New List(Of String)
         Expect(Later(Sub(d)
                          Dim s = CType(d, frmSvod), g = s.dgDop
                          Dim state = Sub() got.Add(s.TKf.Text & " " & s.TIt.Text.Replace(ChrW(160), " ") & " " & g.Rows.Count & " " & String.Join(",", f.mdsSm.Tables("Str").Rows(0).ItemArray.Skip(2).Take(3)))
@@ -149,7 +147,6 @@ Public Class ObjectTests
                          Next
                          state()
                          Expect(Sub(k)
-                                    kf = k
                                     Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
                                     got.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Naim"))))
                                     lb.SelectedIndex = 0 : lb.SetItemChecked(0, True)
@@ -163,8 +160,6 @@ Public Class ObjectTests
         Run(Sub()
                 Open(f, Node(f, "S1"))
                 f.BtnKfStr.PerformClick()
-                kf.Dispose() ' as in Tick
-                frmS.Dispose()
             End Sub)
         Assert.Equal({"1 729 19 март 2015,март 2015,1", "1,006 733 19 март 2015,май 2015,1,006", "1,018 742 19 июнь 2015,июнь 2015,1,018", "False",
                       "8,1,0,,,0, / 8,2,,,,1000, / 8,21,0,0,0,1000,0 / 8,22,0,0,100,1000,600 / 13,1,0,0,2,20,12 / 13,22,0,0,103,1020,628 / 14,1,,,19,,297 / 14,22,0,0,122,1020,925",
@@ -229,11 +224,9 @@ Public Class ObjectTests
     <Fact>
     Public Sub DictionaryForChapter8AddsOneEntryLeavingOutTheOnesThere()
         Dim f = Start("Osm")
-        Dim kf As Form = Nothing
         Expect(Later(Sub(s)
                          Dim g = CType(s, frmSvod).dgDop
                          Expect(Sub(k)
-                                    kf = k
                                     Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
                                     Log.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Kod"))))
                                     For i = 0 To 1
@@ -248,8 +241,6 @@ Public Class ObjectTests
         Run(Sub()
                 Open(f, Node(f, "S1"))
                 f.BtnKfStr.PerformClick()
-                kf.Dispose()
-                frmS.Dispose()
             End Sub)
         Assert.Equal({"2,3"}, Log)
         Assert.Equal("8,1,1,2 / 8,2,3,1,5", Lines(New DataView(f.mdsSm.Tables("dn"), "Gl=8 and kn<21 and kn>0", "kn", DataViewRowState.CurrentRows), "Gl", "kn", "k", "pr"))

@@ -62,7 +62,7 @@ Public Class ObjectTests
                 f.DgSmeta.CurrentCell = f.DgSmeta(1, 0)
                 f.DownO.PerformClick()
                 Assert.Equal("Смета Б / Смета Г / Смета А", Lines(f.DgSmeta, "Naim"))
-                f.UpO.PerformClick()
+                f.UpO.PerformClick() ' and back: on the tie of numbers the move used to hit the other line
                 Assert.Equal("Смета Г / Смета Б / Смета А", Lines(f.DgSmeta, "Naim"))
                 Expect(Reply(DialogResult.Yes))
                 f.MOsmDel.PerformClick()
@@ -92,14 +92,14 @@ Public Class ObjectTests
                 Assert.Equal("525,2625,200,800,100,600,825,4 025", String.Join(",", {f.StSMR1, f.StSMR2, f.StOB1, f.StOB2, f.StPR1, f.StPR2, f.TStIt1, f.TStIt2}.Select(Function(t) t.Text.Replace(ChrW(160), " "))))
                 Assert.Equal("8,1,10,,,52, / 13,1,11,4,2,54,12 / 14,1,,,153,,749 / 14,22,546,204,255,2731,1361", Dn(f, "kn=1 and Gl in (8,13,14) or Gl=14 and kn=22"))
                 f.dgStr.CurrentCell = f.dgStr(1, 0)
-                f.MStrDel.PerformClick()
+                f.MStrDel.PerformClick() ' a chapter header is not freed: no question
                 Expect(Reply(DialogResult.Yes))
                 f.dgStr.CurrentCell = f.dgStr(1, 1)
                 f.MStrDel.PerformClick()
                 Assert.Equal("2,,Глава № 2 / 2,2,О-3 / 2,3,О-2 / 3,,Глава № 3 / 3,4,01-01", Lines(f.dgStr, "Gl", "nom", "Nomm"))
                 Assert.Equal("0", f.StPR1.Text)
                 f.dgStr.CurrentCell = f.dgStr(1, 4)
-                f.UpS.PerformClick()
+                f.UpS.PerformClick() ' over a header: into chapter 2, and DownS back into 3
                 Assert.EndsWith("2,4,01-01 / 3,,Глава № 3", Lines(f.dgStr, "Gl", "nom", "Nomm"))
                 f.DownS.PerformClick()
                 f.dgStr.CurrentCell = f.dgStr(1, 2)
@@ -132,13 +132,14 @@ Public Class ObjectTests
                          g.CurrentCell = g(4, rowOf(8, 1))
                          s.MAdd.PerformClick()
                          g.CurrentCell = g("o2", rowOf(8, 2))
-                         got.Add(g.BeginEdit(True).ToString)
+                         got.Add(g.BeginEdit(True).ToString) ' chapter 8 takes no equipment amount
                          g.CurrentCell = g("s2", rowOf(8, 2))
                          g.BeginEdit(True) : g.EditingControl.Text = "1000" : g.EndEdit()
                          got.Add(Dn(f, "Gl=8 and kn>0 or Gl>12 and kn<>0"))
                          state()
                          Expect(Reply(DialogResult.Yes))
                          s.MDel.PerformClick()
+                         ' 12 and 14 take no added, deleted or dictionary rows, 10 no typed row, a subtotal is not deleted
                          For Each c In {rowOf(12, 1), rowOf(14, 1), rowOf(10, 1), rowOf(8, 21)}
                              g.CurrentCell = g(4, c)
                              If g.CurrentRow.Cells("kn").Value = 1 Then s.MAdd.PerformClick()

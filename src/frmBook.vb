@@ -1314,7 +1314,7 @@ Partial Public Class frmBook
                 modaPA.SelectCommand.Parameters(1).Value = vDv(nI)("nomer")
                 modaPA.Fill(mdtP)
                 RC.MSmNewR_Click(mdtP, "")
-                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & t_ob, CStr(vDv(nI)("nomer")))
+                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & nN50, CStr(vDv(nI)("nomer"))) ' slip: the sheets belong to object nN50 (t_ob when that number is free)
                 pBar.PerformStep()
             Next nI
             If nNode.Tag = "P" Then
@@ -1353,7 +1353,7 @@ Partial Public Class frmBook
             EncryptXml(ds, smPath & "\" & folder & "\info.x")
             Dim ivDv As New DataView(ds.Tables(0))
             ' Selects the local estimates of this object only.
-            ivDv.RowFilter = "Tip=2 and Ext=" & t_ob
+            ivDv.RowFilter = "Tip=2 and Ext=" & nN50
             nI = 1
             For X_nLs = 0 To ivDv.Count - 1
                 newRow = NewDs.Tables("OsmStroki").NewRow()

@@ -86,6 +86,27 @@ Public Class AnalogTests
     End Sub
 
     <Fact>
+    Public Sub ObjectMadeAgainFromTheSameAnalogKeepsItsOwnSheets()
+        Dim f = Start("Sample")
+        Dim ob As String = ""
+        Run(Sub()
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
+                Dim b = Book(f, "P1", "A1", "B1", "T5")
+                Expect(Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK))
+                Press(b.BtnOS)
+                Press(b.BtnOS)
+                Dim n = f.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Last()
+                ob = CStr(n.Tag) & ": " & String.Join(", ", n.Nodes.Cast(Of TreeNode).Select(Function(x) CStr(x.Tag)))
+            End Sub)
+        Assert.Equal("O6: L1, L2", ob)
+        Dim dir = Path.Combine(smPath, "Объекты 2015").Replace("\", "/")
+        Assert.True(IO.File.Exists(dir & "/1.6") And IO.File.Exists(dir & "/2.6"))
+        Dim ds As New DataSet
+        ds.ReadXml(dir & "/6.O")
+        Assert.Equal({"1", "2"}, ds.Tables("OsmStroki").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Nomer"))))
+    End Sub
+
+    <Fact>
     Public Sub InformationOfAnAnalogInTheCatalogueWithSummaryTableAndCardPrinted()
         Dim f = Start()
         Dim info, svod As String(), title = ""

@@ -5,10 +5,6 @@
 Public Class frmAddSm
     Dim dsFol As New DataSet
     Dim dv As DataView
-    ''' <summary>
-    ''' Names of the kinds of estimate by Vid, as the main form's table of kinds has them.
-    ''' </summary>
-    Dim NVid() As String = {"СМР", "Оборудование", "Прочие затраты", "Объектная"}
     Private moResultValue As Object
     Public Property ResultValue() As Object
         Get
@@ -90,7 +86,7 @@ Public Class frmAddSm
     ''' </summary>
     Private Sub dgvSm_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgvSm.CellFormatting
         If e.ColumnIndex = VidA.Index AndAlso Not IsDBNull(e.Value) Then
-            e.Value = NVid(e.Value)
+            e.Value = frmM.mdtvid.Rows(e.Value)("NVid")
             e.FormattingApplied = True
         End If
     End Sub

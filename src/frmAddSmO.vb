@@ -6,14 +6,6 @@
 Public Class frmAddSmO
     Dim dsFol As New DataSet
     Dim dv As DataView
-    ''' <summary>
-    ''' The chapters 1 to 7, as the main form's table of chapters (makeDGStyle) has them.
-    ''' </summary>
-    Dim dtGl As New DataTable
-    ''' <summary>
-    ''' Names of the kinds by Vid, as the main form's table of kinds has them.
-    ''' </summary>
-    Dim NVid() As String = {"СМР", "Оборудование", "Прочие затраты", "Объектная"}
     Private moResultValue As Object
     Public Property ResultValue() As Object
         Get
@@ -85,17 +77,8 @@ Public Class frmAddSmO
         dv.RowFilter = "Tip=0 or Tip=1"
         dv.Sort = "Tip,Nomm"
 
-        dtGl.Columns.Add("p", GetType(Byte))
-        dtGl.Columns.Add("n", GetType(String))
-        dtGl.Rows.Add(1, "1. Подготовка территории строительства")
-        dtGl.Rows.Add(2, "2. Основные объекты строительства")
-        dtGl.Rows.Add(3, "3. Объекты подсобного и обслуживающего назначения")
-        dtGl.Rows.Add(4, "4. Объекты энергетического хозяйства")
-        dtGl.Rows.Add(5, "5. Объекты транспортного хозяйства и связи")
-        dtGl.Rows.Add(6, "6. Наружные сети и сооружения водоснабжения, канализации, теплоснабжения и газоснабжения")
-        dtGl.Rows.Add(7, "7. Благоустройство и озеленение территории")
         ' The list below the grid chooses the chapter of the current row.
-        CbGl.DataSource = dtGl
+        CbGl.DataSource = frmM.mdtgl ' the chapters 1 to 7 of the main form
         CbGl.DisplayMember = "n"
         CbGl.ValueMember = "p"
         CbGl.DataBindings.Add(New Binding("SelectedValue", dv, "Gl", True, DataSourceUpdateMode.OnPropertyChanged))
@@ -108,10 +91,10 @@ Public Class frmAddSmO
     Private Sub dgvSmO_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgvSmO.CellFormatting
         If IsDBNull(e.Value) Then Exit Sub
         If e.ColumnIndex = VidO.Index Then
-            e.Value = NVid(e.Value)
+            e.Value = frmM.mdtvid.Rows(e.Value)("NVid")
             e.FormattingApplied = True
         ElseIf e.ColumnIndex = GlO.Index Then
-            e.Value = dtGl.Rows(e.Value - 1)("n")
+            e.Value = frmM.mdtgl.Rows(e.Value - 1)("n")
             e.FormattingApplied = True
         End If
     End Sub

@@ -42,8 +42,8 @@ Partial Public Class frmMain
     ''' Both tables are created with the form, so they are never Nothing, even before any data is
     ''' loaded.
     ''' </summary>
-    Dim mdtvid As New DataTable
-    Dim mdtgl As New DataTable
+    Friend mdtvid As New DataTable
+    Friend mdtgl As New DataTable
     Public obnTree As Boolean = False
     ''' <summary>
     ''' This is a fixed culture, independent of the user's regional settings. Anything formatted or

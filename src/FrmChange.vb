@@ -54,9 +54,8 @@ Public Class frmChange
         Dialog.InitialDirectory = iDir.Text
         Dialog.ShowDialog()
 
-        chPath = Dialog.FileName
         ' An empty name means no file was picked.
-        If chPath = "" Then
+        If Dialog.FileName = "" Then
             Exit Sub
         End If
 

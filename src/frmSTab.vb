@@ -46,7 +46,8 @@ Public Class frmSTab
         ' An empty result has no first row to freeze.
         If dgSvod.Rows.Count > 0 Then
             dgSvod.Rows.Item(0).Frozen = True
-            dgSvod.Rows.Item(0).DividerHeight = 3
+            ' Mono paints a row with a divider blank (.NET draws the divider below the cells): none there
+            If Environment.OSVersion.Platform <> PlatformID.Unix Then dgSvod.Rows.Item(0).DividerHeight = 3
         End If
 
     End Sub

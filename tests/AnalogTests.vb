@@ -109,7 +109,7 @@ Public Class AnalogTests
     <Fact>
     Public Sub InformationOfAnAnalogInTheCatalogueWithSummaryTableAndCardPrinted()
         Dim f = Start()
-        Dim info, svod As String(), title = ""
+        Dim info, svod As String(), title = "", painted = False
         Expect(Sub(d)
                    Dim i = CType(d, frmInfo)
                    title = i.Text
@@ -124,6 +124,11 @@ Public Class AnalogTests
                Sub(d)
                    Dim s = CType(d, frmSTab)
                    svod = s.dgSvod.Rows.Cast(Of DataGridViewRow).Select(Function(r) Line(r.Cells(0).Value, r.Cells(1).Value, r.Cells("Vsego").Value, r.Cells("Vsego_M").Value)).ToArray()
+                   ' The first row, the object's total, is painted: its name cell holds dark (navy) text.
+                   Dim b As New Drawing.Bitmap(s.dgSvod.Width, s.dgSvod.Height)
+                   s.dgSvod.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, b.Size))
+                   Dim cell = s.dgSvod.GetCellDisplayRectangle(1, 0, False)
+                   painted = Enumerable.Range(cell.Left, cell.Width).Any(Function(x) Enumerable.Range(cell.Top, cell.Height).Any(Function(y) b.GetPixel(x, y).GetBrightness() < 0.3))
                    title &= "|" & s.Text
                    s.Close()
                End Sub)
@@ -134,6 +139,7 @@ Public Class AnalogTests
         Assert.Equal(13, svod.Length)
         Assert.Equal("1.005000000 Жилой дом 9 этажей, всего 56250000 2250", svod(0))
         Assert.Equal("1.005010302 Стены внутренние 2500.5 0.1", svod(8))
+        Assert.True(painted)
         Run(Sub()
                 Dim card = Report("Карточка объекта")
                 Assert.Equal(3, Grid(card, "analo").Rows.Count)

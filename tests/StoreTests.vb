@@ -294,20 +294,34 @@ Public Class StoreTests
                 Dim c = CType(d, frmChange)
                 Dim pick = Sub(item As String) c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
                 c.BtnFolder.PerformClick()
-                For Each item In {"Смета на забор", "Школа", "Гараж", "Гараж"}
+                For Each item In {"Смета на забор", "Школа", "Гараж"}
                     pick(item)
                     c.BtnDo.PerformClick()
                 Next
                 imported = String.Join(" ", c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.ImageIndex))
-                pick("Школа")
-                c.MDel.PerformClick()
                 c.Close()
             End Sub)),
             Choose(Sub(d) CType(d, OpenFileDialog).FileName = exchange & "/info.x"),
-            Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+            Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.OK))
+        Run(Sub() Press(f.BtnImp))
+        ' Opened again on the folder chosen before: Cancel in the folder dialog keeps it, and what was imported.
+        Expect(Sub(d) d.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim c = CType(d, frmChange)
+                Try
+                    c.BtnFolder.PerformClick()
+                    For Each item In {"Гараж", "Школа"}
+                        c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
+                        If item = "Гараж" Then c.BtnDo.PerformClick() Else c.MDel.PerformClick()
+                    Next
+                Finally
+                    c.Close()
+                End Try
+            End Sub)),
+            Reply(DialogResult.Cancel), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
         Run(Sub() Press(f.BtnImp))
         Assert.Empty(Unexpected)
-        Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!",
+        Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!", "", "",
                       "Импорт объекта - Гараж?", "Импорт произведен!", "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?"}, Texts().Skip(2).ToArray())
         Assert.Equal("7 7 7", imported)
         Assert.Equal("Импорт P [Смета на забор L1, Школа S1 [Смета на стены L1, Корпус O2 [Смета на окна L3]], Гараж O1 [Смета на ворота L2], Гараж23 O3 [Смета на ворота L2]]", Tree(f.TreeDB.Nodes(2)))

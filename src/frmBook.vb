@@ -874,6 +874,7 @@ Partial Public Class frmBook
                     sam = False
                     frmM.dgvLsm.CurrentCell = frmM.dgvLsm(3, CuCR + nSu)
                 End If
+                frmM.LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the inserted positions
 
                 Me.Focus()
                 MessageBox.Show("Вставка завершена!", "Вставка", _

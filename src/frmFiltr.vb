@@ -590,6 +590,7 @@ Public Class frmFiltr
         End If
 
         frmM.dgvLsm.CurrentCell = frmM.dgvLsm.Item(3, m + F)   '14.03.14
+        frmM.LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the inserted positions
 
         Me.Focus()
         MessageBox.Show("Вставка завершена!", "Вставка", MessageBoxButtons.OK, MessageBoxIcon.Information)

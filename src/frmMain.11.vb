@@ -42,7 +42,7 @@ Partial Public Class frmMain
         TIt2.Text = FormatNumber(CLng(SumSMR2.Text) + CLng(SumOB2.Text) + CLng(SumPR2.Text), 0, , , TriState.True)
     End Sub
 
-    Private Sub LsmItog()
+    Friend Sub LsmItog()
         Dim il As Object
         ' Rows with m = 6 are left out of both totals.
         il = mdsSm.Tables("sm").Compute("Sum(s1)", "m<>6")

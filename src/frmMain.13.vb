@@ -406,9 +406,9 @@ m1:
 
             End If
             ' dvKf row 0 holds the chosen work-type coefficient. It is rewritten only when the
-            ' selected key differs from the stored one.
+            ' selected key or its amounts differ from the stored ones.
             If Kf.SelectedValue <> Nothing Then
-                If dvKf(0)("k") <> Kf.SelectedValue Then
+                If dvKf(0)("k") <> Kf.SelectedValue Or dvKf(0)("s1") <> SumKf1.Text Or dvKf(0)("s2") <> SumKf2.Text Then ' slip: an amount changed by attach or free was not saved
                     dvKf(0).BeginEdit()
                     dvKf(0)("k") = Kf.SelectedValue
                     dvKf(0)("n") = Kf.Text

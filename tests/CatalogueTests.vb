@@ -63,6 +63,18 @@ Public Class CatalogueTests
         Press(f.BtnOpen)
     End Sub
 
+    ''' <summary>Saves (BtnSave) and prints (BtnPrint) the open local estimate: its totals on screen, in its info.x row and in the print.</summary>
+    Private Function SavedTotals(ByVal f As frmMain) As String
+        Press(f.BtnSave)
+        Press(f.BtnPrint)
+        Dim ds As New DataSet
+        ds.ReadXmlSchema(sPath.Replace("\", "/") & "/dsFol.xsd")
+        ds.ReadXml(smPath.Replace("\", "/") & "/" & f.TreeDB.SelectedNode.Parent.Text & "/info.x")
+        Dim r = ds.Tables(0).Select("Tip=0 and Nomer=" & Mid(f.TreeDB.SelectedNode.Tag, 2))(0)
+        Dim p = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Локальная смета").Controls.Find("Lsm", True).OfType(Of DataGridView).Single().DataSource.Rows(0)
+        Return String.Join(" ", {f.Sum1.Text, f.Sum2.Text, r("S1"), r("S2"), p("S1"), p("S2")})
+    End Function
+
     <Fact>
     Public Sub BookShowsThePartsDownToTheTablesAndAHeadTicksItsGroup()
         Dim f = Start("Sample")
@@ -130,6 +142,7 @@ Public Class CatalogueTests
                               "1 2 1 1.005010101 Земляные работы м3 6200 12.5 93.75 77500 581250",
                               "6 3  Раздел №3 Фундаменты столбчатые      ",
                               "1 3 2 1.005010202 Фундаменты столбчатые м3 600 105 787.5 63000 472500"}, Lines(f))
+                Assert.Equal("140500 1053750 140500 1053750 140500 1053750", SavedTotals(f))
             End Sub)
     End Sub
 
@@ -152,6 +165,7 @@ Public Class CatalogueTests
                               "6 2  Раздел №2 Фундаменты      ",
                               "1 2 2 1.005010201 Фундаменты ленточные м3 1200 90 675 108000 810000",
                               "1 2 3 1.005010202 Фундаменты столбчатые м3 600 105 787.5 63000 472500"}, Lines(f))
+                Assert.Equal("279000 2092500 279000 2092500 279000 2092500", SavedTotals(f))
             End Sub)
     End Sub
 

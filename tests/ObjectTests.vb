@@ -79,6 +79,23 @@ Public Class ObjectTests
         Dim osm = Store("1.O", "dsOsm")
         Assert.Equal("1,2,2 / 2,1,2", Lines(New DataView(osm.Tables("OsmStroki"), "", "nom", DataViewRowState.CurrentRows), "nom", "Nomer", "Tip"))
         Assert.Equal("2,5,50,250", Lines(osm.Tables("dn").DefaultView, "k", "pr", "s1", "s2"))
+        ' In a стройка, the Kf amount follows ΣСМР on attach and free: on screen, in the saved dn, the print and the стройка's line.
+        Expect(Tick("03-01", "04-01"), Reply(DialogResult.Yes))
+        Run(Sub()
+                Press(f.BtnClose)
+                Open(f, Node(f, "S1").Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "O3"))
+                f.Kf.SelectedIndex = 2
+                Press(f.BtnSave)
+                Press(f.BtnAccept)
+                Assert.Equal({"35", "735"}, {f.SumKf1.Text, f.SumSMR1.Text})
+                f.DgSmeta.CurrentCell = f.DgSmeta(1, 1)
+                f.MOsmDel.PerformClick()
+                Press(f.BtnSave)
+                f.MOsmPrint.PerformClick()
+                Dim print = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
+                Assert.Equal({"15,315", "15,75", "15,75", "315,1575"}, {f.SumKf1.Text & "," & f.SumSMR1.Text, Lines(print.DefaultView, "s1", "s2"), Lines(Store("3.O1", "dsOsm").Tables("dn").DefaultView, "s1", "s2"),
+                              Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2")})
+            End Sub)
     End Sub
 
     <Fact>

@@ -6,6 +6,12 @@ Public Class CustDataGrid
     Private Const WM_KEYDOWN As Integer = &H100
     Private Const WM_HSCROLL As Integer = &H114
 
+    ' Mono's grid text boxes take Tab as a character, which marks the left box edited again and commits its text into the next row clicked in that column; .NET's hand Tab to the grid
+    Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
+        If TypeOf e.Control Is TextBox Then CType(e.Control, TextBox).AcceptsTab = False
+        MyBase.OnControlAdded(e)
+    End Sub
+
     ''' <summary>
     ''' Only Delete, Shift+Delete and Ctrl+Delete with at least one selected row are intercepted.
     ''' Any exception, such as no current row or an unparsable date, consumes the key.
@@ -16,6 +22,8 @@ Public Class CustDataGrid
         Dim iRows As Integer
         Dim bool_ = False
         CI = New System.Globalization.CultureInfo("ru-RU")
+        ' Mono commits the cell while its text box still has the focus, before the box validates (kol_Validating turns "." into ","); .NET validates first, as a click does here: focus the grid
+        If (keyData And Keys.KeyCode) = Keys.Tab Or keyData = Keys.Enter Then Me.Select()
         Try
             bmgr = Me.BindingContext(Me.DataSource)
             Dim dr As DataRowView

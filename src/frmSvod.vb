@@ -29,6 +29,8 @@ Public Class frmSvod
         Dim oi, bi, bij As Long
         Dim pi, dij As Long
         Dim rowref, colref, i As Integer
+        ' Mono's grid rebuilds its rows when its own view is filtered, under the cell an Enter or Tab is moving to (ArgumentOutOfRange); .NET moves by index: filter a view of the same rows
+        Dim dv As New DataView(Me.dv.Table, "", Me.dv.Sort, DataViewRowState.CurrentRows)
 
         ' Taken before any RowFilter change, since filtering the bound view moves the grid's
         ' current row.

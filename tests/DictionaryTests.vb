@@ -76,11 +76,10 @@ Public Class DictionaryTests
                                                              defaults.Add(box.ActiveControl.Text)
                                                              box.DialogResult = r
                                                          End Sub, Action(Of Form))
+        ClickAndType(d.dg, Function() d.dg.GetCellBounds(0, 2), "type 2.5", "key Return") ' a point is taken for the comma on Enter
+        ClickAndType(d.dg, Function() d.dg.GetCellBounds(3, 1), "type Guard", "key Tab", "type 1,2")
         Run(Sub()
-                Type(d.dg, 0, 2, "2.5") ' a point is taken for the comma
-                Type(d.dg, 3, 1, "Охрана объекта")
-                Type(d.dg, 3, 2, "1,2")
-                Click(d.dg, 0, 1)
+                Click(d.dg, 0, 1) ' Tab left no text behind to go into this row's name
                 Expect(answer(DialogResult.No))
                 Delete(d.dg, 1)
                 Expect(answer(DialogResult.Yes))
@@ -94,7 +93,7 @@ Public Class DictionaryTests
         Assert.Equal("4", x.Tables("Uniq").Rows(0)("i"))
         d = Open(f, f.MenuDop)
         Run(Sub()
-                Assert.Equal("1|Дополнительные затраты при производстве работ в зимнее время|2,5 / 3|Пусконаладочные работы (по сметному расчету)|0 / 4|Охрана объекта|1,2", Rows(d))
+                Assert.Equal("1|Дополнительные затраты при производстве работ в зимнее время|2,5 / 3|Пусконаладочные работы (по сметному расчету)|0 / 4|Guard|1,2", Rows(d))
                 Type(d.dg, 3, 1, "Ещё") ' the code goes on from the saved counter
                 Click(d.dg, 0, 1)
                 Assert.Equal("5|Ещё|0", String.Join("|", CType(d.dg.DataSource, DataView)(3).Row.ItemArray))

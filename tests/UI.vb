@@ -150,6 +150,22 @@ Public Module UI
         target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the middle of a rectangle of a control, then runs each xdotool command ("type 1,2", "key Tab") as a person
+    ''' types; called outside Run, so the UI thread's own loop takes the events (Mono's DoEvents skips the dialog keys' preprocessing).
+    ''' </summary>
+    Public Sub ClickAndType(ByVal c As Control, ByVal at As Func(Of Drawing.Rectangle), ByVal ParamArray commands() As String)
+        Dim p As Drawing.Point
+        Run(Sub()
+                Dim r = at()
+                p = c.PointToScreen(New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+            End Sub)
+        For Each arguments In {"mousemove " & p.X & " " & p.Y & " click 1"}.Concat(commands)
+            Process.Start("xdotool", arguments).WaitForExit()
+            Thread.Sleep(300)
+        Next
+    End Sub
+
     ''' <summary>Clicks a toolbar button as a person does: the toolbar raises ButtonClick.</summary>
     Public Sub Press(ByVal button As ToolBarButton)
         GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(button.Parent, {New ToolBarButtonClickEventArgs(button)})

@@ -32,5 +32,43 @@ Public Class CustDGV
         Return MyBase.ProcessDialogKey(keyData)
     End Function
 
+    ''' <summary>
+    ''' Entering the new row adds no line; an edit begun there adds one (OnCellBeginEdit).
+    ''' </summary>
+    Protected Overrides Sub OnUserAddedRow(ByVal e As DataGridViewRowEventArgs)
+        ' Mono adds a bound line on entering the new row and cancels or doubles it as the cell moves on; .NET adds it once typed into
+        CurrentCell = e.Row.Cells(CurrentCellAddress.X) ' Mono's list position, kept off the new row, took the cell to the last line
+    End Sub
 
+    ''' <summary>
+    ''' An edit begun in the new row goes into a line added to the bound list there (its defaults come from the list's
+    ''' own handlers, NewRow_Add for dgvLsm).
+    ''' </summary>
+    Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+        MyBase.OnCellBeginEdit(e)
+        If e.Cancel OrElse Not Rows(e.RowIndex).IsNewRow Then Return
+        ' Mono's new row has no bound line to take the typed value (Mono adds none, see above); .NET adds one: add it and edit it
+        Dim list = CType(BindingContext(DataSource, DataMember), CurrencyManager)
+        list.AddNew()
+        list.EndCurrentEdit()
+        list.Refresh() ' Mono's grid shows the committed line twice: rebind
+        e.Cancel = True
+        CurrentCell = Item(e.ColumnIndex, list.Position)
+        BeginEdit(True)
+    End Sub
+
+
+End Class
+
+''' <summary>
+''' The text cell of dgvLsm's number columns (k, e1, e2): an emptied cell stores DBNull, which CellEndEdit then sets.
+''' </summary>
+Public Class NumberCell
+    Inherits DataGridViewTextBoxCell
+
+    ' Mono parses an emptied cell as a number and fails (DataError, old value kept); .NET stores DBNull
+    Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
+        If String.Empty.Equals(formattedValue) Then Return DBNull.Value
+        Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+    End Function
 End Class

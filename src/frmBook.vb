@@ -872,6 +872,8 @@ Partial Public Class frmBook
                         vDv.RowFilter = ""
                     End If
                     sam = False
+                    ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+                    CType(frmM.dgvLsm.BindingContext(vV), CurrencyManager).Refresh()
                     frmM.dgvLsm.CurrentCell = frmM.dgvLsm(3, CuCR + nSu)
                 End If
 

@@ -589,6 +589,8 @@ Public Class frmFiltr
             dvSel.RowFilter = "" : dvSel.Sort = str
         End If
 
+        ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
+        CType(frmM.dgvLsm.BindingContext(frmM.dgvLsm.DataSource), CurrencyManager).Refresh()
         frmM.dgvLsm.CurrentCell = frmM.dgvLsm.Item(3, m + F)   '14.03.14
 
         Me.Focus()

@@ -1774,6 +1774,7 @@ Partial Class frmMain
         'k
         '
         Me.k.DataPropertyName = "k"
+        Me.k.CellTemplate = New WindowsApplication2.NumberCell
         Me.k.HeaderText = "Кол-во"
         Me.k.Name = "k"
         Me.k.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
@@ -1783,6 +1784,7 @@ Partial Class frmMain
         'e1
         '
         Me.e1.DataPropertyName = "e1"
+        Me.e1.CellTemplate = New WindowsApplication2.NumberCell
         DataGridViewCellStyle10.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         DataGridViewCellStyle10.Format = "N2"
         DataGridViewCellStyle10.NullValue = Nothing
@@ -1796,6 +1798,7 @@ Partial Class frmMain
         'e2
         '
         Me.e2.DataPropertyName = "e2"
+        Me.e2.CellTemplate = New WindowsApplication2.NumberCell
         DataGridViewCellStyle11.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         DataGridViewCellStyle11.Format = "N2"
         DataGridViewCellStyle11.NullValue = Nothing

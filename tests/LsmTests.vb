@@ -55,6 +55,29 @@ Public Class LsmTests
         box.SelectedText = text
     End Sub
 
+    ''' <summary>Clicks a grid cell on the X display as a person does (xdotool), then waits until the condition holds.</summary>
+    Private Sub Click(ByVal f As frmMain, ByVal col As Integer, ByVal row As Integer, ByVal done As Func(Of Boolean))
+        Dim p As Drawing.Point
+        Run(Sub()
+                f.dgvLsm.Focus() ' a window manager gives the clicked window its focus back; Xvfb has none
+                Dim r = f.dgvLsm.GetCellDisplayRectangle(col, row, False)
+                p = f.dgvLsm.PointToScreen(New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+            End Sub)
+        Input("mousemove " & p.X & " " & p.Y & " click 1", done)
+    End Sub
+
+    ''' <summary>Gives the X display a person's input (xdotool arguments), then waits up to 5 s until the condition holds.</summary>
+    Private Sub Input(ByVal xdotool As String, ByVal done As Func(Of Boolean))
+        Process.Start("xdotool", xdotool).WaitForExit()
+        Dim ok = False
+        For i = 1 To 100
+            Run(Sub() ok = done())
+            If ok Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.True(ok, xdotool)
+    End Sub
+
     Private Function Row(ByVal file As String, ByVal table As String, ByVal filter As String) As DataRow
         Dim ds As New DataSet
         ds.ReadXml(file)
@@ -106,6 +129,11 @@ Public Class LsmTests
                 f.dgvLsm.CancelEdit()
                 Assert.Equal({"Ошибка!: Значение неверно." & vbLf & "Допускается использование символов '0123456789,'"}, Seen.Select(Function(s) s.Replace(vbCrLf, vbLf)))
             End Sub)
+        ' Кол-во emptied with the keys and left by a click becomes 1, and the sums follow.
+        Click(f, 6, 5, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(6, 5))
+        Input("key F2 BackSpace", Function() f.dgvLsm.IsCurrentCellInEditMode AndAlso f.dgvLsm.EditingControl.Text = "")
+        Click(f, 4, 3, Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Run(Sub() Assert.EndsWith(" / 0|2|4||1|7|20 = 229 688", Lines(f)))
     End Sub
 
     <Fact>
@@ -140,6 +168,12 @@ Public Class LsmTests
                 Menu(f, f.MRenumL)
                 Assert.Equal("6|1||Раздел №1||| / 0|1|1||1|0|0 / 0|1|2||1|5|15 / 0|1|3||1|5|15 / 6|2||Раздел №2||| / 0|2|4||3|21|60 = 31 90", Lines(f))
             End Sub)
+        ' A line typed into the new row ("*") stays, with a new line's defaults, and the new row shows once below it.
+        Click(f, 3, 6, Function() f.dgvLsm.CurrentRow.IsNewRow)
+        Input("key F2", Function() f.dgvLsm.IsCurrentCellInEditMode)
+        Input("type B-03", Function() f.dgvLsm.EditingControl.Text = "B-03")
+        Click(f, 2, 6, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(2, 6))
+        Run(Sub() Assert.EndsWith(" / 0|2|4||3|21|60 / 0|2|5|B-03|1|0|0 = 31 90", Lines(f)))
     End Sub
 
     <Fact>

@@ -32,6 +32,18 @@ Public Class CustDGV
         Return MyBase.ProcessDialogKey(keyData)
     End Function
 
+    Private keyNoEdit As Boolean
+
+    Protected Overrides Function ProcessKeyEventArgs(ByRef m As Message) As Boolean
+        ' Mono begins an edit on a key-up and on Ctrl+letter too, so Ctrl+C, V, Z go into the cell; .NET on a key-down without Ctrl only
+        keyNoEdit = m.Msg = &H101 OrElse ModifierKeys = Keys.Control ' WM_KEYUP
+        Try
+            Return MyBase.ProcessKeyEventArgs(m)
+        Finally
+            keyNoEdit = False
+        End Try
+    End Function
+
     ''' <summary>
     ''' Entering the new row adds no line; an edit begun there adds one (OnCellBeginEdit).
     ''' </summary>
@@ -45,6 +57,7 @@ Public Class CustDGV
     ''' own handlers, NewRow_Add for dgvLsm).
     ''' </summary>
     Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+        If keyNoEdit Then e.Cancel = True : Return
         MyBase.OnCellBeginEdit(e)
         If e.Cancel OrElse Not Rows(e.RowIndex).IsNewRow Then Return
         ' Mono's new row has no bound line to take the typed value (Mono adds none, see above); .NET adds one: add it and edit it

@@ -134,6 +134,12 @@ Public Class LsmTests
         Input("key F2 BackSpace", Function() f.dgvLsm.IsCurrentCellInEditMode AndAlso f.dgvLsm.EditingControl.Text = "")
         Click(f, 4, 3, Function() Not f.dgvLsm.IsCurrentCellInEditMode)
         Run(Sub() Assert.EndsWith(" / 0|2|4||1|7|20 = 229 688", Lines(f)))
+        ' A name typed and left with Tab stays.
+        Click(f, 4, 5, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(4, 5))
+        Input("key F2", Function() f.dgvLsm.IsCurrentCellInEditMode)
+        Input("type Roof", Function() f.dgvLsm.EditingControl.Text = "Roof")
+        Input("key Tab", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Run(Sub() Assert.Equal({"Roof", "Roof"}, {f.dgvLsm(4, 5).Value, f.TNamer.Text}))
     End Sub
 
     <Fact>
@@ -174,6 +180,10 @@ Public Class LsmTests
         Input("type B-03", Function() f.dgvLsm.EditingControl.Text = "B-03")
         Click(f, 2, 6, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(2, 6))
         Run(Sub() Assert.EndsWith(" / 0|2|4||3|21|60 / 0|2|5|B-03|1|0|0 = 31 90", Lines(f)))
+        ' Ctrl+C and Ctrl+V copy and paste the line, and edit no cell.
+        Click(f, 3, 6, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(3, 6))
+        Input("key ctrl+c ctrl+v", Function() f.dgvLsm.Rows.Count = 9)
+        Run(Sub() Assert.EndsWith(" / 0|2|5|B-03|1|0|0 / 0|2|6|B-03|1|0|0 = 31 90", Lines(f)))
     End Sub
 
     <Fact>

@@ -69,8 +69,6 @@ Public Class CustDGV
         CurrentCell = Item(e.ColumnIndex, list.Position)
         BeginEdit(True)
     End Sub
-
-
 End Class
 
 ''' <summary>

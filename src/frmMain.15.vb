@@ -203,7 +203,7 @@ Partial Public Class frmMain
 
     Private Sub dgvLsm_CellEndEdit(sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvLsm.CellEndEdit
         ' Mono's TNamer keeps the old name and its binding writes it back when the grid takes the focus (Enter, Tab); .NET shows the new one
-        TNamer.DataBindings(0).ReadValue()
+        For Each b As Binding In TNamer.DataBindings : b.ReadValue() : Next
         ' Only columns 6-8 trigger a recalculation; the other columns change no totals.
         If e.ColumnIndex < 6 Then Exit Sub
         If e.ColumnIndex = 6 Or e.ColumnIndex = 7 Or e.ColumnIndex = 8 Then

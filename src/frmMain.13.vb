@@ -407,7 +407,7 @@ m1:
             End If
             ' dvKf row 0 holds the chosen work-type coefficient. It is rewritten only when the
             ' selected key or its amounts differ from the stored ones.
-            If Kf.SelectedValue <> Nothing Then
+            If Kf.SelectedValue IsNot Nothing Then ' slip: <> Nothing is False for the key 0 ("Отсутствует"), which was never saved
                 If dvKf(0)("k") <> Kf.SelectedValue Or dvKf(0)("s1") <> SumKf1.Text Or dvKf(0)("s2") <> SumKf2.Text Then ' slip: an amount changed by attach or free was not saved
                     dvKf(0).BeginEdit()
                     dvKf(0)("k") = Kf.SelectedValue
@@ -479,5 +479,10 @@ m1:
         SumKf1.Text = CStr(Math.Round(CLng(_Smr1.Text) * CDbl(ProcKf.Text) / 100, 0))
         SumKf2.Text = CStr(Math.Round(CLng(_Smr2.Text) * CDbl(ProcKf.Text) / 100, 0))
         OsmItog()
+    End Sub
+
+    Private Sub Kf_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Kf.KeyPress
+        ' Mono's text box drops the chosen item on every key press, Enter too (SelectedValue Nothing); .NET keeps it on Enter
+        e.Handled = e.KeyChar = vbCr
     End Sub
 End Class

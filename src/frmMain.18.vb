@@ -147,6 +147,7 @@ Partial Public Class frmMain
             'печать
             Dim s As String = ""
             Dim Nod As TreeNode = TreeDB.SelectedNode
+            If PanSm.Visible = True Then ZapGL() ' slip: the print of an object showed the Kf amount as last saved
             If PanLsm.Visible = True Then
                 ZapGL()
                 ' Under a "P" parent the print gets an empty second argument; otherwise it gets

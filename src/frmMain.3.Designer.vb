@@ -956,7 +956,7 @@ Partial Class frmMain
         Me.Kf.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Kf.FormattingEnabled = True
-        Me.Kf.ItemHeight = 13
+        ' Mono draws no list item taller than ItemHeight, and the font is taller than 13 (the list was blank); .NET ignores it here
         Me.Kf.Location = New System.Drawing.Point(4, 413)
         Me.Kf.Name = "Kf"
         Me.Kf.Size = New System.Drawing.Size(469, 21)

@@ -244,6 +244,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MOsmPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MOsmPrint.Click
+        ZapGL() ' slip: the print showed the Kf amount as last saved
         BtnPrint.Enabled = False
         Me.Cursor = Cursors.WaitCursor
         PrintSm(mdsSm, "")

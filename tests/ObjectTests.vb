@@ -84,7 +84,9 @@ Public Class ObjectTests
         Run(Sub()
                 Press(f.BtnClose)
                 Open(f, Node(f, "S1").Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "O3"))
-                f.Kf.SelectedIndex = 2
+            End Sub)
+        ClickAndType(f.Kf, Function() New Drawing.Rectangle(0, 0, 20, f.Kf.Height), "key Down", "key Down", "key Return") ' Enter keeps the item the keys chose
+        Run(Sub()
                 Press(f.BtnSave)
                 Press(f.BtnAccept)
                 Assert.Equal({"35", "735"}, {f.SumKf1.Text, f.SumSMR1.Text})
@@ -94,6 +96,16 @@ Public Class ObjectTests
                 f.MOsmPrint.PerformClick()
                 Dim print = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
                 Assert.Equal({"15,315", "15,75", "15,75", "315,1575"}, {f.SumKf1.Text & "," & f.SumSMR1.Text, Lines(print.DefaultView, "s1", "s2"), Lines(Store("3.O1", "dsOsm").Tables("dn").DefaultView, "s1", "s2"),
+                              Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2")})
+            End Sub)
+        ' "Отсутствует" (key 0), chosen with the mouse from the list, reaches the print before a save, then the saved dn and the стройка's line
+        ClickAndType(f.Kf, Function() New Drawing.Rectangle(f.Kf.Width - 10, 0, 10, f.Kf.Height))
+        ClickAndType(f.Kf, Function() New Drawing.Rectangle(0, f.Kf.Height, 60, 16))
+        Run(Sub()
+                f.MOsmPrint.PerformClick()
+                Dim print = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
+                Press(f.BtnSave)
+                Assert.Equal({"Отсутствует,0,300", "0,0", "0,0,0", "300,1500"}, {f.Kf.Text & "," & f.SumKf1.Text & "," & f.SumSMR1.Text, Lines(print.DefaultView, "k", "s1"), Lines(Store("3.O1", "dsOsm").Tables("dn").DefaultView, "k", "s1", "s2"),
                               Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2")})
             End Sub)
     End Sub

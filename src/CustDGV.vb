@@ -68,7 +68,26 @@ Public Class CustDGV
         e.Cancel = True
         CurrentCell = Item(e.ColumnIndex, list.Position)
         BeginEdit(True)
+        added = CType(list.Current, DataRowView)
     End Sub
+
+    Private added As DataRowView ' the line OnCellBeginEdit added, until its edit ends
+
+    Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
+        added = Nothing
+        MyBase.OnCellEndEdit(e)
+    End Sub
+
+    Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+        Dim line = added
+        ProcessDataGridViewKey = MyBase.ProcessDataGridViewKey(e)
+        ' Esc ends the edit without a value: the line goes as .NET's new row goes (Mono keeps the line added above)
+        If e.KeyCode = Keys.Escape AndAlso line IsNot Nothing Then
+            line.Delete()
+            added = Nothing
+            CurrentCell = Item(CurrentCellAddress.X, NewRowIndex) ' Mono's cell stays on the gone row
+        End If
+    End Function
 End Class
 
 ''' <summary>

@@ -63,6 +63,8 @@ Partial Public Class frmMain
             Dim drv As DataRowView
             Dim i, iR As Int32
             nRow = dgvLsm.CurrentRow.Index
+            ' Mono's "*" row holds no line (CustDGV adds none before an edit); .NET's held NewRow_Add's R and nom: paste below the line above
+            If dgvLsm.CurrentRow.IsNewRow AndAlso nRow > 0 Then nRow -= 1
             i = 0
             iR = dgvLsm.Item("R", nRow).Value
             ' On a row with m = 6 the insert point is the "nom" of the last non-6 row above the

@@ -180,10 +180,17 @@ Public Class LsmTests
         Input("type B-03", Function() f.dgvLsm.EditingControl.Text = "B-03")
         Click(f, 2, 6, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(2, 6))
         Run(Sub() Assert.EndsWith(" / 0|2|4||3|21|60 / 0|2|5|B-03|1|0|0 = 31 90", Lines(f)))
-        ' Ctrl+C and Ctrl+V copy and paste the line, and edit no cell.
+        ' Ctrl+C and Ctrl+V copy and paste the line, and edit no cell; on the new row the paste goes below the last line, into its section.
         Click(f, 3, 6, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(3, 6))
-        Input("key ctrl+c ctrl+v", Function() f.dgvLsm.Rows.Count = 9)
-        Run(Sub() Assert.EndsWith(" / 0|2|5|B-03|1|0|0 / 0|2|6|B-03|1|0|0 = 31 90", Lines(f)))
+        Input("key ctrl+c", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Click(f, 3, 7, Function() f.dgvLsm.CurrentRow.IsNewRow)
+        Input("key ctrl+v", Function() f.dgvLsm.Rows.Count = 9)
+        Run(Sub() Assert.Equal("6|1||Раздел №1||| / 0|1|1||1|0|0 / 0|1|2||1|5|15 / 0|1|3||1|5|15 / 6|2||Раздел №2||| / 0|2|4||3|21|60 / 0|2|5|B-03|1|0|0 / 0|2|6|B-03|1|0|0 = 31 90", Lines(f)))
+        ' Esc in an edit begun in the new row leaves no line.
+        Click(f, 3, 8, Function() f.dgvLsm.CurrentRow.IsNewRow)
+        Input("key F2", Function() f.dgvLsm.IsCurrentCellInEditMode)
+        Input("key Escape", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Run(Sub() Assert.Equal(9, f.dgvLsm.Rows.Count))
     End Sub
 
     <Fact>

@@ -284,8 +284,9 @@ Public Class frmSpr
             dg.EndEdit(dg.TableStyles(mdv.Table.TableName).GridColumnStyles(dg.CurrentCell.ColumnNumber), dg.CurrentRowIndex, False)
             i = dg.CurrentRowIndex
             dg.CurrentRowIndex = i
-            ' .NET ends the row's edit on setting the same row; Mono's grid does not.
-            cm.EndCurrentEdit()
+            ' .NET ends the row's edit on setting the same row; Mono's grid does not. A new row nothing was typed into stays out,
+            ' as a click elsewhere drops it (Mono's grid dropped it on leaving, then adds it again on setting the same row).
+            If Not CType(cm.Current, DataRowView).IsNew Then cm.EndCurrentEdit()
         End If
 
         ' GetChanges returns Nothing when nothing was edited, and then the file is not rewritten.

@@ -97,8 +97,12 @@ Public Class DictionaryTests
                 Type(d.dg, 3, 1, "Ещё") ' the code goes on from the saved counter
                 Click(d.dg, 0, 1)
                 Assert.Equal("5|Ещё|0", String.Join("|", CType(d.dg.DataSource, DataView)(3).Row.ItemArray))
-                d.BtnOk.PerformClick()
+                Click(d.dg, 4, 1) ' the new row, left with nothing typed: Ok saves no row for it
             End Sub)
+        ClickAndType(d.BtnOk, Function() d.BtnOk.ClientRectangle)
+        x = New DataSet
+        x.ReadXml(sPath.Replace("\", "/") & "/SprDop.x")
+        Assert.Equal("3|Пусконаладочные работы (по сметному расчету)|0 / 4|Guard|1.2 / 5|Ещё|0", String.Join(" / ", x.Tables("SprDop").Rows.Cast(Of DataRow).Skip(1).Select(Function(r) String.Join("|", r.ItemArray))))
         Assert.Empty(Unexpected)
     End Sub
 

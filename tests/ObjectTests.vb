@@ -97,13 +97,14 @@ Public Class ObjectTests
                 Dim print = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
                 Assert.Equal({"15,315", "15,75", "15,75", "315,1575"}, {f.SumKf1.Text & "," & f.SumSMR1.Text, Lines(print.DefaultView, "s1", "s2"), Lines(Store("3.O1", "dsOsm").Tables("dn").DefaultView, "s1", "s2"),
                               Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2")})
+                Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Объектная смета").Close() ' it covered Kf
             End Sub)
         ' "Отсутствует" (key 0), chosen with the mouse from the list, reaches the print before a save, then the saved dn and the стройка's line
         ClickAndType(f.Kf, Function() New Drawing.Rectangle(f.Kf.Width - 10, 0, 10, f.Kf.Height))
         ClickAndType(f.Kf, Function() New Drawing.Rectangle(0, f.Kf.Height, 60, 16))
         Run(Sub()
                 f.MOsmPrint.PerformClick()
-                Dim print = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
+                Dim print = Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Объектная смета").Controls.Find("dn", True).OfType(Of DataGridView).Single().DataSource
                 Press(f.BtnSave)
                 Assert.Equal({"Отсутствует,0,300", "0,0", "0,0,0", "300,1500"}, {f.Kf.Text & "," & f.SumKf1.Text & "," & f.SumSMR1.Text, Lines(print.DefaultView, "k", "s1"), Lines(Store("3.O1", "dsOsm").Tables("dn").DefaultView, "k", "s1", "s2"),
                               Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "Tip=3", "", DataViewRowState.CurrentRows), "SumSMR1", "SumSMR2")})

@@ -178,7 +178,7 @@ Partial Public Class frmMain
             Next
             dv.AllowNew = False
             Call OsmItog()
-            If Kf.SelectedValue <> Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
+            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
         End If
         ResultValue.Close()
 

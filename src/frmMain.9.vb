@@ -454,7 +454,7 @@ Partial Public Class frmMain
             drv.Delete()
             dv.AllowDelete = False
             OsmItog()
-            If Kf.SelectedValue <> Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
+            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
         End If
     End Sub
 

@@ -112,6 +112,11 @@ Partial Public Class frmMain
         frmM = Me
         makeDGStyle()
         readRF()
+        ' Mono's DataBindings.Clear only empties the collection: a removed binding still writes its box into an earlier document's
+        ' table on Validating and takes that table's values back into the box; .NET detaches it. Turned off as they are cleared.
+        For Each c As Control In New Control() {TNaimLsm, TNomerLsm, Vid, TNamer, TNaimStr, TNomerStr, TShifr, TNaimSm, TNomerSm}
+            AddHandler c.DataBindings.CollectionChanging, AddressOf Bindings_Clearing
+        Next
         Dim ds As New DataSet
         ds.ReadXmlSchema(sPath & "\dsFol.xsd")
         Dim folders As New List(Of String)
@@ -127,6 +132,14 @@ Partial Public Class frmMain
             ds.Clear()
             If System.IO.File.Exists(smPath & "\" & folder & "\info.x") Then EncryptXml(ds, smPath & "\" & folder & "\info.x")
             FillFolder(tf, ds.Tables(0), IIf(folder = "Корзина", "x", ""))
+        Next
+    End Sub
+
+    Private Sub Bindings_Clearing(ByVal sender As Object, ByVal e As CollectionChangeEventArgs)
+        If e.Action <> CollectionChangeAction.Refresh Then Exit Sub
+        For Each b As Binding In CType(sender, ControlBindingsCollection)
+            b.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            b.ControlUpdateMode = ControlUpdateMode.Never
         Next
     End Sub
 

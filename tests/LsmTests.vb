@@ -334,4 +334,39 @@ Public Class LsmTests
         Assert.Equal({"0", "300"}, {Row(st, "StrStroki", "Tip='3'")("SumSMR2"), Row(st, "StrStroki", "Tip='3'")("SumPR2")})
         Assert.Equal(1, Seen.Where(Function(x) x = "Сохранение: Сохранить изменения в смете?").Count())
     End Sub
+
+    <Fact>
+    Public Sub J16_AnEstimateOpenedAfterAnotherKeepsItsOwnNameNumberAndKind()
+        Dim f = Open() ' "Смета на кровлю" in the folder
+        ClickAndType(f.TNomerLsm, Function() f.TNomerLsm.ClientRectangle, "key ctrl+a", "type LS-01")
+        ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(3, 0, False))
+        Run(Sub()
+                Press(f.BtnSave)
+                Press(f.BtnClose)
+                Assert.Empty(Seen)
+                Press(f.BtnOpen)
+            End Sub)
+        ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(6, 1, False), "type 3", "key Return")
+        ClickAndType(f.TNaimLsm, Function() f.TNaimLsm.ClientRectangle, "key ctrl+a", "type Roof", "key Tab")
+        Expect(Reply(DialogResult.Cancel), Reply(DialogResult.Yes))
+        Run(Sub()
+                Press(f.BtnClose)
+                Press(f.BtnClose)
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0).Nodes(1).Nodes(0) ' "Смета на фундамент" in the object
+                Press(f.BtnOpen)
+            End Sub)
+        ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(3, 1, False), "type 1.1", "key Return") ' a line typed
+        Run(Sub() Press(f.BtnSave))
+        ClickAndType(f.Vid, Function() New Drawing.Rectangle(f.Vid.Width - 10, 0, 10, f.Vid.Height))
+        ClickAndType(f.Vid, Function() New Drawing.Rectangle(0, f.Vid.Height + 16, 60, 16)) ' "Оборудование"
+        Run(Sub() Assert.Equal({"Смета на фундамент", "без номера", "1"}, {f.TNaimLsm.Text, f.TNomerLsm.Text, CStr(f.Vid.SelectedValue)}))
+        Expect(Reply(DialogResult.Yes))
+        Run(Sub() Press(f.BtnClose))
+        Dim line = Function(file As String, table As String, filter As String, nomer As String)
+                       Dim r = Row(Store(file), table, filter)
+                       Return r("Naim") & "|" & r(nomer) & "|" & r("Vid")
+                   End Function
+        Assert.Equal({"Смета на фундамент|без номера|1", "Смета на фундамент|без номера|1", "Смета на фундамент|без номера|1", "Roof|LS-01|0", "Roof|LS-01|0"},
+                     {line("1.O", "OsmStroki", "Nomer='1'", "Nomm"), line("info.x", "Folder", "Tip='2' and Nomer='1'", "Nomm"), line("1.1", "Lsm", "", "Nomer"), line("info.x", "Folder", "Tip='0' and Nomer='2'", "Nomm"), line("2.0", "Lsm", "", "Nomer")})
+    End Sub
 End Class

@@ -12,6 +12,16 @@ Public Class CustDataGrid
         MyBase.OnControlAdded(e)
     End Sub
 
+    ' Mono ends the cell's edit as the focus leaves the grid, before its text box validates (kol_Validating turns "." into ","); .NET validates
+    ' the box first: the edit ends once the grid is validated, after the box, and not if the box refused its text
+    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+    End Sub
+
+    Protected Overrides Sub OnValidated(ByVal e As EventArgs)
+        MyBase.OnLeave(e)
+        MyBase.OnValidated(e)
+    End Sub
+
     ''' <summary>
     ''' Only Delete, Shift+Delete and Ctrl+Delete with at least one selected row are intercepted.
     ''' Any exception, such as no current row or an unparsable date, consumes the key.

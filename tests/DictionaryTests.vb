@@ -103,6 +103,12 @@ Public Class DictionaryTests
         x = New DataSet
         x.ReadXml(sPath.Replace("\", "/") & "/SprDop.x")
         Assert.Equal("3|Пусконаладочные работы (по сметному расчету)|0 / 4|Guard|1.2 / 5|Ещё|0", String.Join(" / ", x.Tables("SprDop").Rows.Cast(Of DataRow).Skip(1).Select(Function(r) String.Join("|", r.ItemArray))))
+        d = Open(f, f.MenuDop) ' a value typed with a point into the new row, Ok clicked at once
+        ClickAndType(d.dg, Function() d.dg.GetCellBounds(4, 1), "type Next", "key Tab", "type 2.7")
+        ClickAndType(d.BtnOk, Function() d.BtnOk.ClientRectangle)
+        x = New DataSet
+        x.ReadXml(sPath.Replace("\", "/") & "/SprDop.x")
+        Assert.Equal("Ещё|0 / Next|2.7", String.Join(" / ", x.Tables("SprDop").Rows.Cast(Of DataRow).Skip(3).Select(Function(r) r("Naim") & "|" & r("Pr"))))
         Assert.Empty(Unexpected)
     End Sub
 
@@ -111,13 +117,13 @@ Public Class DictionaryTests
         Dim f = Start()
         Dim d As frmSpr = Open(f, f.MenuKoef)
         Run(Sub()
-                Type(d.dg, 72, 1, "1,061")
-                Click(d.dg, 71, 1)
                 Delete(d.dg, 13) ' январь 2011
                 Expect(Reply(DialogResult.Yes))
                 Delete(d.dg, 24) ' январь 2012
-                d.BtnOk.PerformClick()
+                Click(d.dg, 71, 1) ' the new row, scrolled into view
             End Sub)
+        ClickAndType(d.dg, Function() d.dg.GetCellBounds(71, 1), "key ctrl+a", "type 1.061") ' Ok clicked at once
+        ClickAndType(d.BtnOk, Function() d.BtnOk.ClientRectangle)
         Assert.Equal({"Защита данных: Коэффициенты на 2010-2011 г. удалять нельзя!", "Удаление: Удалить выделенные записи?"}, UI.Seen)
         d = Open(f, f.MenuKoef)
         Run(Sub()

@@ -144,6 +144,21 @@ Public Class ObjectTests
         Assert.Equal("1.0 1.O 1.St 2.L1 3.0 3.O1 4.1 4.O1 5.0 6.4 info.x", Files())
         Assert.StartsWith("Смета А,0,1,0 / Смета В,0,3,0 / Смета Д,0,5,0 / Корпус,1,1,0 / Смета Г,2,4,1 / Смета Е,2,6,4 / Склад,3,3,1 / Гараж,3,4,1 / Смета Б,4,2,1", Index())
         Assert.Equal("2,,0,6 / 2,1,4,3 / 2,2,3,3 / 3,,0,6 / 3,3,2,4", Lines(New DataView(Store("1.St", "dsStr").Tables("StrStroki"), "", "Gl,nom", DataViewRowState.CurrentRows), "Gl", "nom", "Nomer", "Tip"))
+        ' A new стройка, nothing attached: Освободить asks and frees nothing.
+        Expect(Sub(d)
+                   CType(d, frmIns).rbS.Checked = True
+                   CType(d, frmIns).TNaim.Text = "Пустая"
+                   CType(d, frmIns).BtnOkIns.PerformClick()
+               End Sub, Reply(DialogResult.Yes))
+        Run(Sub()
+                Press(f.BtnClose)
+                f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
+                Press(f.BtnNew)
+                Open(f, f.TreeDB.Nodes(0).LastNode)
+                Press(f.BtnFree)
+                Assert.Equal(0, CType(f.dgStr.DataSource, DataView).Count)
+            End Sub)
+        Assert.Equal("Освободить смету/объект: Освободить текущую смету/объект?", Seen.Last())
     End Sub
 
     <Fact>

@@ -418,7 +418,7 @@ Partial Public Class frmMain
         Dim drv As DataRowView = If(dv.Count > 0, currencyManager1.Current, Nothing), i As Integer, dtcopy As DataTable, dv2 As DataView ' slip: an empty стройка has no current row
         ' Chapter heading rows (Tip 6) cannot be freed directly; they go only through the cleanup
         ' below.
-        If dv.Count = 0 OrElse drv.Item("Tip") <> 6 Then
+        If drv Is Nothing OrElse drv.Item("Tip") <> 6 Then
             Dim result As DialogResult = MessageBox.Show("Освободить текущую смету/объект?", "Освободить смету/объект", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
             If result = Windows.Forms.DialogResult.Yes AndAlso dv.Count > 0 Then
                 ' Deletion is switched on only for this operation and off again afterwards, so the

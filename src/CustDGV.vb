@@ -78,6 +78,12 @@ Public Class CustDGV
         MyBase.OnCellEndEdit(e)
     End Sub
 
+    ' Mono's Esc (CancelEdit) takes away the edit box that has the focus and focuses nothing, nor does a click then; .NET's grid keeps the focus
+    Protected Overrides Sub OnControlRemoved(ByVal e As ControlEventArgs)
+        MyBase.OnControlRemoved(e)
+        If GetContainerControl().ActiveControl Is e.Control Then Focus()
+    End Sub
+
     Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
         Dim line = added
         ProcessDataGridViewKey = MyBase.ProcessDataGridViewKey(e)

@@ -619,6 +619,11 @@ prov:
         End If
     End Sub
 
+    ' Mono's Esc (CancelEdit) takes away the edit box that has the focus and focuses nothing, nor does a click then; .NET's grid keeps the focus
+    Private Sub dgDop_ControlRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles dgDop.ControlRemoved
+        If ActiveControl Is e.Control Then dgDop.Focus()
+    End Sub
+
     Private Sub dgDop_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgDop.DataError
         If e.Exception IsNot Nothing Then
             MessageBox.Show("Значение неверно." & Chr(13) & Chr(10) & "Допускается использование символов '0123456789,'", "Ошибка!", _

@@ -140,6 +140,13 @@ Public Class LsmTests
         Input("type Roof", Function() f.dgvLsm.EditingControl.Text = "Roof")
         Input("key Tab", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
         Run(Sub() Assert.Equal({"Roof", "Roof"}, {f.dgvLsm(4, 5).Value, f.TNamer.Text}))
+        ' After Esc ends an edit the grid keeps the keys: typing begins the next edit, and Insert adds a line.
+        Click(f, 6, 5, Function() f.dgvLsm.CurrentCellAddress = New Drawing.Point(6, 5))
+        Input("key F2 5 Escape", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Input("type 3", Function() f.dgvLsm.IsCurrentCellInEditMode)
+        Input("key Return", Function() Not f.dgvLsm.IsCurrentCellInEditMode)
+        Run(Sub() Assert.EndsWith(" / 0|2|4||3|21|60 = 243 728", Lines(f)))
+        Input("key Insert", Function() f.dgvLsm.Rows.Count = 8)
     End Sub
 
     <Fact>

@@ -186,11 +186,12 @@ Public Class ObjectTests
                 g.CurrentCell = g("o2", rowOf(8, 2))
                 got.Add(g.BeginEdit(True).ToString) ' chapter 8 takes no equipment amount
             End Sub)
-        ClickAndType(g, Function() g.GetCellDisplayRectangle(g.Columns("s2").Index, rowOf(8, 2), False), "type 1000", "key Tab") ' Tab ends the edit as a click does
+        ClickAndType(g, Function() g.GetCellDisplayRectangle(g.Columns("s2").Index, rowOf(8, 2), False), "type 55", "key Escape", "type 1000", "key Return") ' the keys go on after Esc
         Run(Sub()
                 got.Add(Dn(f, "Gl=8 and kn>0 or Gl>12 and kn<>0"))
                 state()
                 Expect(Reply(DialogResult.Yes))
+                g.CurrentCell = g(4, rowOf(8, 2)) ' Enter went down a row
                 s.MDel.PerformClick()
                 ' 12 and 14 take no added, deleted or dictionary rows, 10 no typed row, a subtotal is not deleted
                 For Each c In {rowOf(12, 1), rowOf(14, 1), rowOf(10, 1), rowOf(8, 21)}

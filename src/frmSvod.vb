@@ -138,14 +138,14 @@ Public Class frmSvod
                 dij = 0
             ElseIf dv.Item(i)("kn") > 0 Then
                 ' Each chapter 10 charge is pr percent of construction, equipment and other costs
-                ' together; for example, pr 2 on 1 500 000 gives 30 000. pi and dij are replaced
-                ' here, not added to.
-                pi = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
-                dij = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
+                ' together; for example, pr 2 on 1 500 000 gives 30 000. pi and dij add up the rows
+                ' for the subtotal, as in the other chapters (slip: each row replaced them).
                 dv.Item(i).BeginEdit()
-                dv.Item(i)("p1") = pi
-                dv.Item(i)("p2") = dij
+                dv.Item(i)("p1") = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
+                dv.Item(i)("p2") = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
                 dv.Item(i).EndEdit()
+                pi = pi + dv.Item(i)("p1")
+                dij = dij + dv.Item(i)("p2")
             End If
         Next i
         'Итоговая сумма (Глава 12 Рекламирование проекта: Итоговые начисления)

@@ -201,21 +201,31 @@ Public Class ObjectTests
                     If g.CurrentRow.Cells("Gl").Value > 10 Then s.MSpr.PerformClick()
                 Next
                 state()
-                Expect(Sub(k)
-                           Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
-                           got.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Naim"))))
-                           lb.SelectedIndex = 0 : lb.SetItemChecked(0, True)
-                           CType(k.Controls("BtnOkAdd"), Button).PerformClick()
-                       End Sub)
+                Expect(Reply(DialogResult.Yes), Sub(k)
+                                                    Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
+                                                    got.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Naim"))))
+                                                    For i = 0 To 1
+                                                        lb.SelectedIndex = i : lb.SetItemChecked(i, True)
+                                                    Next
+                                                    CType(k.Controls("BtnOkAdd"), Button).PerformClick()
+                                                End Sub, Reply(DialogResult.Yes))
                 g.CurrentCell = g(4, rowOf(10, 1))
+                s.MDel.PerformClick()
+                g.CurrentCell = g(4, rowOf(10, 0))
                 s.MSpr.PerformClick()
-                got.Add(Dn(f, "Gl=10 and kn=2"))
+                got.Add(Dn(f, "Gl=10 and kn>0")) ' the subtotal adds up the chapter's rows
+                state()
+                g.CurrentCell = g(4, rowOf(10, 1))
+                s.MDel.PerformClick()
+                got.Add(Dn(f, "Gl=10 and kn>0"))
                 s.BtnOk.PerformClick()
             End Sub)
         Assert.Equal({"1 729 19 март 2015,март 2015,1", "1,006 733 19 март 2015,май 2015,1,006", "1,018 742 19 июнь 2015,июнь 2015,1,018", "False",
                       "8,1,0,,,0, / 8,2,,,,1000, / 8,21,0,0,0,1000,0 / 8,22,0,0,100,1000,600 / 13,1,0,0,2,20,12 / 13,22,0,0,103,1020,628 / 14,1,,,19,,297 / 14,22,0,0,122,1020,925",
-                      "1,018 1 980 20 июнь 2015,июнь 2015,1,018", "1,018 742 19 июнь 2015,июнь 2015,1,018", "Строительный контроль", "10,2,,,1,,5"}, got)
-        Assert.Equal({"Удаление: Удалить текущую строку начислений?", " Содержание дирекции (технадзор): "}, Seen.Skip(1))
+                      "1,018 1 980 20 июнь 2015,июнь 2015,1,018", "1,018 742 19 июнь 2015,июнь 2015,1,018", "Содержание службы заказчика-застройщика (технический надзор),Строительный контроль",
+                      "10,1,,,1,,7 / 10,2,,,1,,5 / 10,21,0,0,2,0,12", "1,018 749 21 июнь 2015,июнь 2015,1,018", "10,2,,,1,,5 / 10,21,0,0,1,0,5"}, got)
+        Dim del = "Удаление: Удалить текущую строку начислений?"
+        Assert.Equal({del, del, " Содержание дирекции (технадзор): ", del}, Seen.Skip(1))
     End Sub
 
     <Fact>

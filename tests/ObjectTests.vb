@@ -30,6 +30,17 @@ Public Class ObjectTests
                End Sub
     End Function
     Private ReadOnly Log As New List(Of String)
+    ''' <summary>Answers frmAddKf: logs the given column of the entries it offers, ticks the first two, then OK.</summary>
+    Private Function TickTwo(column As String, into As List(Of String)) As Action(Of Form)
+        Return Sub(k)
+                   Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
+                   into.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r(column))))
+                   For i = 0 To 1
+                       lb.SelectedIndex = i : lb.SetItemChecked(i, True)
+                   Next
+                   CType(k.Controls("BtnOkAdd"), Button).PerformClick()
+               End Sub
+    End Function
     ''' <summary>Runs a script inside a modal form once its answer is done, so dialogs it opens get answered too.</summary>
     Private Function Later(script As Action(Of Form)) As Action(Of Form)
         Return Sub(d) d.BeginInvoke(New MethodInvoker(Sub() script(d)))
@@ -201,14 +212,7 @@ Public Class ObjectTests
                     If g.CurrentRow.Cells("Gl").Value > 10 Then s.MSpr.PerformClick()
                 Next
                 state()
-                Expect(Reply(DialogResult.Yes), Sub(k)
-                                                    Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
-                                                    got.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Naim"))))
-                                                    For i = 0 To 1
-                                                        lb.SelectedIndex = i : lb.SetItemChecked(i, True)
-                                                    Next
-                                                    CType(k.Controls("BtnOkAdd"), Button).PerformClick()
-                                                End Sub, Reply(DialogResult.Yes))
+                Expect(Reply(DialogResult.Yes), TickTwo("Naim", got), Reply(DialogResult.Yes))
                 g.CurrentCell = g(4, rowOf(10, 1))
                 s.MDel.PerformClick()
                 g.CurrentCell = g(4, rowOf(10, 0))
@@ -287,14 +291,7 @@ Public Class ObjectTests
         Dim f = Start("Osm")
         Expect(Later(Sub(s)
                          Dim g = CType(s, frmSvod).dgDop
-                         Expect(Sub(k)
-                                    Dim lb = CType(k.Controls("ChLB"), CheckedListBox)
-                                    Log.Add(String.Join(",", lb.Items.Cast(Of DataRowView).Select(Function(r) r("Kod"))))
-                                    For i = 0 To 1
-                                        lb.SelectedIndex = i : lb.SetItemChecked(i, True)
-                                    Next
-                                    CType(k.Controls("BtnOkAdd"), Button).PerformClick()
-                                End Sub)
+                         Expect(TickTwo("Kod", Log))
                          g.CurrentCell = g(4, 0)
                          CType(s, frmSvod).MSpr.PerformClick()
                          s.Close()

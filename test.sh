@@ -7,7 +7,7 @@ out=tests/bin/Debug/net48
 export MONO_IOMAP=all LANG=ru_RU.UTF-8
 rm -f $out/results.xml
 dfile=$(mktemp)
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -ac -nolisten tcp 3>"$dfile" >/dev/null 2>&1 & xvfb=$!
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -ac -noreset -nolisten tcp 3>"$dfile" >/dev/null 2>&1 & xvfb=$!
 trap 'kill $xvfb 2>/dev/null; rm -f "$dfile"' EXIT
 for i in $(seq 100); do [ -s "$dfile" ] && break; sleep 0.1; done
 n=$(head -1 "$dfile")

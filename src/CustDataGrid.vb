@@ -24,7 +24,7 @@ Public Class CustDataGrid
 
     ''' <summary>
     ''' Only Delete, Shift+Delete and Ctrl+Delete with at least one selected row are intercepted.
-    ''' Any exception, such as no current row or an unparsable date, consumes the key.
+    ''' An empty list hands every key on; any exception, such as an unparsable date, consumes the key.
     ''' </summary>
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
         Dim bmgr As BindingManagerBase
@@ -36,6 +36,7 @@ Public Class CustDataGrid
         If (keyData And Keys.KeyCode) = Keys.Tab Or keyData = Keys.Enter Then Me.Select()
         Try
             bmgr = Me.BindingContext(Me.DataSource)
+            If bmgr.Count = 0 Then Return MyBase.ProcessDialogKey(keyData)
             Dim dr As DataRowView
             dr = CType(bmgr.Current, DataRowView)
             For iRows = 0 To bmgr.Count - 1
@@ -49,7 +50,7 @@ Public Class CustDataGrid
                     For iRows = 0 To bmgr.Count - 1
                         ' Column 0 is parsed as a ru-RU date. A single selected 2010 or 2011 row
                         ' blocks the whole deletion.
-                        If Me.IsSelected(iRows) And (DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2010 Or DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2011) Then
+                        If Me.IsSelected(iRows) AndAlso (DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2010 Or DateTime.Parse(CStr(Me.Item(iRows, 0)), CI).Year = 2011) Then
                             MessageBox.Show("Коэффициенты на 2010-2011 г. удалять нельзя!", "Защита данных", MessageBoxButtons.OK, MessageBoxIcon.Stop)
                             Return True
                         End If

@@ -89,17 +89,20 @@ Partial Public Class frmMain
             ' walking it by index would shift the rows still to be visited.
             dt = dv.Table.Clone
             nom = 1
+            ' A number set moves its row within the sorted view at once, so the walk goes over the
+            ' rows in the order sorted here.
+            Dim sorted() As DataRowView = dv.Cast(Of DataRowView).ToArray
             For row = 0 To dv.Count - 1
                 ' This check relies on a chapter's existing header sorting ahead of its items.
                 ' Otherwise glv would not yet match and a second header would be made for that
                 ' chapter.
-                If dv.Item(row)("Tip") = 6 Then
-                    glv = dv.Item(row)("Gl")
+                If sorted(row)("Tip") = 6 Then
+                    glv = sorted(row)("Gl")
                 Else
-                    dv.Item(row)("nom") = nom
+                    sorted(row)("nom") = nom
                     nom += 1
-                    If glv <> dv.Item(row)("Gl") Then
-                        glv = dv.Item(row)("Gl")
+                    If glv <> sorted(row)("Gl") Then
+                        glv = sorted(row)("Gl")
                         dr = dt.DefaultView.AddNew
                         dr.Item("Nomer") = 0
                         dr.Item("Nomm") = "Глава № " & glv

@@ -176,8 +176,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Writes the local sheet totals into its row of the object file. For construction work it then
-    ''' recalculates the dn amounts from the new sum.
+    ''' Writes the local sheet totals into its row of the object file. It then recalculates the dn
+    ''' amounts from the new construction work sum.
     ''' </summary>
     Private Sub SumOsm(ByVal selnode As TreeNode)
         Dim dsOsm As New DataSet
@@ -237,27 +237,25 @@ Partial Public Class frmMain
         End With
         dsOsm.AcceptChanges()
 
-        ' This must follow the row edit so the sum includes the new values. For other types dn
-        ' keeps its old amounts.
-        If vi = 0 Then
-            Dim s1, s2 As Long
-            il = dsOsm.Tables("OsmStroki").Compute("Sum(SumSMR1)", "")
+        ' This must follow the row edit so the sum includes the new values, also when the kind
+        ' changed away from construction work and took its amounts out.
+        Dim s1, s2 As Long
+        il = dsOsm.Tables("OsmStroki").Compute("Sum(SumSMR1)", "")
 
-            s1 = IIf(il.ToString <> "", il, 0)
-            il = dsOsm.Tables("OsmStroki").Compute("Sum(SumSMR2)", "")
-            s2 = IIf(il.ToString <> "", il, 0)
+        s1 = IIf(il.ToString <> "", il, 0)
+        il = dsOsm.Tables("OsmStroki").Compute("Sum(SumSMR2)", "")
+        s2 = IIf(il.ToString <> "", il, 0)
 
 
-            With dvstr(0)
-                .BeginEdit()
-                ' Percentage of the construction work sum, e.g. 250000 * 3.5 / 100 = 8750.
-                ' Math.Round rounds halves to even, so 12.5 becomes 12.
-                .Item("s1") = Math.Round((s1 * dvstr(0).Item("pr")) / 100, 0)
-                .Item("s2") = Math.Round((s2 * dvstr(0).Item("pr")) / 100, 0)
-                .EndEdit()
-            End With
-            dsOsm.AcceptChanges()
-        End If
+        With dvstr(0)
+            .BeginEdit()
+            ' Percentage of the construction work sum, e.g. 250000 * 3.5 / 100 = 8750.
+            ' Math.Round rounds halves to even, so 12.5 becomes 12.
+            .Item("s1") = Math.Round((s1 * dvstr(0).Item("pr")) / 100, 0)
+            .Item("s2") = Math.Round((s2 * dvstr(0).Item("pr")) / 100, 0)
+            .EndEdit()
+        End With
+        dsOsm.AcceptChanges()
 
         If Mid(CType(selnode.Parent.Tag, String), 1, 1) = "P" Then
             CryptXml(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O")

@@ -177,6 +177,7 @@ m1:
         obnTree = True
 
         'перечитывание в TreeView
+        Dim isExp As Boolean = TreeDB.SelectedNode.IsExpanded
         If CStr(Mid(SmOrLs, 1, 1)) <> "P" Then
             x = TreeDB.SelectedNode.Parent.Index
             TreeN = TreeDB.SelectedNode.Parent.Parent
@@ -187,8 +188,6 @@ m1:
 
             TreeDB.SelectedNode.Parent.Nodes.Clear()
         End If
-
-        Dim isExp As Boolean = TreeDB.SelectedNode.IsExpanded
 
         dvView2 = New DataView(mdsfol.Tables(0))
         dvView3 = New DataView(mdsfol.Tables(0))

@@ -18,7 +18,8 @@ Partial Public Class frmMain
         Dim rw As DataGridViewRow
         If dgvLsm.SelectedRows.Count > 0 Then
             BufDT.Rows.Clear()
-            For Each rw In dgvLsm.SelectedRows
+            ' SelectedRows lists the rows last selected first; the lines are copied top down.
+            For Each rw In dgvLsm.SelectedRows.Cast(Of DataGridViewRow).OrderBy(Function(r) r.Index)
                 If rw.Cells("m").Value <> 6 And Not rw.IsNewRow Then
                     Dim row As DataRow = BufDT.NewRow
                     row("p") = rw.Cells("p").Value

@@ -419,6 +419,7 @@ Partial Public Class frmMain
             Dim frm As New frmChange
             ' The import dialog is modal, and nothing in this form is refreshed after it closes.
             frm.ShowDialog()
+            frm.Dispose()
         End If
 
     End Sub
@@ -429,6 +430,7 @@ Partial Public Class frmMain
         frmS = New frmSvod()
 
         frmS.ShowDialog()
+        frmS.Dispose()
         sender.Enabled = True
     End Sub
 #End Region

@@ -144,6 +144,9 @@ Partial Public Class frmMain
             Dv.RowFilter = "m<>6"
             Dv.Sort = "R,nom"
         End If
+        ' A number set moves its row within the sorted view at once, so the other two grids walk
+        ' their rows in the order sorted here.
+        Dim sorted() As DataRowView = Dv.Cast(Of DataRowView).ToArray
         For j = 0 To Dv.Count - 1
             If PanLsm.Visible Then
                 ' Editing a sorted DataView moves rows at once, so this first pass only lifts each
@@ -157,7 +160,7 @@ Partial Public Class frmMain
             Else
                 ' The other two grids get plain sequential numbers in the order set above, with no
                 ' BeginEdit and no shift.
-                Dv(j)("nom") = j + 1
+                sorted(j)("nom") = j + 1
             End If
         Next
         If PanStr.Visible Then

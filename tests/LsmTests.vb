@@ -201,6 +201,21 @@ Public Class LsmTests
     End Sub
 
     <Fact>
+    Public Sub J12_CopiesTheSelectedLinesTopDown()
+        Dim f = Open()
+        Run(Sub()
+                f.dgvLsm.CurrentCell = f.dgvLsm(3, 1)
+                For Each i In {1, 2, 3} ' as a drag downward selects them
+                    f.dgvLsm.Rows(i).Selected = True
+                Next
+                Key(f, Keys.Control Or Keys.C)
+                f.dgvLsm.CurrentCell = f.dgvLsm(3, 5)
+                Key(f, Keys.Control Or Keys.V)
+                Assert.EndsWith(" / 0|2|4||3|21|60 / 1|2|5|1.005|2|200|600 / 2|2|6|1.00501|1|10|30 / 0|2|7||1|5|15 = 451 1350", Lines(f))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DeletesTheSelectedLinesWithTheInsertionsOfASelectedPosition()
         Dim f = Open()
         Expect(Reply(DialogResult.Yes))
@@ -345,6 +360,7 @@ Public Class LsmTests
     <Fact>
     Public Sub J16_AnEstimateOpenedAfterAnotherKeepsItsOwnNameNumberAndKind()
         Dim f = Open() ' "Смета на кровлю" in the folder
+        File.WriteAllText(Store("1.O"), File.ReadAllText(Store("1.O")).Replace("<pr>0</pr>", "<pr>10</pr>"))
         ClickAndType(f.TNomerLsm, Function() f.TNomerLsm.ClientRectangle, "key ctrl+a", "type LS-01")
         ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(3, 0, False))
         Run(Sub()
@@ -363,7 +379,10 @@ Public Class LsmTests
                 Press(f.BtnOpen)
             End Sub)
         ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(3, 1, False), "type 1.1", "key Return") ' a line typed
+        ClickAndType(f.dgvLsm, Function() f.dgvLsm.GetCellDisplayRectangle(7, 1, False), "type 500", "key Return")
         Run(Sub() Press(f.BtnSave))
+        Dim dn = Function() Row(Store("1.O"), "dn", "")("s1").ToString ' the object's charge, 10 % of its construction work
+        Dim charged = dn()
         ClickAndType(f.Vid, Function() New Drawing.Rectangle(f.Vid.Width - 10, 0, 10, f.Vid.Height))
         ClickAndType(f.Vid, Function() New Drawing.Rectangle(0, f.Vid.Height + 16, 60, 16)) ' "Оборудование"
         Run(Sub() Assert.Equal({"Смета на фундамент", "без номера", "1"}, {f.TNaimLsm.Text, f.TNomerLsm.Text, CStr(f.Vid.SelectedValue)}))
@@ -375,5 +394,6 @@ Public Class LsmTests
                    End Function
         Assert.Equal({"Смета на фундамент|без номера|1", "Смета на фундамент|без номера|1", "Смета на фундамент|без номера|1", "Roof|LS-01|0", "Roof|LS-01|0"},
                      {line("1.O", "OsmStroki", "Nomer='1'", "Nomm"), line("info.x", "Folder", "Tip='2' and Nomer='1'", "Nomm"), line("1.1", "Lsm", "", "Nomer"), line("info.x", "Folder", "Tip='0' and Nomer='2'", "Nomm"), line("2.0", "Lsm", "", "Nomer")})
+        Assert.Equal({"50", "0"}, {charged, dn()}) ' equipment takes its amount out of the charge's base
     End Sub
 End Class

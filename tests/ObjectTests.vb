@@ -173,6 +173,18 @@ Public Class ObjectTests
     End Sub
 
     <Fact>
+    Public Sub J18_AttachingIntoAnEarlierChapterNumbersTheLaterOnesInTheirOrder()
+        Dim f = Start("Osm")
+        Expect(Tick("01-01:3", "О-2"), Tick("02-01:1", "03-01:1"))
+        Run(Sub()
+                Open(f, Node(f, "S1"))
+                f.MStrAdd.PerformClick()
+                f.MStrAdd.PerformClick()
+                Assert.Equal("1,,Глава № 1 / 1,1,05-01 / 1,2,02-01 / 1,3,03-01 / 2,,Глава № 2 / 2,4,О-3 / 2,5,О-2 / 3,,Глава № 3 / 3,6,01-01", Lines(f.dgStr, "Gl", "nom", "Nomm"))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub J19_ItogiTakesThePeriodAddsAndDeletesRowsAndTheDictionaryInTheChapterRules()
         Dim f = Start("Osm")
         Dim got As New List(Of String)

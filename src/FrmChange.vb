@@ -244,6 +244,7 @@ Public Class frmChange
 
         ima = smPath + "\Импорт"
         formPut = chPath
+        Dim oldInf As String = File.ReadAllText(ima + "\info.x")
 
         Cursor = Cursors.WaitCursor
         Try
@@ -253,14 +254,16 @@ Public Class frmChange
             Paste(formPut, ima)
         Catch ex As Exception
             ' Rollback uses the number from the selected exchange node's tag, removing rows and
-            ' files named with it from the local import folder.
+            ' files named with it from the local import folder, but only once this import has
+            ' changed the local catalog: until then those are an earlier import's.
             Dim tnod As TreeNode
             dsOb.Clear()
             dsOb.ReadXml(ima + "\info.x")
             dvOb1 = New DataView(dsOb.Tables(0))
             dvOb2 = New DataView(dsOb.Tables(0))
 
-            If Mid(SelNode.Tag, 1, 1) = "O" And Mid(SelNode.Parent.Tag, 1, 1) = "P" Then
+            If File.ReadAllText(ima + "\info.x") = oldInf Then
+            ElseIf Mid(SelNode.Tag, 1, 1) = "O" And Mid(SelNode.Parent.Tag, 1, 1) = "P" Then
 
                 dvOb1.RowFilter = "Tip=1 and Nomer=" & Mid(SelNode.Tag, 2)
                 If dvOb1.Count > 0 Then dvOb1.Item(0).Delete()

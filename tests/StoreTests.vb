@@ -314,15 +314,22 @@ Public Class StoreTests
                         c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = item)
                         If item = "Гараж" Then c.BtnDo.PerformClick() Else c.MDel.PerformClick()
                     Next
+                    ' An unreadable exchange catalog cancels the import and leaves the earlier import of that number alone.
+                    Dim kept = IO.File.ReadAllText(exchange & "/info.x")
+                    IO.File.WriteAllText(exchange & "/info.x", "-")
+                    c.TreeDB.SelectedNode = c.TreeDB.Nodes(0).Nodes(0)
+                    c.BtnDo.PerformClick()
+                    IO.File.WriteAllText(exchange & "/info.x", kept)
                 Finally
                     c.Close()
                 End Try
             End Sub)),
-            Reply(DialogResult.Cancel), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+            Reply(DialogResult.Cancel), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.OK))
         Run(Sub() Press(f.BtnImp))
         Assert.Empty(Unexpected)
         Assert.Equal({"Импорт сметы - Смета на забор?", "Импорт произведен!", "Импорт стройки - Школа?", "Импорт произведен!", "Импорт объекта - Гараж?", "Импорт произведен!", "", "",
-                      "Импорт объекта - Гараж?", "Импорт произведен!", "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?"}, Texts().Skip(2).ToArray())
+                      "Импорт объекта - Гараж?", "Импорт произведен!", "Вы хотите удалить - Школа" & vbCrLf & "Продолжить?",
+                      "Импорт сметы - Смета на забор?", "Импорт отменен"}, Texts().Skip(2).ToArray())
         Assert.Equal("7 7 7", imported)
         Assert.Equal("Импорт P [Смета на забор L1, Школа S1 [Смета на стены L1, Корпус O2 [Смета на окна L3]], Гараж O1 [Смета на ворота L2], Гараж23 O3 [Смета на ворота L2]]", Tree(f.TreeDB.Nodes(2)))
         Assert.Equal({"0 1 0 Смета на забор", "5 1 0 Школа", "4 1 1 Смета на стены", "3 2 1 Корпус", "2 3 2 Смета на окна", "1 1 0 Гараж", "2 2 1 Смета на ворота", "1 3 0 Гараж23", "2 2 3 Смета на ворота"}, Index("Импорт"))

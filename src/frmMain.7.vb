@@ -80,10 +80,10 @@ Partial Public Class frmMain
                     dt.Rows.Add(dr1)
                     dv.Item(0).Delete()
                 End While
-                ' The bin index is saved without the restored rows before any file is moved. ds is
-                ' then emptied and reused for the target folder's index.
+                ' The bin index without the restored rows is written only after the file is moved (a
+                ' failed move keeps the entry). ds is then emptied and reused for the target's index.
                 ds.AcceptChanges()
-                CryptXml(ds, smPath + "\Корзина\info.x")
+                Dim bin As DataSet = ds.Copy()
                 ds.Clear()
 
                 Try
@@ -111,6 +111,7 @@ Partial Public Class frmMain
                         sFile = Dir(smPath + "\" & Fol & "\" + MDel.ToString + ".O*", FileAttribute.Normal)
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".O", smPath + "\" & Fol & "\" + MDel.ToString + ".O")
+                    CryptXml(bin, smPath + "\Корзина\info.x")
 
                     EncryptXml(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
@@ -191,7 +192,7 @@ Partial Public Class frmMain
                 dv.Item(0).Delete()
 
                 ds.AcceptChanges()
-                CryptXml(ds, smPath + "\Корзина\info.x")
+                Dim bin As DataSet = ds.Copy()
                 ds.Clear()
 
                 Try
@@ -212,6 +213,7 @@ Partial Public Class frmMain
                         MDel = MDel + 1
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".0", smPath + "\" & Fol & "\" + MDel.ToString + ".0")
+                    CryptXml(bin, smPath + "\Корзина\info.x")
 
                     EncryptXml(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
@@ -280,7 +282,7 @@ Partial Public Class frmMain
                         dv.Item(0).Delete()
                     End While
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\Корзина\info.x")
+                    Dim bin As DataSet = ds.Copy()
                     ds.Clear()
 
                     If Directory.Exists(smPath + "\" & Fol) = False Then
@@ -300,6 +302,7 @@ Partial Public Class frmMain
                         MDel = MDel + 1
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".St", smPath + "\" & Fol & "\" + MDel.ToString + ".St")
+                    CryptXml(bin, smPath + "\Корзина\info.x")
 
                     EncryptXml(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow

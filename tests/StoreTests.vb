@@ -166,10 +166,15 @@ Public Class StoreTests
     <Fact>
     Public Sub J5_RestoreFromTheBinIntoItsFolderMadeAgainWhenGone()
         f = Start("Sample")
-        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
         Run(Sub()
                 f.TreeDB.SelectedNode = Node("Жилой дом")
                 Press(f.BtnDel)
+                ' A move that fails (the file is missing) keeps the entry in the bin, to be restored once it is back.
+                File.Move(StoreFile("Корзина\1.O"), StoreFile("1.O"))
+                f.TreeDB.SelectedNode = Node("Жилой дом")
+                f.MUnDel.PerformClick()
+                File.Move(StoreFile("1.O"), StoreFile("Корзина\1.O"))
                 f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
                 Type("Объекты 2016")
                 f.BtnOk.PerformClick()

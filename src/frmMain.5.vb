@@ -143,7 +143,7 @@ Partial Public Class frmMain
                 Catch ex As System.Exception
                     MessageBox.Show(ex.ToString)
                 End Try
-            ElseIf Mid(selnode.Tag, 1, 2) = "xO" Then     'Удаляем объект из корзины
+            ElseIf Mid(selnode.Tag, 1, 2) = "xO" And selnode.Parent.Tag = "P" Then     'Удаляем объект из корзины
                 dsTemp.Clear()
                 EncryptXml(dsTemp, smPath & "\Корзина\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
@@ -234,7 +234,7 @@ Partial Public Class frmMain
                 Catch ex As System.Exception
                     MessageBox.Show(ex.ToString)
                 End Try
-            ElseIf shKey And Mid(selnode.Tag, 1, 1) = "O" Then      'удаляем Объект с Shift
+            ElseIf shKey And Mid(selnode.Tag, 1, 1) = "O" And Mid(selnode.Parent.Tag, 1, 1) = "P" Then      'удаляем Объект с Shift
                 dsTemp.Clear()
                 EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))

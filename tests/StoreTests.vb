@@ -346,18 +346,29 @@ Public Class StoreTests
     <Fact>
     Public Sub AStroikaGoesToTheBinAndBackWithItsObjectsOnFreeNumbers()
         f = Start("Store")
-        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes))
         Run(Sub()
+                ' An object of a стройка goes only with it: with Shift, and in the bin.
+                f.TreeDB.SelectedNode = Node("Корпус")
+                Shift(True)
+                Try
+                    Press(f.BtnDel)
+                Finally
+                    Shift(False)
+                End Try
                 For Each item In {"Склад", "Гараж", "Школа"}
                     f.TreeDB.SelectedNode = Node(item)
                     Press(f.BtnDel)
                 Next
                 Assert.Equal("Корзина P [Склад xO1, Гараж xO2 [Смета на ворота xL2], Школа xS1 [Смета на стены xL1, Корпус xO3 [Смета на окна xL3]]]", Tree(Node("Корзина")))
                 Assert.Equal({"1.L1", "1.O", "1.St", "2.2", "2.O", "3.3", "3.O1", "info.x"}, Files("Корзина"))
+                f.TreeDB.SelectedNode = Node("Корпус")
+                Press(f.BtnDel)
                 f.TreeDB.SelectedNode = Node("Школа")
                 f.MUnDel.PerformClick()
             End Sub)
         Assert.Empty(Unexpected)
+        Assert.Equal(2, Texts().Count(Function(t) t.StartsWith("Удаление сметы - Корпус невозможно.")))
         Assert.Equal("Стройки P [Смета на забор L1, Школа S1 [Смета на стены L1, Корпус O3 [Смета на окна L3]]]", Tree(Node("Стройки")))
         Assert.Equal({"0 1 0 Смета на забор", "5 1 0 Школа", "4 1 1 Смета на стены", "3 3 1 Корпус", "2 3 3 Смета на окна"}, Index("Стройки"))
         Assert.Equal({"1.0", "1.L1", "1.St", "3.3", "3.O1", "info.x"}, Files("Стройки"))

@@ -40,7 +40,7 @@ Partial Public Class frmMain
                 End If
                 ' Index 0 requires both fragments and any other index accepts either. Comparison
                 ' ignores case. An empty fragment is found at position 1 in any text, so with
-                ' "either" every node matches, and with "both" only the other fragment counts.
+                ' "both" only the other fragment counts, and with "either" it is skipped.
                 If usl.SelectedIndex = 0 Then
                     If InStr(1, Icur.Text, tNaim1.Text, CompareMethod.Text) > 0 And InStr(1, Icur.Text, tNaim2.Text, CompareMethod.Text) > 0 Then
                         Icur.EnsureVisible()
@@ -48,7 +48,7 @@ Partial Public Class frmMain
                         Exit While
                     End If
                 Else
-                    If InStr(1, Icur.Text, tNaim1.Text, CompareMethod.Text) > 0 Or InStr(1, Icur.Text, tNaim2.Text, CompareMethod.Text) > 0 Then
+                    If (tNaim1.Text <> "" And InStr(1, Icur.Text, tNaim1.Text, CompareMethod.Text) > 0) Or (tNaim2.Text <> "" And InStr(1, Icur.Text, tNaim2.Text, CompareMethod.Text) > 0) Then
                         Icur.EnsureVisible()
                         TreeDB.SelectedNode = Icur
                         Exit While

@@ -246,8 +246,13 @@ Public Class StoreTests
                     f.BtnStart.PerformClick()
                     found.Add(f.TreeDB.SelectedNode.Text)
                 Next
+                ' An empty fragment matches nothing with "either".
+                f.tNaim1.Text = "дом"
+                f.tNaim2.Text = ""
+                f.BtnStart.PerformClick()
+                found.Add(f.TreeDB.SelectedNode.Text)
             End Sub)
-        Assert.Equal({"Смета на фундамент", "Смета на фундамент", "Смета на кровлю", "Жилой дом", "Жилой дом"}, found)
+        Assert.Equal({"Смета на фундамент", "Смета на фундамент", "Смета на кровлю", "Жилой дом", "Жилой дом", "Жилой дом"}, found)
         Assert.Equal({"Поиск: Достигнут конец списка.", "Поиск: Достигнут конец списка."}, Seen)
     End Sub
 

@@ -810,8 +810,8 @@ Public Class frmChange
                             rowNew.Item("Vid") = dvPaste.Item(i).Item("Vid")
                             rowNew.Item("S1") = dvPaste.Item(i).Item("S1")
                             rowNew.Item("S2") = dvPaste.Item(i).Item("S2")
-                            rowNew.Item("R") = dvPaste.Item(i).Item("R")
-                            rowNew.Item("G") = dvPaste.Item(i).Item("G")
+                            rowNew.Item("R") = IIf(prYes, Val(Mid(nGur, 5)), dvPaste.Item(i).Item("R"))
+                            rowNew.Item("G") = IIf(prYes, Val(Mid(nGur, 1, 4)), dvPaste.Item(i).Item("G"))
                             tablePn.Rows.Add(rowNew)
                         Next
                     Next
@@ -948,8 +948,8 @@ Public Class frmChange
                 While dvOb1.Count > 0
                     dvOb1.Item(0).Delete()
                 End While
-                ' The catalog is saved before any file is deleted. A failing delete is swallowed,
-                ' and the node then stays in the tree.
+                ' The catalog is saved before any file is deleted. A failing delete is shown, and
+                ' the node then stays in the tree.
                 dsOb.AcceptChanges()
                 dsOb.WriteXml(chPath + "\info.x")
 
@@ -962,6 +962,7 @@ Public Class frmChange
 
                     SelNode.Remove()
                 Catch ex As Exception
+                    MessageBox.Show(ex.ToString, "Ошибка обмена данными", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Try
             ElseIf Mid(SelNode.Tag, 1, 1) = "L" And Mid(SelNode.Parent.Tag, 1, 1) = "P" Then
                 dvOb1.RowFilter = "Tip=0 and Nomer=" & Mid(SelNode.Tag, 2)
@@ -973,6 +974,7 @@ Public Class frmChange
                     File.Delete(chPath + "\" + Mid(SelNode.Tag, 2) + ".0")
                     SelNode.Remove()
                 Catch ex As Exception
+                    MessageBox.Show(ex.ToString, "Ошибка обмена данными", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Try
             ElseIf Mid(SelNode.Tag, 1, 1) = "S" Then
                 Try
@@ -1020,6 +1022,7 @@ Public Class frmChange
                     Next
                     SelNode.Remove()
                 Catch ex As Exception
+                    MessageBox.Show(ex.ToString, "Ошибка обмена данными", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Try
             Else
                 MessageBox.Show("Удаление привязанных объектов, смет не производится!", "Обмен данными", MessageBoxButtons.OK, MessageBoxIcon.Error)

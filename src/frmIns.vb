@@ -466,7 +466,7 @@ Public Class frmIns
             If TNaim.Text = "" Or TNaim.Text = "Новая папка" Or TNaim.Text = "Новый объект" Or TNaim.Text = "Новая смета" Then
                 TNaim.Text = "Новая стройка"
             End If
-            dv.RowFilter = "Tip=4"
+            dv.RowFilter = "Tip=5"
             If dv.Count > 0 Then
                 ' The next number is the highest existing one plus 1. For example, existing
                 ' numbers 3 and 7 give 8. An empty set gives 1.

@@ -203,7 +203,6 @@ Partial Public Class frmMain
                     mdsSm.AcceptChanges()
                     CryptXml(mdsSm, tekfolder & "\" & n.ToString & ".O")
 
-                    MessageBox.Show(mess + " произведен!", "Обмен данными", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     For Each nod In dtn.Nodes
                         ' Estimate files in an object are named <estimate>.<object>, and only the
                         ' object part changes. If an estimate number is already used with the new
@@ -211,6 +210,7 @@ Partial Public Class frmMain
                         ' written.
                         File.Copy(Copyfolder & "\" & Mid(nod.Tag, 2) & "." & Mid(dtn.Tag, 2), tekfolder & "\" & Mid(nod.Tag, 2) & "." & n.ToString)
                     Next
+                    MessageBox.Show(mess + " произведен!", "Обмен данными", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Catch ex As Exception
                     MessageBox.Show(ex.ToString, "Ошибка обмена данными", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub

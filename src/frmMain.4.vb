@@ -182,7 +182,7 @@ Partial Public Class frmMain
                 CryptXml(smds, smPath & "\" & folderName & "\info.x")
             End If
         Catch ex As Exception
-            MessageBox.Show("Неразрешенные символы в наименовании папки", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(IIf(selnode.Tag = "P", "Неразрешенные символы в наименовании папки", ex.Message), "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Call ObnInf(selnode)
         End Try
 

@@ -68,12 +68,13 @@ Partial Public Class frmMain
         If selnode.Tag = "P" Then    'удалить папку
             Try
                 ' info.x is removed first because Directory.Delete without the recursive flag
-                ' throws on a non-empty directory. Any exception is swallowed, and the node then
+                ' throws on a non-empty directory. Any exception is shown, and the node then
                 ' stays in the tree.
                 File.Delete(smPath & "\" & selnode.Text & "\info.x")
                 Directory.Delete(smPath & "\" & selnode.Text)
                 selnode.Remove()
             Catch ex As System.Exception
+                MessageBox.Show(ex.ToString)
             End Try
         Else
             ' Bin tags are "x" plus a type letter plus a number. For example, "xS9" is estimate 9

@@ -373,8 +373,8 @@ Partial Public Class frmMain
                             Vl = Vl + 1
                             sFile = Dir(smPath + "\" & Fol & "\" + Vl.ToString + ".O*", FileAttribute.Normal)
                         End While
-                        ' Copy rather than Move, so the bin file stays on disk.
-                        File.Copy(smPath + "\Корзина\" + Vl1.ToString + ".O" + MDel2.ToString, smPath + "\" & Fol & "\" + Vl.ToString + ".O" + MDel.ToString)
+                        ' Moved, as the entry's row leaves the bin index.
+                        File.Move(smPath + "\Корзина\" + Vl1.ToString + ".O" + MDel2.ToString, smPath + "\" & Fol & "\" + Vl.ToString + ".O" + MDel.ToString)
 
                         dr1 = dt.NewRow
                         dr1.Item("Nomer") = dv.Item(0).Item("Nomer")
@@ -445,9 +445,9 @@ Partial Public Class frmMain
 
                                     For Each ttn In tn.Nodes
 
-                                        ' Copies child.oldEntry to child.newEntry, leaving the bin
-                                        ' copy in place.
-                                        System.IO.File.Copy(smPath + "\Корзина\" & Mid(ttn.Tag, 3) & "." & Mid(tn.Tag, 3), smPath + "\" + Fol + "\" + Mid(ttn.Tag, 3) & "." & dr1.Item("Ext").ToString)
+                                        ' Moves child.oldEntry to child.newEntry, as its row leaves
+                                        ' the bin index.
+                                        System.IO.File.Move(smPath + "\Корзина\" & Mid(ttn.Tag, 3) & "." & Mid(tn.Tag, 3), smPath + "\" + Fol + "\" + Mid(ttn.Tag, 3) & "." & dr1.Item("Ext").ToString)
                                         tnCopy = ttn.Clone
                                         tnCopy.Tag = Mid(tnCopy.Tag, 2)
                                         tnp.Nodes.Add(tnCopy)

@@ -129,9 +129,13 @@ Public Class StoreTests
     <Fact>
     Public Sub J4_DeleteToTheBinForGoodInTheBinOrWithShiftAndEmptyFoldersOnly()
         f = Start("Sample")
-        Expect(Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Create(Function(d) d.rbP, "Пустая"), Reply(DialogResult.OK), Reply(DialogResult.Yes))
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.OK), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Reply(DialogResult.Yes), Create(Function(d) d.rbP, "Пустая"), Reply(DialogResult.OK), Reply(DialogResult.Yes))
         Run(Sub()
+                ' A move that fails (the file is missing) keeps the object in its folder, to go once it is back.
+                File.Move(StoreFile("Объекты 2015\1.O"), StoreFile("1.O"))
                 f.TreeDB.SelectedNode = Node("Жилой дом")
+                Press(f.BtnDel)
+                File.Move(StoreFile("1.O"), StoreFile("Объекты 2015\1.O"))
                 Press(f.BtnDel)
                 f.TreeDB.SelectedNode = Node("Старая смета")
                 Press(f.BtnDel)
@@ -151,7 +155,7 @@ Public Class StoreTests
         Assert.Empty(Unexpected)
         Assert.Equal({"Поместить - Жилой дом в корзину?", "Вы хотите удалить - Старая смета из корзины." & vbLf & "Продолжить?",
                       "Вы хотите удалить - Смета на кровлю" & vbLf & "Продолжить?", "", "Удаление папки - Объекты 2015 невозможно." & vbLf & "Папка содержит данные!",
-                      "Вы хотите удалить - Пустая" & vbLf & "Продолжить?"}, Texts())
+                      "Вы хотите удалить - Пустая" & vbLf & "Продолжить?"}, Texts().Skip(2).ToArray())
         Assert.Equal({"Объекты 2015", "Корзина"}, f.TreeDB.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
         Assert.False(Directory.Exists(StoreFile("Пустая")))
         Dim bin = Node("Корзина")

@@ -38,17 +38,24 @@ Public Class frmInfo
             SelectCom = "Select aa.m_opis,aa.m,aa.objem,aa.objem_podz,aa.plos,aa.etazh,aa.h_etazh,ao.npp,ao.n_opis,ao.opis,aa.naim From analogi aa Left Join analogi_opis ao On  aa.kod0=ao.kod0 Where part=0 and aa.kod0=" & sh & " Order by ao.npp"
             da = New OleDbDataAdapter(SelectCom, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
             Try
-                ' Load errors are swallowed, so a failed query leaves the table empty.
+                ' A failed query leaves the table empty: its error is shown, then the form closes below.
                 da.Fill(dt)
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             dv = New DataView(dt)
+            If dv.Count = 0 Then
+                MessageBox.Show("Нет данных по объекту-аналогу " & sh & ".", "Информация", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.Close()
+                Exit Sub
+            End If
 
             SelectCom = "Select npp,npp_sort,n_pokaz,Ed_izm,Kolvo From analogi_pokaz Where kod0=" & sh & " Order by npp_sort"
             da = New OleDbDataAdapter(SelectCom, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
             Try
                 da.Fill(dtP)
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             dgvP.DataSource = dtP
@@ -120,8 +127,14 @@ Public Class frmInfo
             da = New OleDbDataAdapter(SelectCom, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
             Try
                 da.Fill(dt)
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
+            If dt.Rows.Count = 0 Then
+                MessageBox.Show("Нет описания комплекса работ.", "Информация", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.Close()
+                Exit Sub
+            End If
             TOpis.Text = dt.Rows(0)("opis").ToString
             LOpis.Text = "Описание комплекса работ"
             TOpis.Visible = True

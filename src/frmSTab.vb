@@ -26,7 +26,8 @@ Public Class frmSTab
         Try
             cn1.Fill(dt1)
             RC.MSmNewR_Click(dt1, "")
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         AddHandler dgSvod.CellFormatting, AddressOf dg_CellFormatting

@@ -6,7 +6,7 @@ Public Class frmSrav
         Rez = MessageBox.Show("Выполнить сравнение текущей сметы с выбранным объектом-аналогом?", "Протокол сравнения", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         If Rez = System.Windows.Forms.DialogResult.Yes Then
             Cursor = Windows.Forms.Cursors.WaitCursor
-            ZapData()
+            If Not ZapData() Then Me.Close() : Exit Sub
             dtS.AcceptChanges()
             If dtS.Rows.Count > 0 Then
                 dsR = New DataSet("ds1")
@@ -36,8 +36,9 @@ Public Class frmSrav
         da = New OleDb.OleDbDataAdapter(sqlstr, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
         Try
             da.Fill(dtL)
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            BtnOk.Enabled = False
         End Try
         dgvList.DataSource = dtL
 
@@ -52,7 +53,8 @@ Public Class frmSrav
         End If
     End Sub
 
-    Private Sub ZapData()
+    ' False when the reference data could not be read; the error has been shown.
+    Private Function ZapData() As Boolean
         Dim drN As DataRowView
         Dim dtP As DataTable
         Dim dvDet, dvKlad, dvLinks, dvStr As DataView
@@ -86,8 +88,9 @@ Public Class frmSrav
             da.Fill(dtS)
             '--- добавляем расшифровку(от III уровня)
             RC.MSmNewR_Click(dtS, "")
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
         col = New DataColumn
         col.ColumnName = "L"
@@ -223,6 +226,7 @@ Public Class frmSrav
         End While
         dtS.AcceptChanges()
         pBar.PerformStep()
-    End Sub
+        Return True
+    End Function
 
 End Class

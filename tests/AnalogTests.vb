@@ -192,6 +192,26 @@ Public Class AnalogTests
     End Sub
 
     <Fact>
+    Public Sub InformationWithNothingToShowSaysSoAndCloses()
+        Dim f = Start("Analog")
+        Dim file = Path.Combine(smPath, "Аналоги", "5.O").Replace("\", "/")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("<Shifr>5</Shifr>", "<Shifr>8</Shifr>")) ' no analog 8 in the catalogue
+        Dim info = Reply(DialogResult.Cancel) ' Mono shows the form before its Load runs
+        Expect(info, Reply(DialogResult.OK), info, Reply(DialogResult.OK), Reply(DialogResult.OK))
+        Run(Sub()
+                Open(f, "Аналоги", "Жилой дом 9 этажей, кирпичный")
+                f.MOsmInf.PerformClick()
+                Dim b = Book(f, "P2", "H1", "S1", "O1", "R1", "T1")
+                IO.File.Delete(mbPath.Replace("\", "/")) ' the database is gone: a work complex gets no description
+                Press(b.BtnInfo)
+            End Sub)
+        Assert.Equal({"Информация: Нет данных по объекту-аналогу 8.", "Информация: Нет описания комплекса работ."}, {Seen(1), Seen(4)})
+        Assert.StartsWith("Ошибка: ", Seen(3))
+        Assert.Empty(Unexpected)
+        Assert.Empty(Application.OpenForms.OfType(Of frmInfo))
+    End Sub
+
+    <Fact>
     Public Sub TechPartAndGeneralProvisionsOpenTheirPagesInTheDesktopsBrowser()
         ' A stand-in for the desktop's opener (xdg-open) first in PATH notes the pages asked for; no browser starts.
         Dim bin = Path.Combine(Path.GetTempPath(), "wa2-" & Guid.NewGuid().ToString("N"))
@@ -251,6 +271,21 @@ Public Class AnalogTests
             End Sub)
         Assert.Equal("Полное совпадение!: Несоответствий не обнаружено." & vbCrLf & "Текущий объект идентичен выбранному объекту-аналогу ТСН-2001.18", Seen(1))
         Assert.Empty(Unexpected)
+    End Sub
+
+    <Fact>
+    Public Sub ComparisonWhoseReferenceCannotBeReadShowsTheErrorAndNoProtocol()
+        Dim f = Start("Analog")
+        Run(Sub()
+                Open(f, "Аналоги", "Жилой дом 9 этажей, кирпичный")
+                f.MSrav.PerformClick()
+                IO.File.Delete(mbPath.Replace("\", "/"))
+                Expect(Reply(DialogResult.Yes), Reply(DialogResult.OK))
+                Application.OpenForms.OfType(Of frmSrav).Single().BtnOk.PerformClick()
+            End Sub)
+        Assert.Equal(2, Seen.Count)
+        Assert.StartsWith("Ошибка: ", Seen(1))
+        Assert.Empty(Application.OpenForms.OfType(Of frmSrav))
     End Sub
 
     <Fact>

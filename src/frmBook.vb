@@ -57,10 +57,15 @@ Partial Public Class frmBook
     End Sub
 
     ''' <summary>
-    ''' Clears the shared frmBB reference once this form has closed.
+    ''' Clears the shared frmBB reference once this form has closed and frees the grid's brushes and font.
     ''' </summary>
     Private Sub frmBook_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         frmBB = Nothing
+        disabledBackBrush.Dispose()
+        disabledTextBrush.Dispose()
+        currentRowFont.Dispose()
+        currentRowBackBrush.Dispose()
+        currentRowTextBrush.Dispose()
     End Sub
 
     Private Sub frmBook_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
@@ -280,7 +285,7 @@ Partial Public Class frmBook
                     RC.MSmNewR_Click(mdtBB, "")
                     DgBB.Visible = True
                     ' Column 5 (obosn) is the first visible column. With no rows this throws and
-                    ' the Catch skips the rest of the block.
+                    ' the Catch skips the rest of the block but hides the price grid.
                     DgBB.CurrentCell = DgBB.Item(5, 0)
 
                     DgBB.Columns.Item("ed_izm").Visible = True
@@ -289,6 +294,7 @@ Partial Public Class frmBook
                     DgBB.Columns.Item("namer").Width = DgBB.Width - 355
                     DgP.Visible = False
                 Catch
+                    DgP.Visible = False
                 Finally
                 End Try
                 BtnOS.Visible = False
@@ -359,8 +365,9 @@ Partial Public Class frmBook
             DgP.Visible = False
 
             ' New non-leaf nodes carry a single "*" child. Finding it means the node has not been
-            ' loaded, so the tree is filled this time only.
-            If selNode.FirstNode.Text = "*" Then
+            ' loaded, so the tree is filled this time only. A node whose load found nothing has no
+            ' child at all.
+            If Not selNode.FirstNode Is Nothing AndAlso selNode.FirstNode.Text = "*" Then
                 selNode.Nodes.Clear()
                 mOZm = True
             End If
@@ -652,7 +659,7 @@ Partial Public Class frmBook
                 MessageBox.Show(ex.ToString())
             End Try
         ElseIf e.Button Is BtnInsBB Then
-            If DgBB.CurrentRow.Index = -1 Then Exit Sub
+            If DgBB.CurrentRow Is Nothing Then Exit Sub
             Dim nSu As Integer = 1
             If DgP.Visible AndAlso Not DgP.DataSource Is Nothing Then
                 If DgP.CurrentRowIndex <> -1 Then
@@ -702,10 +709,11 @@ Partial Public Class frmBook
                 ' Walks the items backwards and adds nSu to every nom above nP, stopping at the
                 ' first nom at or below nP. This frees the numbers for the inserted rows but
                 ' assumes items are ordered by nom. Example: nP = 4 and nSu = 3 turn items 5 and 6
-                ' into 8 and 9.
+                ' into 8 and 9. Only a part II/III row goes in after nP (nSu is 1 then): checked
+                ' price rows go after the highest nom (below), so they free no number.
                 For i = vV.Count - 1 To 0 Step -1
                     If vV(i)("m") <> 6 Then
-                        If vV(i)("nom") > nP Then
+                        If vV(i)("nom") > nP And DgBB.Item(0, DgBB.CurrentRow.Index).Value <> 1 Then
                             vV(i).BeginEdit()
                             vV(i)("nom") += nSu
                             vV(i).EndEdit()
@@ -984,9 +992,10 @@ Partial Public Class frmBook
         currentNode = TreeBB.GetNodeAt(e.X, e.Y)
         If Not currentNode Is Nothing Then
             newNodeIndex = currentNode.Index
-            If newNodeIndex <> oldNodeIndex Then
+            If newNodeIndex <> oldNodeIndex Or toolTip1.GetToolTip(TreeBB) <> currentNode.Text Then
                 oldNodeIndex = newNodeIndex
-                ' The tooltip is reset only when the node index under the mouse changes.
+                ' The tooltip is reset only when the node under the mouse changes: its index (per
+                ' parent) or its text differs.
                 If Not toolTip1 Is Nothing And toolTip1.Active Then
                     toolTip1.Active = False
                 End If
@@ -1282,11 +1291,11 @@ Partial Public Class frmBook
                 folder = nNode.Parent.Parent.Parent.Text
             End If
             EncryptXml(ds, smPath & "\" & folder & "\info.x")
-            ' Object files are numbered from the object code upward. The first free "n.O" wins,
-            ' and t_ob must be numeric.
+            ' Object files are numbered from the object code upward. The first number no "n.O*"
+            ' (an object, or one in a стройка) holds wins, and t_ob must be numeric.
             nN50 = CShort(t_ob)
             Try
-                While System.IO.File.Exists(smPath & "\" & folder & "\" & nN50.ToString() & ".O")
+                While Dir$(smPath & "\" & folder & "\" & nN50.ToString() & ".O*") <> ""
                     nN50 += 1
                 End While
             Catch ex As Exception

@@ -104,6 +104,19 @@ Public Class AnalogTests
         Dim ds As New DataSet
         ds.ReadXml(dir & "/6.O")
         Assert.Equal({"1", "2"}, ds.Tables("OsmStroki").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Nomer"))))
+        ' Object 6 goes into the стройка 1 ("6.O1"; its sheets stay "n.6"): the next object takes 7, not the стройка's 6.
+        IO.File.Move(dir & "/6.O", dir & "/6.O1")
+        ds = New DataSet
+        ds.ReadXmlSchema(sPath.Replace("\", "/") & "/dsFol.xsd")
+        ds.ReadXml(dir & "/info.x")
+        Dim o = ds.Tables(0).Select("Tip=1 and Nomer=6")(0)
+        o("Tip") = 3 : o("Ext") = 1
+        ds.WriteXml(dir & "/info.x")
+        Expect(Reply(DialogResult.Yes), Reply(DialogResult.OK))
+        Run(Sub() Press(frmBB.BtnOS))
+        ds = New DataSet
+        ds.ReadXml(dir & "/7.O")
+        Assert.Equal({"1", "2"}, ds.Tables("OsmStroki").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Nomer"))))
     End Sub
 
     <Fact>

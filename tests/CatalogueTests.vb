@@ -143,7 +143,29 @@ Public Class CatalogueTests
                               "6 3  Раздел №3 Фундаменты столбчатые      ",
                               "1 3 2 1.005010202 Фундаменты столбчатые м3 600 105 787.5 63000 472500"}, Lines(f))
                 Assert.Equal("140500 1053750 140500 1053750 140500 1053750", SavedTotals(f))
+                ' Again from the first row: the positions go after the last one, so the others keep their numbers.
+                f.dgvLsm.CurrentCell = f.dgvLsm(3, 0)
+                Expect(Reply(DialogResult.OK))
+                Press(frmBB.BtnInsBB)
             End Sub)
+        Run(Sub() Assert.Equal({"1", "2", "3", "4"}, Col(f.dgvLsm.DataSource, "nom").Where(Function(n) n <> "")))
+    End Sub
+
+    <Fact>
+    Public Sub BookWhoseDatabaseIsGoneRevisitsAnEmptiedNodeAndInsertsNothing()
+        Dim f = Start("Sample")
+        Run(Sub()
+                Press(f.BtnBook)
+                Dim b = frmBB
+                Node(b.TreeBB.Nodes, "P2", "H1", "S1", "O1", "R1")
+                IO.File.Delete(mbPath.Replace("\", "/"))
+                Node(b.TreeBB.Nodes, "P3") ' its level loads nothing now
+                b.TreeBB.SelectedNode = b.TreeBB.Nodes(2)
+                b.TreeBB.SelectedNode = Node(b.TreeBB.Nodes, "P2", "H1", "S1", "O1", "R1", "T2") ' no positions
+                Press(b.BtnInsBB)
+                Assert.Equal(0, b.TreeBB.Nodes(2).Nodes.Count)
+            End Sub)
+        Assert.Empty(Seen)
     End Sub
 
     <Fact>

@@ -77,7 +77,9 @@ Public Class frmFiltr
         oda = New OleDb.OleDbDataAdapter(strSQL, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & modPublicVar.mbPath)
         Try
             oda.Fill(dTip)
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         ' Each tree level filters its own view, so changing dv1 and dv2 filters inside the loops
@@ -189,12 +191,13 @@ Public Class frmFiltr
 
     ''' <summary>
     ''' Builds a section's chapters and subsections the first time the node is reached. It runs only
-    ''' while the first child is the "*" placeholder, so later calls do nothing.
+    ''' while the first child is the "*" placeholder, so later calls do nothing (nor on a section
+    ''' with no chapter, which has no child).
     ''' </summary>
     Private Sub CreateTree(ByVal tNode As TreeNode)
 
         If Mid(tNode.Tag, 1, 1) = "L" Then
-            If tNode.FirstNode.Text = "*" Then
+            If Not tNode.FirstNode Is Nothing AndAlso tNode.FirstNode.Text = "*" Then
                 tNode.Nodes.Clear()
 
                 dv1.RowFilter = "kod3=0 and kod2<>0 and kod1=" & Mid(tNode.Tag, 2)
@@ -256,7 +259,7 @@ Public Class frmFiltr
 
         ' At most two passes: a subsection that loads no rows is retried once with kl = 9999,
         ' which queries its whole chapter; irel prevents a third pass. Any error ends the pass
-        ' silently.
+        ' with its message.
         Do
             Try
                 If Mid(curNode.Tag, 1, 1) = "p" Then
@@ -334,7 +337,8 @@ Public Class frmFiltr
                 ' The button state ends up following only whether rows were loaded, whatever the
                 ' branches above set.
                 If dtF.Rows.Count = 0 Then BtnIns.Enabled = False Else BtnIns.Enabled = True
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             Exit Do
         Loop
@@ -591,7 +595,7 @@ Public Class frmFiltr
 
         ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
         CType(frmM.dgvLsm.BindingContext(frmM.dgvLsm.DataSource), CurrencyManager).Refresh()
-        frmM.dgvLsm.CurrentCell = frmM.dgvLsm.Item(3, m + F)   '14.03.14
+        frmM.dgvLsm.CurrentCell = frmM.dgvLsm.Item(3, Math.Min(m + F, frmM.dgvLsm.RowCount - 1))   '14.03.14
         frmM.LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the inserted positions
 
         Me.Focus()

@@ -188,6 +188,15 @@ Public Class CatalogueTests
                               "1 2 2 1.005010201 Фундаменты ленточные м3 1200 90 675 108000 810000",
                               "1 2 3 1.005010202 Фундаменты столбчатые м3 600 105 787.5 63000 472500"}, Lines(f))
                 Assert.Equal("279000 2092500 279000 2092500 279000 2092500", SavedTotals(f))
+                Application.OpenForms.Cast(Of Form).Single(Function(x) x.Text = "Локальная смета").Close()
+            End Sub)
+        TickFiltr(0) ' nothing ticked, on the grid's empty last line
+        Expect(Reply(DialogResult.OK))
+        Run(Sub()
+                Assert.Equal(".....", FiltrTicks())
+                f.dgvLsm.CurrentCell = f.dgvLsm(3, 5)
+                frmA.BtnIns.PerformClick()
+                Assert.Equal(5, f.dgvLsm.CurrentCell.RowIndex)
             End Sub)
     End Sub
 
@@ -232,7 +241,7 @@ Public Class CatalogueTests
                 f.dgvLsm.CurrentCell = f.dgvLsm(3, 1)
                 f.MAutoL.PerformClick()
                 Dim a = frmA
-                Assert.Equal({"Общестроительные работы", "Внутренние сантехнические работы"}, Texts(a.TreeS.Nodes))
+                Assert.Equal({"Общестроительные работы", "Внутренние сантехнические работы", "Благоустройство территории"}, Texts(a.TreeS.Nodes))
                 Assert.Equal({"Земляные работы", "Фундаменты", "Стены"}, Texts(a.TreeS.Nodes(0).Nodes))
                 Assert.Equal({"Стены наружные", "Стены внутренние", "Стены из блоков"}, Texts(a.TreeS.Nodes(0).Nodes(2).Nodes))
                 Assert.Equal("L1 R2 p1", Path(a.TreeS.SelectedNode))
@@ -249,6 +258,9 @@ Public Class CatalogueTests
                 Assert.Equal({"1.005010200", "1.005010201", "1.005010202", "1.007010200", "1.007010201"}, Col(a.DgvS.DataSource, "sh"))
                 a.TreeS.Nodes(1).Expand()
                 Assert.Equal({"Отопление", "Водопровод"}, Texts(a.TreeS.Nodes(1).Nodes))
+                a.TreeS.Nodes(2).Expand() ' a section without chapters, then reached again
+                a.TreeS.SelectedNode = a.TreeS.Nodes(2)
+                Assert.Empty(a.TreeS.Nodes(2).Nodes)
             End Sub)
     End Sub
 

@@ -110,7 +110,8 @@ UPDATE obosn SET
  Vsego = (SELECT CAST(CAST(s.Vsego AS INT) AS TEXT) FROM analogi_svod s WHERE s.kod0 = obosn.shifr AND s.kod1 = obosn.nomer AND s.kod2 = 0)
  WHERE part = 1 AND Vsego IS NULL;
 
--- A subsection (1.1.3.3) no analog has, and a chapter without subsections, reach both ways frmFiltr lists rows.
+-- A subsection (1.1.3.3) no analog has, and a chapter without subsections, reach both ways frmFiltr lists rows;
+-- a section (1.3) has no chapter.
 INSERT INTO Mbook_Et VALUES
  (1, 0, 0, 0, 'Жилые здания'),
  (1, 1, 0, 0, 'Общестроительные работы'),
@@ -126,6 +127,7 @@ INSERT INTO Mbook_Et VALUES
  (1, 2, 1, 0, 'Отопление'),
  (1, 2, 2, 0, 'Водопровод'),
  (1, 2, 2, 1, 'Водопровод холодный'),
+ (1, 3, 0, 0, 'Благоустройство территории'),
  (2, 0, 0, 0, 'Общественные здания'),
  (2, 1, 0, 0, 'Общестроительные работы'),
  (2, 1, 1, 0, 'Земляные работы');

@@ -686,6 +686,8 @@ Partial Public Class frmBook
                 Dim vV As DataView = frmM.dgvLsm.DataSource
                 Dim vRow As DataRowView
                 Dim orgRow As DataRowView = Me.BindingContext(DgBB.DataSource).Current
+                ' Mono's "*" row holds no line (CustDGV adds none before an edit); .NET's held NewRow_Add's R and nom: insert below the line above
+                If frmM.dgvLsm.CurrentRow.IsNewRow AndAlso frmM.dgvLsm.CurrentRow.Index > 0 Then frmM.dgvLsm.CurrentCell = frmM.dgvLsm(3, frmM.dgvLsm.CurrentRow.Index - 1)
                 Dim nR As Byte = CByte(frmM.dgvLsm("R", frmM.dgvLsm.CurrentRow.Index).Value)
                 Dim CuCR, nP As Integer, i As Short
                 CuCR = frmM.dgvLsm.CurrentRow.Index

@@ -415,6 +415,8 @@ Public Class frmFiltr
             Dim dS As DataView = frmM.dgvLsm.DataSource
             Dim ind As Byte
             Dim n As Int32
+            ' Mono's "*" row holds no line (CustDGV adds none before an edit); .NET's held NewRow_Add's R and nom: insert below the line above
+            If frmM.dgvLsm.CurrentRow.IsNewRow AndAlso frmM.dgvLsm.CurrentRow.Index > 0 Then frmM.dgvLsm.CurrentCell = frmM.dgvLsm(3, frmM.dgvLsm.CurrentRow.Index - 1)
             ind = frmM.dgvLsm.Item("R", frmM.dgvLsm.CurrentRow.Index).Value '-определяем индекс выделенной строки
             m = frmM.dgvLsm.CurrentRow.Index
             If frmM.dgvLsm.CurrentRow.Cells.Item("m").Value <> 6 Then    'это не главный раздел?

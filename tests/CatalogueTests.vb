@@ -149,6 +149,14 @@ Public Class CatalogueTests
                 Press(frmBB.BtnInsBB)
             End Sub)
         Run(Sub() Assert.Equal({"1", "2", "3", "4"}, Col(f.dgvLsm.DataSource, "nom").Where(Function(n) n <> "")))
+        ' A part II row from the grid's empty last line goes below the last line.
+        Expect(Reply(DialogResult.OK))
+        Run(Sub()
+                frmBB.TreeBB.SelectedNode = Node(frmBB.TreeBB.Nodes, "P2", "H1", "S1", "O1", "R1", "T2")
+                f.dgvLsm.CurrentCell = f.dgvLsm(3, f.dgvLsm.RowCount - 1)
+                Press(frmBB.BtnInsBB)
+                Assert.StartsWith("1 5 5 2.1-1-2-1 ", Lines(f).Last())
+            End Sub)
     End Sub
 
     <Fact>
@@ -197,6 +205,7 @@ Public Class CatalogueTests
                 f.dgvLsm.CurrentCell = f.dgvLsm(3, 5)
                 frmA.BtnIns.PerformClick()
                 Assert.Equal(5, f.dgvLsm.CurrentCell.RowIndex)
+                Assert.Equal({"1", "2", "3"}, Col(f.dgvLsm.DataSource, "nom").Where(Function(n) n <> "")) ' the lines keep their numbers
             End Sub)
     End Sub
 

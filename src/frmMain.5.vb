@@ -308,8 +308,6 @@ Partial Public Class frmMain
                         dvTemp(0).Delete()
                     End While
                     dsTemp.AcceptChanges()
-                    Dim src As DataSet = dsTemp.Copy()
-                    dsTemp.Clear()
                     ' The estimate gets the first number, counting up from its own, that has no
                     ' ".St" file in the bin. For example, 7 becomes 9 if 7.St and 8.St already
                     ' exist. The string plus 1 is evaluated numerically, so "7" becomes "8", not
@@ -320,7 +318,8 @@ Partial Public Class frmMain
                     ' The source file still carries the original number, and only the bin copy is
                     ' renumbered.
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".St", smPath & "\Корзина\" & sKey.ToString & ".St")
-                    CryptXml(src, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    dsTemp.Clear()
                     EncryptXml(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow
                     row("Folder") = selnode.Parent.Text
@@ -530,7 +529,6 @@ Partial Public Class frmMain
                 dsTemp.AcceptChanges()
                 ' The source index is written only after the file move, so an exception in the
                 ' Try below leaves the rows in the source with the files.
-                Dim src As DataSet = dsTemp.Copy()
                 Try
                     'а теперь переместим папку в корзину
                     sKey1 = Dir(smPath & "\Корзина\" & sKey.ToString & ".O*", FileAttribute.Normal)
@@ -540,7 +538,7 @@ Partial Public Class frmMain
                     End While
                     ' A top-level object file has no suffix after ".O".
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".O", smPath & "\Корзина\" & sKey.ToString & ".O")
-                    CryptXml(src, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
                     EncryptXml(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow
@@ -611,14 +609,13 @@ Partial Public Class frmMain
                 Pr = dvTemp(0)("G")
                 dvTemp(0).Delete()
                 dsTemp.AcceptChanges()
-                Dim src As DataSet = dsTemp.Copy()
                 Try
                     'а теперь переместим папку в корзину
                     While File.Exists(smPath & "\Корзина\" & sKey.ToString & ".0")
                         sKey = sKey + 1
                     End While
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".0", smPath & "\Корзина\" & sKey.ToString & ".0")
-                    CryptXml(src, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
                     EncryptXml(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow

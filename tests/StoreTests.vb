@@ -118,6 +118,16 @@ Public Class StoreTests
         CType(keyboard.GetType().GetField("key_state_table", any).GetValue(keyboard), Byte())(&H10) = If(down, &H80, 0)
     End Sub
 
+    ''' <summary>BtnDel with Shift held.</summary>
+    Private Sub DeleteWithShift()
+        Shift(True)
+        Try
+            Press(f.BtnDel)
+        Finally
+            Shift(False)
+        End Try
+    End Sub
+
     Private Function Files(ByVal folder As String) As String()
         Return Directory.GetFiles(StoreFile(folder)).Select(Function(x) Path.GetFileName(x)).OrderBy(Function(x) x).ToArray()
     End Function
@@ -140,12 +150,7 @@ Public Class StoreTests
                 f.TreeDB.SelectedNode = Node("Старая смета")
                 Press(f.BtnDel)
                 f.TreeDB.SelectedNode = Node("Смета на кровлю")
-                Shift(True)
-                Try
-                    Press(f.BtnDel)
-                Finally
-                    Shift(False)
-                End Try
+                DeleteWithShift()
                 f.TreeDB.SelectedNode = f.TreeDB.Nodes(0)
                 Press(f.BtnNew)
                 Press(f.BtnDel)
@@ -359,12 +364,7 @@ Public Class StoreTests
         Run(Sub()
                 ' An object of a стройка goes only with it: with Shift, and in the bin.
                 f.TreeDB.SelectedNode = Node("Корпус")
-                Shift(True)
-                Try
-                    Press(f.BtnDel)
-                Finally
-                    Shift(False)
-                End Try
+                DeleteWithShift()
                 For Each item In {"Склад", "Гараж", "Школа"}
                     f.TreeDB.SelectedNode = Node(item)
                     Press(f.BtnDel)

@@ -631,7 +631,7 @@ Public Class frmChange
                         ds.ReadXmlSchema(sPath + "\dsOsm.xsd")
                         ds.Tables(0).Columns.Remove("R")
                         ds.Tables(0).Columns.Remove("G")
-                        EncryptXml(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
+                        ReadXmlFile(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
 
                         csSmeta = New DataColumn
                         csSmeta.ColumnName = "R"
@@ -645,7 +645,7 @@ Public Class frmChange
                         ds.Tables(0).Rows(0).Item("G") = Val(Mid(nGur, 1, 4))
 
                         ds.AcceptChanges()
-                        CryptXml(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
+                        WriteXmlFile(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
 
                         pBar.Visible = True
                         If Not tndp.FirstNode Is Nothing Then
@@ -656,10 +656,10 @@ Public Class frmChange
 
                         ds.Clear()
                         ds.ReadXmlSchema(sPath + "\dsOsm.xsd")
-                        EncryptXml(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
+                        ReadXmlFile(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
                         ds.Tables(0).Rows(0).Item("Naim") = "(пересчет в 2009) " & ds.Tables(0).Rows(0).Item("Naim")
                         ds.AcceptChanges()
-                        CryptXml(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
+                        WriteXmlFile(ds, tekfolder + "\" + Mid(tndp.Tag, 2) + ".O")
 
                         dvPaste = New DataView(dsPaste.Tables(0))
                         dvPaste.RowFilter = "Tip=1 and Nomer=" & Mid(tndp.Tag, 2)

@@ -60,7 +60,7 @@ Public Class frmAddKf
             strTab = "SprVrem"
             Me.Text = " Добавление временных зданий и сооружений"
         End If 'If frmS.reg = 13 Then
-        EncryptXml(dsSpr, sPath + "\" + strTab + ".x")
+        ReadXmlFile(dsSpr, sPath + "\" + strTab + ".x")
         ' "v" exists only at runtime: "0" means checked, "" means unchecked, and untouched rows
         ' stay DBNull.
         dc = New DataColumn

@@ -56,7 +56,7 @@ Public Class frmAddSm
             folder = selnode.Parent.Parent.Text
         End If
         dsFol.ReadXmlSchema(sPath & "\dsFol.xsd")
-        EncryptXml(dsFol, smPath & "\" & folder & "\info.x")
+        ReadXmlFile(dsFol, smPath & "\" & folder & "\info.x")
         ' The grid's check boxes tick the Boolean "ch"; "v", the mark the caller reads, follows it:
         ' 1 means ticked.
         dsFol.Tables(0).Columns.Add("ch", GetType(Boolean))

@@ -49,7 +49,7 @@ Public Class frmAddSmO
 
         dsFol.ReadXmlSchema(sPath & "\dsFol.xsd")
         ' A стройка lies directly in its folder.
-        EncryptXml(dsFol, smPath & "\" & frmM.TreeDB.SelectedNode.Parent.Text & "\info.x")
+        ReadXmlFile(dsFol, smPath & "\" & frmM.TreeDB.SelectedNode.Parent.Text & "\info.x")
         ' The grid's check boxes tick the Boolean "ch"; "v", the mark the caller reads, follows it:
         ' 1 means ticked. "Gl" exists only here too. Every row starts unticked in chapter 2.
         dsFol.Tables(0).Columns.Add("ch", GetType(Boolean))

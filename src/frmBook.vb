@@ -1071,7 +1071,7 @@ Partial Public Class frmBook
         ElseIf nNode.Parent.Parent.Parent.Tag = "P" Then
             folder = nNode.Parent.Parent.Parent.Text
         End If
-        EncryptXml(ds, smPath & "\" & folder & "\info.x")
+        ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
         newArrayItem.Text = t_text
         nN = 1
         Try
@@ -1246,13 +1246,13 @@ Partial Public Class frmBook
         newRow.Item("R") = Val(Mid(nGur, 5))
         newRow.Item("G") = Val(Mid(nGur, 1, 4))
         ds.Tables(0).Rows.Add(newRow)
-        CryptXml(ds, smPath & "\" & folder & "\info.x")
+        WriteXmlFile(ds, smPath & "\" & folder & "\info.x")
         ' Rows are accepted before saving, so the file holds no pending changes.
         NewDs.AcceptChanges()
         If itog_flag Then
-            CryptXml(NewDs, smPath & "\" & folder & "\" & nN.ToString() & ".0")
+            WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN.ToString() & ".0")
         Else
-            CryptXml(NewDs, smPath & "\" & folder & "\" & nN.ToString() & "." & nam_Ob)
+            WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN.ToString() & "." & nam_Ob)
         End If
     End Sub
 
@@ -1292,7 +1292,7 @@ Partial Public Class frmBook
             ElseIf nNode.Parent.Parent.Parent.Tag = "P" Then
                 folder = nNode.Parent.Parent.Parent.Text
             End If
-            EncryptXml(ds, smPath & "\" & folder & "\info.x")
+            ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
             ' Object files are numbered from the object code upward. The first number no "n.O*"
             ' (an object, or one in a стройка) holds wins, and t_ob must be numeric.
             nN50 = CShort(t_ob)
@@ -1314,7 +1314,7 @@ Partial Public Class frmBook
             newRow.Item("R") = Val(Mid(nGur, 5))
             newRow.Item("G") = Val(Mid(nGur, 1, 4))
             ds.Tables(0).Rows.Add(newRow)
-            CryptXml(ds, smPath & "\" & folder & "\info.x")
+            WriteXmlFile(ds, smPath & "\" & folder & "\info.x")
             ds.Clear()
             newObNode.Tag = "O" & nN50.ToString()
             newObNode.Text = ts.Text
@@ -1362,9 +1362,9 @@ Partial Public Class frmBook
             newRow.Item("s1") = 0
             newRow.Item("s2") = 0
             NewDs.Tables("dn").Rows.Add(newRow)
-            ' This relies on EncryptXml refilling ds from info.x, which picks up the rows each
+            ' This relies on ReadXmlFile refilling ds from info.x, which picks up the rows each
             ' Create_LS call just added.
-            EncryptXml(ds, smPath & "\" & folder & "\info.x")
+            ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
             Dim ivDv As New DataView(ds.Tables(0))
             ' Selects the local estimates of this object only.
             ivDv.RowFilter = "Tip=2 and Ext=" & nN50
@@ -1391,7 +1391,7 @@ Partial Public Class frmBook
                 newRow.Item("Tip") = ivDv(X_nLs)("Tip")
                 NewDs.Tables("OsmStroki").Rows.Add(newRow)
             Next X_nLs
-            CryptXml(NewDs, smPath & "\" & folder & "\" & nN50.ToString() & ".O")
+            WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN50.ToString() & ".O")
             pBar.Visible = False
         End If
     End Sub

@@ -79,7 +79,7 @@ Public Class frmIns
                 ' dsFolder still holds the parent folder's rows from Load. It is cleared so the
                 ' new folder starts with an empty info.x.
                 dsFolder.Clear()
-                CryptXml(dsFolder, smPath & "\" & newfolder & "\info.x")
+                WriteXmlFile(dsFolder, smPath & "\" & newfolder & "\info.x")
 
                 newNode.Text = newfolder
                 newNode.Tag = "P"
@@ -126,7 +126,7 @@ Public Class frmIns
                 dr("R") = Val(Mid(nGur, 5))
                 dr("G") = Val(Mid(nGur, 1, 4))
                 dsFolder.Tables(0).Rows.Add(dr)
-                CryptXml(dsFolder, smPath & "\" & newfolder & "\info.x")
+                WriteXmlFile(dsFolder, smPath & "\" & newfolder & "\info.x")
 
                 Dim ds As New DataSet
                 ds.ReadXmlSchema(sPath & "\dsStr.xsd")
@@ -282,7 +282,7 @@ Public Class frmIns
 
                 ' The project file is named by its number with the ".St" extension. The tree tag
                 ' "S"+n refers back to it.
-                CryptXml(ds, smPath & "\" & newfolder & "\" & n.ToString & ".St")
+                WriteXmlFile(ds, smPath & "\" & newfolder & "\" & n.ToString & ".St")
 
                 newNode.Tag = "S" & n.ToString
                 newNode.ImageIndex = 11
@@ -322,7 +322,7 @@ Public Class frmIns
                 dr("R") = Val(Mid(nGur, 5))
                 dr("G") = Val(Mid(nGur, 1, 4))
                 dsFolder.Tables(0).Rows.Add(dr)
-                CryptXml(dsFolder, smPath & "\" & newfolder & "\info.x")
+                WriteXmlFile(dsFolder, smPath & "\" & newfolder & "\info.x")
 
                 Dim ds As New DataSet
                 ds.ReadXmlSchema(sPath & "\dsOsm.xsd")
@@ -342,7 +342,7 @@ Public Class frmIns
                 dr("s1") = 0
                 dr("s2") = 0
                 ds.Tables("dn").Rows.Add(dr)
-                CryptXml(ds, smPath & "\" & newfolder & "\" & n.ToString & ".O")
+                WriteXmlFile(ds, smPath & "\" & newfolder & "\" & n.ToString & ".O")
 
                 newNode.Tag = "O" & n.ToString
                 newNode.ImageIndex = 1
@@ -384,7 +384,7 @@ Public Class frmIns
                 dr("R") = Val(Mid(nGur, 5))
                 dr("G") = Val(Mid(nGur, 1, 4))
                 dsFolder.Tables(0).Rows.Add(dr)
-                CryptXml(dsFolder, smPath & "\" & newfolder & "\info.x")
+                WriteXmlFile(dsFolder, smPath & "\" & newfolder & "\info.x")
 
                 Dim ds As New DataSet
                 ds.ReadXmlSchema(sPath & "\dsLsm.xsd")
@@ -406,7 +406,7 @@ Public Class frmIns
                 dr("p") = "Раздел №1"
                 dr("n") = "Новый раздел"
                 ds.Tables("sm").Rows.Add(dr)
-                CryptXml(ds, smPath & "\" & newfolder & "\" & n.ToString & ".0")
+                WriteXmlFile(ds, smPath & "\" & newfolder & "\" & n.ToString & ".0")
 
                 newNode.Tag = "L" & n.ToString
                 newNode.ImageIndex = 2
@@ -439,7 +439,7 @@ Public Class frmIns
 
         ' dsFolder is expected to hold the rows of this folder's info.x. The view and numbering
         ' below are built from them.
-        EncryptXml(dsFolder, smPath & "\" & newfolder & "\info.x")
+        ReadXmlFile(dsFolder, smPath & "\" & newfolder & "\info.x")
 
         dv = dsFolder.Tables(0).DefaultView
         ' Sorted by Nomer descending within each Tip, so after a Tip filter dv(0) holds the

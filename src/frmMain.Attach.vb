@@ -40,7 +40,7 @@ Partial Public Class frmMain
                         xmlSm = smPath & "\" & TreeDB.SelectedNode.Parent.Text & "\" & dvv.Item(row)("Nomer") & ".O"
                         ds = New DataSet
                         ds.ReadXmlSchema(sPath & "\dsOsm.xsd")
-                        EncryptXml(ds, xmlSm)
+                        ReadXmlFile(ds, xmlSm)
                         ' The file must hold at least one dn row. Its s1/s2 are added to the
                         ' construction sums only.
                         s1 = ds.Tables("dn").Rows(0)("s1")

@@ -81,7 +81,7 @@ Partial Public Class frmMain
             ' in the bin, and Mid(tag, 3) gives "9" for the row filters and file names.
             If Mid(selnode.Tag, 1, 2) = "xS" Then   'Удалить ЛС%см из корзины
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 ' The tag suffix is put straight into the filter, so it must be numeric. dvTemp(0)
                 ' throws if no row matches.
@@ -123,7 +123,7 @@ Partial Public Class frmMain
                 ' AcceptChanges removes the rows marked deleted from the table before it is
                 ' written back.
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\Корзина\info.x")    'удалили из базы сметы
+                WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")    'удалили из базы сметы
                 ' The index is already rewritten here, so if a file delete throws, the rows are
                 ' gone but the node stays in the tree.
                 Try
@@ -146,7 +146,7 @@ Partial Public Class frmMain
                 End Try
             ElseIf Mid(selnode.Tag, 1, 2) = "xO" And selnode.Parent.Tag = "P" Then     'Удаляем объект из корзины
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 dvTemp.RowFilter = "Tip=1 and Nomer=" & Mid(selnode.Tag, 3)     'удаляем Объект из базы
                 dvTemp(0).Delete()
@@ -155,7 +155,7 @@ Partial Public Class frmMain
                     dvTemp(0).Delete()
                 End While
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\Корзина\info.x")    'удалили из базы сметы
+                WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")    'удалили из базы сметы
                 Try
                     File.Delete(smPath & "\Корзина\" & Mid(selnode.Tag, 3) & ".O")
                     For Each treenode1 In selnode.Nodes
@@ -167,12 +167,12 @@ Partial Public Class frmMain
                 End Try
             ElseIf Mid(selnode.Tag, 1, 2) = "xL" And selnode.Parent.Tag = "P" Then 'Удаляем папку из корзины
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 dvTemp.RowFilter = "Tip=0 and Nomer=" & Mid(selnode.Tag, 3)     'удаляем Объект из базы
                 dvTemp(0).Delete()
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\Корзина\info.x")
+                WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")
                 Try
                     ' Tip=0 entries are stored as "<number>.0".
                     File.Delete(smPath & "\Корзина\" & Mid(selnode.Tag, 3) & ".0")
@@ -184,7 +184,7 @@ Partial Public Class frmMain
                 dsTemp.Clear()
                 ' In the Shift branches the parent node's text is the folder name, so the node
                 ' must sit directly under its folder node.
-                EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 dvTemp.RowFilter = "Tip=5 and Nomer=" & Mid(selnode.Tag, 2)     'удаляем смету из базы
                 dvTemp(0).Delete()
@@ -218,7 +218,7 @@ Partial Public Class frmMain
                     End While
                 Next
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 Try
                     File.Delete(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".St")
                     For Each treenode1 In selnode.Nodes
@@ -237,7 +237,7 @@ Partial Public Class frmMain
                 End Try
             ElseIf shKey And Mid(selnode.Tag, 1, 1) = "O" And Mid(selnode.Parent.Tag, 1, 1) = "P" Then      'удаляем Объект с Shift
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 dvTemp.RowFilter = "Tip=1 and Nomer=" & Mid(selnode.Tag, 2)     'удаляем Объект из базы
                 dvTemp(0).Delete()
@@ -246,7 +246,7 @@ Partial Public Class frmMain
                     dvTemp(0).Delete()
                 End While
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 Try
                     File.Delete(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".O")
                     For Each treenode1 In selnode.Nodes
@@ -258,12 +258,12 @@ Partial Public Class frmMain
                 End Try
             ElseIf shKey And Mid(selnode.Tag, 1, 1) = "L" And selnode.Parent.Tag = "P" Then    'удаляем Папку с Shift
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 dvTemp.RowFilter = "Tip=0 and Nomer=" & Mid(selnode.Tag, 2)     'удаляем Папку из базы
                 dvTemp(0).Delete()
                 dsTemp.AcceptChanges()
-                CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")    'удалили из базы объекты
+                WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")    'удалили из базы объекты
                 Try
                     File.Delete(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".0")
                     selnode.Remove()
@@ -279,7 +279,7 @@ Partial Public Class frmMain
                     ' renumbered for the bin.
                     shKey1 = sKey
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dvTemp = New DataView(dsTemp.Tables(0))
                     'Перенос Сметы в корзину
                     dvTemp.RowFilter = "Tip=5 and Nomer=" & shKey1  'Удаляем основную запись
@@ -318,9 +318,9 @@ Partial Public Class frmMain
                     ' The source file still carries the original number, and only the bin copy is
                     ' renumbered.
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".St", smPath & "\Корзина\" & sKey.ToString & ".St")
-                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow
                     row("Folder") = selnode.Parent.Text
                     row("Nomer") = sKey
@@ -351,7 +351,7 @@ Partial Public Class frmMain
                         dsTemp.Tables(0).Rows.Add(row)
                     Next
                     dsTemp.AcceptChanges()
-                    CryptXml(dsTemp, smPath & "\Корзина\info.x")    'переместили файлы в корзину, добавили запись в базу
+                    WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")    'переместили файлы в корзину, добавили запись в базу
                     ' The bin root is found by its text. If no root has that text, the new node
                     ' and its children are never shown in the tree.
                     For Each treenode1 In TreeDB.Nodes
@@ -381,7 +381,7 @@ Partial Public Class frmMain
                     ' index.
                     dtTemp.Clear()
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dvTemp = New DataView(dsTemp.Tables(0))
                     '-------------------------------------------------------------------
                     dvTemp.RowFilter = "Tip=3 and Ext=" & shKey1  'Удаляем объекты из сметы
@@ -443,9 +443,9 @@ Partial Public Class frmMain
                         End While
                     Next
                     dsTemp.AcceptChanges()
-                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     For Each rowsrc In dtTemp.Rows
                         row = dsTemp.Tables(0).NewRow
                         row("Folder") = selnode.Parent.Text
@@ -489,7 +489,7 @@ Partial Public Class frmMain
                         dsTemp.Tables(0).Rows.Add(row)
                     Next
                     dsTemp.AcceptChanges()
-                    CryptXml(dsTemp, smPath & "\Корзина\info.x")        'перешение объектов в корзину
+                    WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")        'перешение объектов в корзину
                     selnode.Remove()
                 Catch ex As System.Exception
                     MessageBox.Show(ex.ToString)
@@ -498,7 +498,7 @@ Partial Public Class frmMain
                 'Перемещаем Объекты в корзину
                 sKey = CShort(Mid(selnode.Tag, 2)).ToString
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 'Перенос Сметы в корзину
                 dvTemp.RowFilter = "Tip=1 and Nomer=" & sKey  'Удаляем основную запись
@@ -538,9 +538,9 @@ Partial Public Class frmMain
                     End While
                     ' A top-level object file has no suffix after ".O".
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".O", smPath & "\Корзина\" & sKey.ToString & ".O")
-                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow
                     row("Folder") = selnode.Parent.Text
                     row("Nomer") = sKey
@@ -568,7 +568,7 @@ Partial Public Class frmMain
                         dsTemp.Tables(0).Rows.Add(row)
                     Next
                     dsTemp.AcceptChanges()
-                    CryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     For Each treenode1 In TreeDB.Nodes
                         If treenode1.Text = "Корзина" Then
                             treenode.Text = selnode.Text
@@ -594,7 +594,7 @@ Partial Public Class frmMain
             ElseIf Not shKey And Mid(selnode.Tag, 1, 1) = "L" And selnode.Parent.Tag = "P" Then 'перемещаем папку в корзину
                 sKey = CShort(Mid(selnode.Tag, 2)).ToString
                 dsTemp.Clear()
-                EncryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                ReadXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                 dvTemp = New DataView(dsTemp.Tables(0))
                 'Запоминаем папку
                 dvTemp.RowFilter = "Tip=0 and Nomer=" & sKey  'Удаляем основную запись
@@ -615,9 +615,9 @@ Partial Public Class frmMain
                         sKey = sKey + 1
                     End While
                     File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".0", smPath & "\Корзина\" & sKey.ToString & ".0")
-                    CryptXml(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
-                    EncryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     row = dsTemp.Tables(0).NewRow
                     row("Folder") = selnode.Parent.Text
                     row("Nomer") = sKey
@@ -632,7 +632,7 @@ Partial Public Class frmMain
                     row("G") = Pr
                     dsTemp.Tables(0).Rows.Add(row)
                     dsTemp.AcceptChanges()
-                    CryptXml(dsTemp, smPath & "\Корзина\info.x")
+                    WriteXmlFile(dsTemp, smPath & "\Корзина\info.x")
                     For Each treenode1 In TreeDB.Nodes
                         If treenode1.Text = "Корзина" Then
                             treenode.Text = selnode.Text

@@ -23,8 +23,8 @@ Partial Public Class frmMain
             mdsSpr = New DataSet
             mdsSm.ReadXmlSchema(sPath & "\dsStr.xsd")
             mdsSpr.ReadXmlSchema(sPath & "\dsSpr.xsd")
-            EncryptXml(mdsSpr, sPath + "\SprKoef.x")
-            EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".St")
+            ReadXmlFile(mdsSpr, sPath + "\SprKoef.x")
+            ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".St")
             dvOS = New DataView(mdsSm.Tables("StrStroki"))   'перезагружаем дату
             dvOS.AllowNew = False : dvOS.AllowDelete = False
             dvOS.Sort = "Gl,nom"
@@ -59,13 +59,13 @@ Partial Public Class frmMain
             mdsSpr = New DataSet
             mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
             mdsSpr.ReadXmlSchema(sPath & "\dsSpr.xsd")
-            EncryptXml(mdsSpr, sPath + "\SprKf.x")
+            ReadXmlFile(mdsSpr, sPath + "\SprKf.x")
             ' Under a P parent the file is plain ".O". Otherwise the parent's tag, minus its first
             ' character, is added to the extension and the folder is taken from the grandparent.
             If Mid(drwSm.Parent.Tag, 1, 1) = "P" Then
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".O") 'отрезаем признак
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".O") 'отрезаем признак
             Else
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".O" & Mid(drwSm.Parent.Tag, 2)) 'отрезаем от объекта  vid - двух/четырехзначный
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".O" & Mid(drwSm.Parent.Tag, 2)) 'отрезаем от объекта  vid - двух/четырехзначный
             End If
             dvOS = New DataView(mdsSm.Tables("OsmStroki"))   'перезагружаем дату
             dvOS.AllowNew = False : dvOS.AllowDelete = False
@@ -111,13 +111,13 @@ Partial Public Class frmMain
                 BufDT = mdsSm.Tables("sm").Clone
             End If
             If Mid(drwSm.Parent.Tag, 1, 1) = "P" Then
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".0")
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".0")
             ElseIf Mid(drwSm.Parent.Parent.Tag, 1, 1) = "P" And Mid(drwSm.Parent.Tag, 1, 1) = "S" Then
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".L" & Mid(drwSm.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & ".L" & Mid(drwSm.Parent.Tag, 2))
             ElseIf Mid(drwSm.Parent.Parent.Tag, 1, 1) = "P" And Mid(drwSm.Parent.Tag, 1, 1) = "O" Then
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & "." & Mid(drwSm.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & "." & Mid(drwSm.Parent.Tag, 2))
             Else
-                EncryptXml(mdsSm, smPath & "\" & drwSm.Parent.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & "." & Mid(drwSm.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & drwSm.Parent.Parent.Parent.Text & "\" & Mid(drwSm.Tag, 2) & "." & Mid(drwSm.Parent.Tag, 2))
             End If
             NewS = mdsSm.Tables("sm").Columns("izm")
             ' The default is set after loading, so only rows added from now on get "шт.". Loaded

@@ -130,7 +130,7 @@ Partial Public Class frmMain
             tf.Tag = "P"
             TreeDB.Nodes.Add(tf)
             ds.Clear()
-            If System.IO.File.Exists(smPath & "\" & folder & "\info.x") Then EncryptXml(ds, smPath & "\" & folder & "\info.x")
+            If System.IO.File.Exists(smPath & "\" & folder & "\info.x") Then ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
             FillFolder(tf, ds.Tables(0), IIf(folder = "Корзина", "x", ""))
         Next
     End Sub

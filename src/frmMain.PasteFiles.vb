@@ -113,10 +113,10 @@ Partial Public Class frmMain
                 ' The schema is loaded first so the dataset has its tables. Row 0 of table 0 must
                 ' exist after this call or Rows(0) throws. The name stored in the copied file is
                 ' set to the same Naim as the new index row.
-                EncryptXml(mdsSm, tekfolder & "\" & n.ToString & ".0")
+                ReadXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".0")
                 mdsSm.Tables(0).Rows(0).Item("Naim") = Naim
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, tekfolder & "\" & n.ToString & ".0")
+                WriteXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".0")
 
 
                 MessageBox.Show(mess + " произведен!", "Обмен данными", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -198,10 +198,10 @@ Partial Public Class frmMain
                     mdsSm = New DataSet
                     mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
 
-                    EncryptXml(mdsSm, tekfolder & "\" & n.ToString & ".O")
+                    ReadXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".O")
                     mdsSm.Tables(0).Rows(0).Item("Naim") = Naim
                     mdsSm.AcceptChanges()
-                    CryptXml(mdsSm, tekfolder & "\" & n.ToString & ".O")
+                    WriteXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".O")
 
                     For Each nod In dtn.Nodes
                         ' Estimate files in an object are named <estimate>.<object>, and only the
@@ -265,10 +265,10 @@ Partial Public Class frmMain
                         mdsSm = New DataSet
                         mdsSm.ReadXmlSchema(sPath & "\dsStr.xsd")
 
-                        EncryptXml(mdsSm, tekfolder & "\" & n.ToString & ".St")
+                        ReadXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".St")
                         mdsSm.Tables(0).Rows(0).Item("Naim") = Naim
                         mdsSm.AcceptChanges()
-                        CryptXml(mdsSm, tekfolder & "\" & n.ToString & ".St")
+                        WriteXmlFile(mdsSm, tekfolder & "\" & n.ToString & ".St")
 
                         For Each dr In dt.Rows
                             dr1 = ds.Tables(0).NewRow

@@ -62,7 +62,7 @@ Partial Public Class frmMain
             If Mid(CloneNode.Tag, 1, 1) = "L" And Mid(CloneBoss, 1, 1) = "P" Then
                 Try
 
-                    EncryptXml(TekDS, smPath & "\" & CloneFolder & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & CloneFolder & "\info.x")
                     View = New DataView(TekDS.Tables(0))
                     ' The tag text after the type letter is converted to Short. A non-numeric tag
                     ' throws, and the Catch handles it.
@@ -104,7 +104,7 @@ Partial Public Class frmMain
                     ' Clear drops the source folder's rows. Without it, they would be saved into
                     ' the destination index together with the new row.
                     TekDS.Clear()
-                    EncryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     NewRow = TekDS.Tables(0).NewRow
                     NewRow("Folder") = Distinat
@@ -122,16 +122,16 @@ Partial Public Class frmMain
                     NewRow("G") = cG
                     TekDS.Tables(0).Rows.Add(NewRow)
                     TekDS.AcceptChanges()
-                    CryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    WriteXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     mdsSm = New DataSet()
                     mdsSm.ReadXmlSchema(sPath & "\dsLsm.xsd")
-                    EncryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
+                    ReadXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
                     ' The first row of the copied estimate file gets the same name as the new
                     ' index row, so the two stay in step.
                     mdsSm.Tables(0).Rows(0).Item("Naim") = "(копия) " & sVal & iNewShifr.ToString
                     mdsSm.AcceptChanges()
-                    CryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
+                    WriteXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
 
 
                     ' Only root nodes are searched, by their text. If no root node has the
@@ -158,7 +158,7 @@ Partial Public Class frmMain
             ElseIf Mid(CloneNode.Tag, 1, 1) = "L" And Not Mid(CloneBoss, 1, 1) = "P" Then
                 Try
 
-                    EncryptXml(TekDS, smPath & "\" & CloneFolder & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & CloneFolder & "\info.x")
                     View = New DataView(TekDS.Tables(0))
                     iNewShifr = Mid(CloneNode.Tag, 2)
                     Dim sVal As String
@@ -200,7 +200,7 @@ Partial Public Class frmMain
                     End If
 
                     TekDS.Clear()
-                    EncryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     NewRow = TekDS.Tables(0).NewRow
                     NewRow("Folder") = Distinat
@@ -217,14 +217,14 @@ Partial Public Class frmMain
                     TekDS.Tables(0).Rows.Add(NewRow)
 
                     TekDS.AcceptChanges()
-                    CryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    WriteXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     mdsSm = New DataSet()
                     mdsSm.ReadXmlSchema(sPath & "\dsLsm.xsd")
-                    EncryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
+                    ReadXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
                     mdsSm.Tables(0).Rows(0).Item("Naim") = "(копия) " & sVal & iNewShifr.ToString
                     mdsSm.AcceptChanges()
-                    CryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
+                    WriteXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".0")
 
                     For Each nNode As TreeNode In TreeDB.Nodes
 
@@ -245,7 +245,7 @@ Partial Public Class frmMain
                 End Try
             ElseIf Mid(CloneNode.Tag, 1, 1) = "O" Then
                 Try
-                    EncryptXml(TekDS, smPath & "\" & CloneFolder & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & CloneFolder & "\info.x")
                     Dim i As Short
                     View = New DataView(TekDS.Tables(0))
                     iNewShifr = Mid(CloneNode.Tag, 2)
@@ -305,7 +305,7 @@ Partial Public Class frmMain
 
 
                     TekDS.Clear()
-                    EncryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     NewRow = TekDS.Tables(0).NewRow
                     NewRow("Folder") = Distinat
@@ -343,14 +343,14 @@ Partial Public Class frmMain
                     Next
 
                     TekDS.AcceptChanges()
-                    CryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    WriteXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     mdsSm = New DataSet()
                     mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
-                    EncryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".O")
+                    ReadXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".O")
                     mdsSm.Tables(0).Rows(0).Item("Naim") = "(копия) " & sVal & iNewShifr.ToString
                     mdsSm.AcceptChanges()
-                    CryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".O")
+                    WriteXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".O")
 
                     For Each nNode As TreeNode In TreeDB.Nodes
                         If nNode.Text = Distinat Then
@@ -376,7 +376,7 @@ Partial Public Class frmMain
                 End Try
             ElseIf Mid(CloneNode.Tag, 1, 1) = "S" Then
                 Try
-                    EncryptXml(TekDS, smPath & "\" & CloneFolder & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & CloneFolder & "\info.x")
 
                     View = New DataView(TekDS.Tables(0))
                     iNewShifr = Mid(CloneNode.Tag, 2)
@@ -421,7 +421,7 @@ Partial Public Class frmMain
                     System.IO.File.Copy(smPath & "\" & CloneFolder & "\" & iShifr.ToString & ".St", smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".St")
 
                     TekDS.Clear()
-                    EncryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
                     NewRow = TekDS.Tables(0).NewRow
                     NewRow("Folder") = Distinat
                     NewRow("Nomer") = iNewShifr
@@ -440,10 +440,10 @@ Partial Public Class frmMain
 
                     mdsSm = New DataSet()
                     mdsSm.ReadXmlSchema(sPath & "\dsStr.xsd")
-                    EncryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".St")
+                    ReadXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".St")
                     mdsSm.Tables(0).Rows(0).Item("Naim") = "(копия) " & sVal & iNewShifr.ToString
                     mdsSm.AcceptChanges()
-                    CryptXml(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".St")
+                    WriteXmlFile(mdsSm, smPath & "\" & Distinat & "\" & iNewShifr.ToString & ".St")
 
                     For Each nNode As TreeNode In TreeDB.Nodes
                         If nNode.Text = Distinat Then
@@ -476,7 +476,7 @@ Partial Public Class frmMain
                     ' The index is saved here and again at the end. A failure while copying
                     ' objects leaves the construction and its direct estimates already recorded in
                     ' the destination.
-                    CryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    WriteXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     ' TekDT is emptied so it can collect the objects of the construction and their
                     ' estimates.
@@ -496,7 +496,7 @@ Partial Public Class frmMain
                     TekDS.Clear()
                     ' TekDS holds the destination index at this point, so the source index is read
                     ' again to find the construction's objects (Tip=3, Ext = construction number).
-                    EncryptXml(TekDS, smPath & "\" & CloneFolder & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & CloneFolder & "\info.x")
 
                     View = New DataView(TekDS.Tables(0))
                     View.RowFilter = "Tip=3 and Ext=" & iShifr
@@ -564,7 +564,7 @@ Partial Public Class frmMain
                     ' The destination index is reloaded, so it already includes the construction
                     ' and its direct estimates saved above. Only object rows and their estimates
                     ' are added here.
-                    EncryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    ReadXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                     For Each nRow As DataRow In TekDT.Rows
                         NewRow1 = TekDS.Tables(0).NewRow
@@ -608,7 +608,7 @@ Partial Public Class frmMain
                     Next
 
                     TekDS.AcceptChanges()
-                    CryptXml(TekDS, smPath & "\" & Distinat & "\info.x")
+                    WriteXmlFile(TekDS, smPath & "\" & Distinat & "\info.x")
 
                 Catch ex As Exception
                     CloneNode = Nothing

@@ -44,7 +44,7 @@ Partial Public Class frmMain
             smds.ReadXmlSchema(sPath & "\dsFol.xsd")
             ' The index is loaded from the folder's old path. For a folder rename it must be
             ' loaded before Directory.Move, because the write at the end uses the new path.
-            EncryptXml(smds, smPath & "\" & folderName & "\info.x")
+            ReadXmlFile(smds, smPath & "\" & folderName & "\info.x")
             If selnode.Tag = "P" Then
                 ' This moves the whole folder first. Every later path for a folder rename must use
                 ' TNaim.Text, not selnode.Text.
@@ -66,10 +66,10 @@ Partial Public Class frmMain
                 mdsSm.ReadXmlSchema(sPath & "\dsStr.xsd")
                 ' The file name is the number after the tag's first letter, so tag "S3" gives
                 ' "3.St".
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".St")
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".St")
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".St")
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".St")
 
             ElseIf selnode.Parent.Tag = "P" And Mid(selnode.Tag, 1, 1) = "O" Then
 
@@ -80,10 +80,10 @@ Partial Public Class frmMain
                 Next
                 mdsSm = New DataSet
                 mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O")
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O")
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O")
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O")
 
             ElseIf selnode.Parent.Tag = "P" And Mid(selnode.Tag, 1, 1) = "L" Then
                 For Each r In smds.Tables(0).Rows
@@ -93,10 +93,10 @@ Partial Public Class frmMain
                 Next
                 mdsSm = New DataSet
                 mdsSm.ReadXmlSchema(sPath & "\dsLsm.xsd")
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".0")
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".0")
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".0")
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".0")
 
             ElseIf selnode.Parent.Parent.Tag = "P" And Mid(selnode.Tag, 1, 1) = "O" And Mid(selnode.Parent.Tag, 1, 1) = "S" Then
 
@@ -110,10 +110,10 @@ Partial Public Class frmMain
                 mdsSm = New DataSet
                 mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
                 ' Tag "O7" under project "S3" names the file "7.O3".
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O" & Mid(selnode.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O" & Mid(selnode.Parent.Tag, 2))
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O" & Mid(selnode.Parent.Tag, 2))
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".O" & Mid(selnode.Parent.Tag, 2))
 
             ElseIf selnode.Parent.Parent.Tag = "P" And Mid(selnode.Tag, 1, 1) = "L" And Mid(selnode.Parent.Tag, 1, 1) = "S" Then
                 For Each r In smds.Tables(0).Rows
@@ -123,10 +123,10 @@ Partial Public Class frmMain
                 Next
                 mdsSm = New DataSet
                 mdsSm.ReadXmlSchema(sPath & "\dsLsm.xsd")
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".L" & Mid(selnode.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".L" & Mid(selnode.Parent.Tag, 2))
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".L" & Mid(selnode.Parent.Tag, 2))
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & ".L" & Mid(selnode.Parent.Tag, 2))
 
             Else
                 For Each r In smds.Tables(0).Rows
@@ -139,19 +139,19 @@ Partial Public Class frmMain
                 mdsSm.ReadXmlSchema(sPath & "\dsLsm.xsd")
                 ' An estimate inside an object is named in two places: its own file and the
                 ' object's line list. Both are rewritten.
-                EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & "." & Mid(selnode.Parent.Tag, 2))
+                ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & "." & Mid(selnode.Parent.Tag, 2))
                 mdsSm.Tables(0).Rows(0).Item("Naim") = TNaim.Text
                 mdsSm.AcceptChanges()
-                CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & "." & Mid(selnode.Parent.Tag, 2))
+                WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Tag, 2) & "." & Mid(selnode.Parent.Tag, 2))
 
                 mdsSm = New DataSet
                 mdsSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
                 ' The parent object lies either directly in the folder ("n.O") or inside a project
                 ' ("n.O" plus the project number).
                 If Mid(selnode.Parent.Parent.Tag, 1, 1) = "P" Then
-                    EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O")
+                    ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O")
                 Else
-                    EncryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O" & Mid(selnode.Parent.Parent.Tag, 2))
+                    ReadXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O" & Mid(selnode.Parent.Parent.Tag, 2))
                 End If
 
                 v = New DataView(mdsSm.Tables("OsmStroki"))
@@ -164,9 +164,9 @@ Partial Public Class frmMain
                 mdsSm.AcceptChanges()
 
                 If Mid(selnode.Parent.Parent.Tag, 1, 1) = "P" Then
-                    CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O")
+                    WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O")
                 Else
-                    CryptXml(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O" & Mid(selnode.Parent.Parent.Tag, 2))
+                    WriteXmlFile(mdsSm, smPath & "\" & folderName & "\" & Mid(selnode.Parent.Tag, 2) & ".O" & Mid(selnode.Parent.Parent.Tag, 2))
                 End If
             End If
             ' The tree text changes only after every file write has succeeded. Any exception skips
@@ -177,9 +177,9 @@ Partial Public Class frmMain
             If selnode.Tag = "P" Then
                 ' After a folder rename, the old path no longer exists, so the index goes to the
                 ' new folder.
-                CryptXml(smds, smPath & "\" & TNaim.Text & "\info.x")
+                WriteXmlFile(smds, smPath & "\" & TNaim.Text & "\info.x")
             Else
-                CryptXml(smds, smPath & "\" & folderName & "\info.x")
+                WriteXmlFile(smds, smPath & "\" & folderName & "\info.x")
             End If
         Catch ex As Exception
             MessageBox.Show(IIf(selnode.Tag = "P", "Неразрешенные символы в наименовании папки", ex.Message), "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -44,7 +44,7 @@ Partial Public Class frmMain
             ' loading the target folder's index into it.
             dt = ds.Tables(0).Clone
 
-            EncryptXml(ds, smPath + "\Корзина\info.x")
+            ReadXmlFile(ds, smPath + "\Корзина\info.x")
             dv = New DataView(ds.Tables(0))
 
             'Папка
@@ -93,7 +93,7 @@ Partial Public Class frmMain
                     If Directory.Exists(smPath + "\" & Fol) = False Then
                         Directory.CreateDirectory(smPath + "\" & Fol)
                         SetAttr((smPath + "\" & Fol), vbHidden)
-                        CryptXml(ds, smPath + "\" & Fol & "\info.x")
+                        WriteXmlFile(ds, smPath + "\" & Fol & "\info.x")
                         tn = New TreeNode
                         tn.Text = Fol
                         tn.Tag = "P"
@@ -111,9 +111,9 @@ Partial Public Class frmMain
                         sFile = Dir(smPath + "\" & Fol & "\" + MDel.ToString + ".O*", FileAttribute.Normal)
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".O", smPath + "\" & Fol & "\" + MDel.ToString + ".O")
-                    CryptXml(bin, smPath + "\Корзина\info.x")
+                    WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
-                    EncryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
                     dr1.Item("Nomer") = MDel
@@ -144,7 +144,7 @@ Partial Public Class frmMain
                         ds.Tables(0).Rows.Add(dr)
                     Next dr1
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    WriteXmlFile(ds, smPath + "\" + Fol + "\info.x")
 
                     ' The new node is attached only to a top-level node whose text equals Fol. If
                     ' none matches, tn2 is never shown.
@@ -199,7 +199,7 @@ Partial Public Class frmMain
                     If Directory.Exists(smPath + "\" & Fol) = False Then
                         Directory.CreateDirectory(smPath + "\" & Fol)
                         SetAttr((smPath + "\" & Fol), vbHidden)
-                        CryptXml(ds, smPath + "\" & Fol & "\info.x")
+                        WriteXmlFile(ds, smPath + "\" & Fol & "\info.x")
                         tn = New TreeNode
                         tn.Text = Fol
                         tn.Tag = "P"
@@ -213,9 +213,9 @@ Partial Public Class frmMain
                         MDel = MDel + 1
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".0", smPath + "\" & Fol & "\" + MDel.ToString + ".0")
-                    CryptXml(bin, smPath + "\Корзина\info.x")
+                    WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
-                    EncryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
                     dr1.Item("Nomer") = MDel
@@ -231,7 +231,7 @@ Partial Public Class frmMain
 
                     ds.Tables(0).Rows.Add(dr1)
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    WriteXmlFile(ds, smPath + "\" + Fol + "\info.x")
 
                     For Each tn In TreeDB.Nodes
                         If tn.Text = Fol Then
@@ -288,7 +288,7 @@ Partial Public Class frmMain
                     If Directory.Exists(smPath + "\" & Fol) = False Then
                         Directory.CreateDirectory(smPath + "\" & Fol)
                         SetAttr((smPath + "\" & Fol), vbHidden)
-                        CryptXml(ds, smPath + "\" & Fol & "\info.x")
+                        WriteXmlFile(ds, smPath + "\" & Fol & "\info.x")
                         tn = New TreeNode
                         tn.Text = Fol
                         tn.Tag = "P"
@@ -302,9 +302,9 @@ Partial Public Class frmMain
                         MDel = MDel + 1
                     End While
                     File.Move(smPath + "\Корзина\" + MDel2.ToString + ".St", smPath + "\" & Fol & "\" + MDel.ToString + ".St")
-                    CryptXml(bin, smPath + "\Корзина\info.x")
+                    WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
-                    EncryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
                     dr1.Item("Nomer") = MDel
@@ -333,7 +333,7 @@ Partial Public Class frmMain
                         ds.Tables(0).Rows.Add(dr)
                     Next dr1
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    WriteXmlFile(ds, smPath + "\" + Fol + "\info.x")
 
                     For Each tn In TreeDB.Nodes
                         If tn.Text = Fol Then
@@ -359,7 +359,7 @@ Partial Public Class frmMain
 
                     dt.Clear()
                     ds.Clear()
-                    EncryptXml(ds, smPath + "\Корзина\info.x")
+                    ReadXmlFile(ds, smPath + "\Корзина\info.x")
                     dv = New DataView(ds.Tables(0))
                     dv.RowFilter = "Tip=3 and Ext=" & MDel2
                     'Загрузка доочистки
@@ -419,10 +419,10 @@ Partial Public Class frmMain
                     Next k
 
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\Корзина\info.x")
+                    WriteXmlFile(ds, smPath + "\Корзина\info.x")
                     ds.Clear()
 
-                    EncryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     For Each dr1 In dt.Rows
                         dr = ds.Tables(0).NewRow
                         dr.Item("Folder") = Fol
@@ -472,7 +472,7 @@ S1:
                         ds.Tables(0).Rows.Add(dr)
                     Next dr1
                     ds.AcceptChanges()
-                    CryptXml(ds, smPath + "\" + Fol + "\info.x")
+                    WriteXmlFile(ds, smPath + "\" + Fol + "\info.x")
 
                     tntn.Remove()
 

@@ -39,7 +39,7 @@ Partial Public Class frmMain
         ' The schema is loaded first so the decrypted index gets its typed columns.
         mdsfol.ReadXmlSchema(sPath & "\dsFol.xsd")
 
-        EncryptXml(mdsfol, smPath & "\" & nameNode & "\info.x")
+        ReadXmlFile(mdsfol, smPath & "\" & nameNode & "\info.x")
 
         'переименовываем смету в TreeView
         selnode.Text = TNaimSm.Text
@@ -165,13 +165,13 @@ m1:
 
         'сохраняем файл сметы
         If CStr(Mid(SmOrLs, 1, 1)) = "P" Then
-            CryptXml(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O")
+            WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O")
         Else
             ' An estimate inside a section is stored as "<n>.O<section number>".
-            CryptXml(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O" & Mid(SmOrLs, 2))
+            WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O" & Mid(SmOrLs, 2))
         End If
         mdsfol.AcceptChanges()
-        CryptXml(mdsfol, smPath & "\" & nameNode & "\info.x")
+        WriteXmlFile(mdsfol, smPath & "\" & nameNode & "\info.x")
         ' obnTree stays True for the whole tree rebuild below and is cleared only after the last
         ' node is added.
         obnTree = True
@@ -335,10 +335,10 @@ m1:
             nameNode = CStr(selnode.Parent.Parent.Parent.Text)
             filterLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
         End If
-        CryptXml(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & filterLsm)
+        WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & filterLsm)
 
         mdsFolLsm.ReadXmlSchema(sPath & "\dsFol.xsd")
-        EncryptXml(mdsFolLsm, smPath & "\" & nameNode & "\info.x")
+        ReadXmlFile(mdsFolLsm, smPath & "\" & nameNode & "\info.x")
 
         'переименовываем смету в TreeView
         selnode.Text = TNaimLsm.Text
@@ -364,7 +364,7 @@ m1:
         dvlsm(0).EndEdit()
 
         mdsFolLsm.AcceptChanges()
-        CryptXml(mdsFolLsm, smPath & "\" & nameNode & "\info.x")
+        WriteXmlFile(mdsFolLsm, smPath & "\" & nameNode & "\info.x")
     End Sub
 #End Region
 

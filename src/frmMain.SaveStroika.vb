@@ -30,8 +30,8 @@ Partial Public Class frmMain
         dgStr.Focus()
         ds.ReadXmlSchema(sPath & "\dsFol.xsd")
         ' Everything below filters rows of ds.Tables(0), so this call has to fill ds from info.x.
-        ' The same file is written back by CryptXml only after all moves have succeeded.
-        EncryptXml(ds, smPath & "\" & seldir & "\info.x")
+        ' The same file is written back by WriteXmlFile only after all moves have succeeded.
+        ReadXmlFile(ds, smPath & "\" & seldir & "\info.x")
         ' Clone copies the columns only, so dtfol starts empty.
         dtfol = ds.Tables(0).Clone
 
@@ -287,10 +287,10 @@ L2:     For i = 0 To dvsfol.Count - 1 Step 1
         mdsSm.Tables(0).Rows(0).EndEdit()
         mdsSm.AcceptChanges()
         ' The project's own data goes to "<project>.St", and the folder index is written after it.
-        CryptXml(mdsSm, smPath & "\" & seldir & "\" & Mid(selnode.Tag, 2) & ".St")
+        WriteXmlFile(mdsSm, smPath & "\" & seldir & "\" & Mid(selnode.Tag, 2) & ".St")
 
         ds.AcceptChanges()
-        CryptXml(ds, smPath & "\" & seldir & "\info.x")
+        WriteXmlFile(ds, smPath & "\" & seldir & "\info.x")
         'Обновление Дерева
         obnTree = True
 

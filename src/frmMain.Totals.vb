@@ -66,9 +66,9 @@ Partial Public Class frmMain
         Dim st As String
         st = selnode.Parent.Text
         dsDB.ReadXmlSchema(sPath & "\dsStr.xsd") 'схема БД СМ
-        ' EncryptXml fills dsDB from the file that CryptXml writes at the end, so every edit in
+        ' ReadXmlFile fills dsDB from the file that WriteXmlFile writes at the end, so every edit in
         ' between goes to the same path.
-        EncryptXml(dsDB, smPath & "\" & st & "\" & Mid(selnode.Tag, 2) & ".St")
+        ReadXmlFile(dsDB, smPath & "\" & st & "\" & Mid(selnode.Tag, 2) & ".St")
 
         ' The first letter of the tag gives the row type. "O" is an object sheet (3), and "L"
         ' under an "S" parent is a local sheet (4). Anything else is treated as a local sheet
@@ -126,10 +126,10 @@ Partial Public Class frmMain
             Dim il As Object
             dsOSm.ReadXmlSchema(sPath & "\dsOsm.xsd")
             If tpc = 3 Then
-                EncryptXml(dsOSm, smPath & "\" & st & "\" & Mid(CType(TreeDB.SelectedNode.Tag, String), 2) & ".O" & Mid(CType(selnode.Tag, String), 2))
+                ReadXmlFile(dsOSm, smPath & "\" & st & "\" & Mid(CType(TreeDB.SelectedNode.Tag, String), 2) & ".O" & Mid(CType(selnode.Tag, String), 2))
                 dv.RowFilter = "Tip=3 and Nomer=" & Mid(CType(TreeDB.SelectedNode.Tag, String), 2)
             Else
-                EncryptXml(dsOSm, smPath & "\" & st & "\" & Mid(CType(TreeDB.SelectedNode.Parent.Tag, String), 2) & ".O" & Mid(CType(selnode.Tag, String), 2))
+                ReadXmlFile(dsOSm, smPath & "\" & st & "\" & Mid(CType(TreeDB.SelectedNode.Parent.Tag, String), 2) & ".O" & Mid(CType(selnode.Tag, String), 2))
                 dv.RowFilter = "Tip=3 and Nomer=" & Mid(CType(TreeDB.SelectedNode.Parent.Tag, String), 2)
             End If
             ' The dn amounts are added to construction work only, the same way SumKf is added in
@@ -172,7 +172,7 @@ Partial Public Class frmMain
 
         dsDB.AcceptChanges()
 
-        CryptXml(dsDB, smPath & "\" & st & "\" & Mid(selnode.Tag, 2) & ".St")
+        WriteXmlFile(dsDB, smPath & "\" & st & "\" & Mid(selnode.Tag, 2) & ".St")
     End Sub
 
     ''' <summary>
@@ -197,9 +197,9 @@ Partial Public Class frmMain
 
         dsOsm.ReadXmlSchema(sPath & "\dsOsm.xsd")
         If Mid(CType(selnode.Parent.Tag, String), 1, 1) = "P" Then
-            EncryptXml(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O")
+            ReadXmlFile(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O")
         Else
-            EncryptXml(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O" & Mid(CType(selnode.Parent.Tag, String), 2))
+            ReadXmlFile(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O" & Mid(CType(selnode.Parent.Tag, String), 2))
         End If
         dv = New DataView(dsOsm.Tables("OsmStroki"))
         dvstr = New DataView(dsOsm.Tables("dn"))
@@ -258,9 +258,9 @@ Partial Public Class frmMain
         dsOsm.AcceptChanges()
 
         If Mid(CType(selnode.Parent.Tag, String), 1, 1) = "P" Then
-            CryptXml(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O")
+            WriteXmlFile(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O")
         Else
-            CryptXml(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O" & Mid(CType(selnode.Parent.Tag, String), 2))
+            WriteXmlFile(dsOsm, smPath & "\" & st & "\" & Mid(CType(selnode.Tag, String), 2) & ".O" & Mid(CType(selnode.Parent.Tag, String), 2))
         End If
     End Sub
 #End Region

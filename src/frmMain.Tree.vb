@@ -220,7 +220,7 @@ Partial Public Class frmMain
         End If
         ' Each folder keeps its own info.x, and the filter below reads its rows from
         ' dsFol.Tables(0).
-        EncryptXml(dsFol, smPath & "\" & sfoldr & "\info.x")
+        ReadXmlFile(dsFol, smPath & "\" & sfoldr & "\info.x")
         vidview = New DataView(dsFol.Tables(0))
         vidview.RowFilter = "Tip=" & tipp & " and Nomer=" & nomerr & " and Ext=" & extt
 

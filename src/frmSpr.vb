@@ -217,25 +217,25 @@ Public Class frmSpr
 
             '---------------------------------------------------------------------------------------
             If modPublicVar.tip = 1 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprVrem.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprVrem.x")
                 Me.Text = " Временные здания и сооружения"
             ElseIf modPublicVar.tip = 2 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprDop.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprDop.x")
                 Me.Text = " Прочие работы и затраты"
             ElseIf modPublicVar.tip = 3 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprRezerv.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprRezerv.x")
                 Me.Text = " Дополнительные начисления"
             ElseIf modPublicVar.tip = 4 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprKf.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprKf.x")
                 Me.Text = " Проценты к стоимости объекта"
             ElseIf modPublicVar.tip = 5 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprKoef.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprKoef.x")
                 Me.Text = " Прогнозные коэффициенты инфляции"
                 ' The coefficient columns take only 250 px and NaimWidth leaves tip 5 alone, so
                 ' the form is narrowed instead.
                 Me.Width = 330
             ElseIf modPublicVar.tip = 6 Then
-                modPublicVar.EncryptXml(dsSpr, modPublicVar.sPath & "\SprDir.x")
+                modPublicVar.ReadXmlFile(dsSpr, modPublicVar.sPath & "\SprDir.x")
                 Me.Text = " Содержание дирекции (технадзор)"
             End If
             '---------------------------------------------------------------------------------------
@@ -378,7 +378,7 @@ Public Class frmSpr
             End If
 
             ' The whole dsSpr, counter row included, is written to the file of the current tip.
-            modPublicVar.CryptXml(dsSpr, str)
+            modPublicVar.WriteXmlFile(dsSpr, str)
 
         Catch ex As Exception
             MessageBox.Show("Произошла ошибка." & vbLf & "Данные утеряны.", "Сохранение", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -125,7 +125,7 @@ Public Class frmSrav
         For i = 0 To dvKlad.Count - 1
             dsSm.Clear()
 
-            EncryptXml(dsSm, smPath & "\" & Nm & "\" & dvKlad(i)("Nomer").ToString & "." & Et)
+            ReadXmlFile(dsSm, smPath & "\" & Nm & "\" & dvKlad(i)("Nomer").ToString & "." & Et)
             dvLinks = New DataView(dsSm.Tables("sm"))
             dvLinks.Sort = "R,nom"
             For j = 0 To dvLinks.Count - 1

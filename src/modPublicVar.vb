@@ -26,12 +26,12 @@ Public Module modPublicVar
     Public Month_naim() As String = {"", "январь", "февраль", "март", "апрель", "май", "июнь", "июль", "август", "сентябрь", "октябрь", "ноябрь", "декабрь"}
 
     ''' <summary>Reads the file into ds, whose schema is loaded; rows are appended.</summary>
-    Public Sub EncryptXml(ByVal ds As DataSet, ByVal path As String)
+    Public Sub ReadXmlFile(ByVal ds As DataSet, ByVal path As String)
         ds.ReadXml(path)
     End Sub
 
     ''' <summary>Writes ds to the file.</summary>
-    Public Sub CryptXml(ByVal ds As DataSet, ByVal path As String)
+    Public Sub WriteXmlFile(ByVal ds As DataSet, ByVal path As String)
         ds.WriteXml(path)
     End Sub
 

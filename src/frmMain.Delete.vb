@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Security.Cryptography
-Imports System.xml
 
 
 Partial Public Class frmMain

@@ -1,10 +1,4 @@
-Imports System.Security.Cryptography
-Imports System.Data.SqlClient
 Imports System.io
-Imports System.Math
-Imports Microsoft.Win32
-Imports Stimulsoft.Report
-Imports System.Windows.Forms
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

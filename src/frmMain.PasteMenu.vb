@@ -1,10 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Data.SqlClient
-Imports System.IO
-Imports System.Security.Cryptography
-Imports Microsoft.Win32
-Imports Stimulsoft.Report.Dialogs
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -1,10 +1,6 @@
 #Region " Imports "
 
 Imports System.IO
-Imports System.IO.IsolatedStorage
-Imports System.Data.SqlClient
-Imports System.Data.OleDb
-Imports System.Security.Cryptography
 
 
 #End Region

@@ -14,7 +14,7 @@ Public Class frmChange
     Private prYes As Boolean
     Private oldSm As Boolean
 
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmChange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         BtnDo.Enabled = False
         TreeDB.Visible = False
         prYes = False

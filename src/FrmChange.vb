@@ -199,7 +199,7 @@ Public Class frmChange
     ''' </summary>
     Private Sub MDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MDo.Click, BtnDo.Click
         Dim Nomer As Integer
-        Dim ima, formPut As String
+        Dim impFolder As String
 
         Dim vig As TreeNode
         Dim SelNode As TreeNode
@@ -242,27 +242,26 @@ Public Class frmChange
             dsOb.WriteXml(smPath + "\Импорт\info.x")
         End If
 
-        ima = smPath + "\Импорт"
-        formPut = chPath
-        Dim oldInf As String = File.ReadAllText(ima + "\info.x")
+        impFolder = smPath + "\Импорт"
+        Dim oldInf As String = File.ReadAllText(impFolder + "\info.x")
 
         Cursor = Cursors.WaitCursor
         Try
             ' Paste catches errors inside each import branch itself. This Catch therefore only
             ' sees failures raised before a branch starts, such as reading the schema or the
             ' exchange catalog.
-            Paste(formPut, ima)
+            Paste(chPath, impFolder)
         Catch ex As Exception
             ' Rollback uses the number from the selected exchange node's tag, removing rows and
             ' files named with it from the local import folder, but only once this import has
             ' changed the local catalog: until then those are an earlier import's.
             Dim tnod As TreeNode
             dsOb.Clear()
-            dsOb.ReadXml(ima + "\info.x")
+            dsOb.ReadXml(impFolder + "\info.x")
             dvOb1 = New DataView(dsOb.Tables(0))
             dvOb2 = New DataView(dsOb.Tables(0))
 
-            If File.ReadAllText(ima + "\info.x") = oldInf Then
+            If File.ReadAllText(impFolder + "\info.x") = oldInf Then
             ElseIf Mid(SelNode.Tag, 1, 1) = "O" And Mid(SelNode.Parent.Tag, 1, 1) = "P" Then
 
                 dvOb1.RowFilter = "Tip=1 and Nomer=" & Mid(SelNode.Tag, 2)
@@ -272,26 +271,26 @@ Public Class frmChange
                     dvOb1.Item(0).Delete()
                 End While
                 dsOb.AcceptChanges()
-                dsOb.WriteXml(ima + "\info.x")
+                dsOb.WriteXml(impFolder + "\info.x")
 
-                If File.Exists(ima + "\" + Mid(SelNode.Tag, 2) + ".O") Then
-                    File.Delete(ima + "\" + Mid(SelNode.Tag, 2) + ".O")
+                If File.Exists(impFolder + "\" + Mid(SelNode.Tag, 2) + ".O") Then
+                    File.Delete(impFolder + "\" + Mid(SelNode.Tag, 2) + ".O")
                 End If
 
                 For Each vig In SelNode.Nodes()
-                    If File.Exists(ima + "\" + Mid(vig.Tag, 2) + "." & Mid(SelNode.Tag, 2)) Then
-                        File.Delete(ima + "\" + Mid(vig.Tag, 2) + "." & Mid(SelNode.Tag, 2))
+                    If File.Exists(impFolder + "\" + Mid(vig.Tag, 2) + "." & Mid(SelNode.Tag, 2)) Then
+                        File.Delete(impFolder + "\" + Mid(vig.Tag, 2) + "." & Mid(SelNode.Tag, 2))
                     End If
                 Next
             ElseIf Mid(SelNode.Tag, 1, 1) = "L" And Mid(SelNode.Parent.Tag, 1, 1) = "P" Then
                 dvOb1.RowFilter = "Tip=0 and Nomer=" & Mid(SelNode.Tag, 2)
                 If dvOb1.Count > 0 Then dvOb1.Item(0).Delete()
                 dsOb.AcceptChanges()
-                dsOb.WriteXml(ima + "\info.x")
+                dsOb.WriteXml(impFolder + "\info.x")
 
                 ' Standalone estimate files end in the digit zero, object files in the letter O.
-                If File.Exists(ima + "\" + Mid(SelNode.Tag, 2) + ".0") Then
-                    File.Delete(ima + "\" + Mid(SelNode.Tag, 2) + ".0")
+                If File.Exists(impFolder + "\" + Mid(SelNode.Tag, 2) + ".0") Then
+                    File.Delete(impFolder + "\" + Mid(SelNode.Tag, 2) + ".0")
                 End If
             ElseIf Mid(SelNode.Tag, 1, 1) = "S" Then
                 dvOb1.RowFilter = "Tip=5 and Nomer=" & Mid(SelNode.Tag, 2)
@@ -311,25 +310,25 @@ Public Class frmChange
                     dvOb1.Item(0).Delete()
                 End While
                 dsOb.AcceptChanges()
-                dsOb.WriteXml(ima + "\info.x")
+                dsOb.WriteXml(impFolder + "\info.x")
 
-                If File.Exists(ima + "\" + Mid(SelNode.Tag, 2) + ".St") Then
-                    File.Delete(ima + "\" + Mid(SelNode.Tag, 2) + ".St")
+                If File.Exists(impFolder + "\" + Mid(SelNode.Tag, 2) + ".St") Then
+                    File.Delete(impFolder + "\" + Mid(SelNode.Tag, 2) + ".St")
                 End If
 
                 For Each vig In SelNode.Nodes()
                     If Mid(vig.Tag, 1, 1) = "L" Then
-                        If File.Exists(ima + "\" + Mid(vig.Tag, 2) + ".L" & Mid(SelNode.Tag, 2)) Then
-                            File.Delete(ima + "\" + Mid(vig.Tag, 2) + ".L" & Mid(SelNode.Tag, 2))
+                        If File.Exists(impFolder + "\" + Mid(vig.Tag, 2) + ".L" & Mid(SelNode.Tag, 2)) Then
+                            File.Delete(impFolder + "\" + Mid(vig.Tag, 2) + ".L" & Mid(SelNode.Tag, 2))
                         End If
                     ElseIf Mid(vig.Tag, 1, 1) = "O" Then
-                        If File.Exists(ima + "\" + Mid(vig.Tag, 2) + ".O" & Mid(SelNode.Tag, 2)) Then
-                            File.Delete(ima + "\" + Mid(vig.Tag, 2) + ".O" & Mid(SelNode.Tag, 2))
+                        If File.Exists(impFolder + "\" + Mid(vig.Tag, 2) + ".O" & Mid(SelNode.Tag, 2)) Then
+                            File.Delete(impFolder + "\" + Mid(vig.Tag, 2) + ".O" & Mid(SelNode.Tag, 2))
                         End If
 
                         For Each tnod In vig.Nodes()
-                            If File.Exists(ima + "\" + Mid(tnod.Tag, 2) + "." & Mid(vig.Tag, 2)) Then
-                                File.Delete(ima + "\" + Mid(tnod.Tag, 2) + "." & Mid(vig.Tag, 2))
+                            If File.Exists(impFolder + "\" + Mid(tnod.Tag, 2) + "." & Mid(vig.Tag, 2)) Then
+                                File.Delete(impFolder + "\" + Mid(tnod.Tag, 2) + "." & Mid(vig.Tag, 2))
                             End If
                         Next
                     End If

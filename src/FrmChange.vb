@@ -361,7 +361,7 @@ Public Class frmChange
         Dim i, j As Integer
         Dim resObr As DialogResult
         Dim nst, nSrc As Short
-        Dim ima, formPut As String
+        Dim ima, Nomm As String
 
         Dim dCopy As TreeNode
 
@@ -422,7 +422,7 @@ Public Class frmChange
                     ' Item(0) throws if the catalog has no matching row, and the Catch below
                     ' reports it.
                     ima = dvPaste.Item(0).Item("Naim")
-                    formPut = dvPaste.Item(0).Item("Nomm")
+                    Nomm = dvPaste.Item(0).Item("Nomm")
 
                     Dim Vd As Short
                     Dim sm1, sm2 As Long
@@ -470,7 +470,7 @@ Public Class frmChange
                     Else
                         rowNew.Item("Naim") = "(пересчет в 2009) " + ima
                     End If
-                    rowNew.Item("Nomm") = formPut
+                    rowNew.Item("Nomm") = Nomm
                     rowNew.Item("Vid") = Vd
                     rowNew.Item("S1") = sm1
                     rowNew.Item("S2") = sm2
@@ -522,7 +522,7 @@ Public Class frmChange
                     nSrc = nst
                     dvPaste.RowFilter = "Tip=1 and Nomer=" & nSrc
                     ima = dvPaste.Item(0).Item("Naim")
-                    formPut = dvPaste.Item(0).Item("Nomm")
+                    Nomm = dvPaste.Item(0).Item("Nomm")
 
                     Dim okr, vrab As Short
                     If Not prYes Then
@@ -576,7 +576,7 @@ Public Class frmChange
                     Else
                         rowNew.Item("Naim") = "(пересчет в 2009) " + ima
                     End If
-                    rowNew.Item("Nomm") = formPut
+                    rowNew.Item("Nomm") = Nomm
                     rowNew.Item("Vid") = 0
                     rowNew.Item("S1") = 0
                     rowNew.Item("S2") = 0
@@ -692,7 +692,7 @@ Public Class frmChange
                     nSrc = nst
                     dvPaste.RowFilter = "Tip=5 and Nomer=" & nSrc
                     ima = dvPaste.Item(0).Item("Naim")
-                    formPut = dvPaste.Item(0).Item("Nomm")
+                    Nomm = dvPaste.Item(0).Item("Nomm")
 
                     Dim okr, vrab As Short
                     If Not prYes Then
@@ -829,7 +829,7 @@ Public Class frmChange
                     Else
                         rowNew.Item("Naim") = "(пересчет в 2009) " + ima
                     End If
-                    rowNew.Item("Nomm") = formPut
+                    rowNew.Item("Nomm") = Nomm
                     rowNew.Item("Vid") = 0
                     rowNew.Item("S1") = 0
                     rowNew.Item("S2") = 0

@@ -20,7 +20,7 @@ Partial Public Class frmMain
     ''' only shows an error.
     ''' </summary>
     Private Sub MUnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MUnDel.Click
-        Dim ds As New DataSet, dt As New DataTable, dv As DataView, ttn As TreeNode, MDel As Short, MDel2 As Short, tn, tnp, tnCopy As TreeNode, tn2 As New TreeNode, dr1, dr As DataRow, Fol, Naim, Nomm, sFile As String, Vl, Vl1, RGv, RGr As Short, S1, S2 As Long, VIDf As Short
+        Dim ds As New DataSet, dt As New DataTable, dv As DataView, ttn As TreeNode, NewNom As Short, BinNom As Short, tn, tnp, tnCopy As TreeNode, tn2 As New TreeNode, dr1, dr As DataRow, Fol, Naim, Nomm, sFile As String, Vl, Vl1, RGv, RGr As Short, S1, S2 As Long, VIDf As Short
         Dim tntn As TreeNode = TreeDB.SelectedNode
         Dim j As DialogResult
         ' The prompt names the entry at the level below the P node, so the user sees the whole
@@ -45,11 +45,11 @@ Partial Public Class frmMain
 
             'Папка
             If Mid(tntn.Tag, 1, 2) = "xO" And tntn.Parent.Tag = "P" Then
-                MDel = Mid(tntn.Tag, 3)
-                MDel2 = MDel
+                NewNom = Mid(tntn.Tag, 3)
+                BinNom = NewNom
                 ' Assumes the bin index holds a Tip=1 row with this number; Item(0) needs at least
                 ' one match.
-                dv.RowFilter = "Tip=1 and Nomer=" & MDel2
+                dv.RowFilter = "Tip=1 and Nomer=" & BinNom
                 Fol = dv.Item(0).Item("Folder")
                 Naim = dv.Item(0).Item("Naim")
                 Nomm = dv.Item(0).Item("Nomm")
@@ -57,7 +57,7 @@ Partial Public Class frmMain
                 RGr = dv.Item(0).Item("G")
                 dv.Item(0).Delete()
                 ' Child rows point to their parent through Ext = parent Nomer.
-                dv.RowFilter = "Tip=2 and Ext=" & MDel2
+                dv.RowFilter = "Tip=2 and Ext=" & BinNom
                 ' Delete drops the row from the filtered view, so Item(0) is always the next
                 ' unprocessed child and the loop ends when none are left.
                 While dv.Count > 0
@@ -101,18 +101,18 @@ Partial Public Class frmMain
 
                     ' The ".O*" pattern counts both N.O and any N.O<project> file as taken. For
                     ' example, if 12.O exists, 13 is tried next, and so on.
-                    sFile = Dir(smPath + "\" & Fol & "\" + MDel.ToString + ".O*", FileAttribute.Normal)
+                    sFile = Dir(smPath + "\" & Fol & "\" + NewNom.ToString + ".O*", FileAttribute.Normal)
                     While sFile <> ""
-                        MDel = MDel + 1
-                        sFile = Dir(smPath + "\" & Fol & "\" + MDel.ToString + ".O*", FileAttribute.Normal)
+                        NewNom = NewNom + 1
+                        sFile = Dir(smPath + "\" & Fol & "\" + NewNom.ToString + ".O*", FileAttribute.Normal)
                     End While
-                    File.Move(smPath + "\Корзина\" + MDel2.ToString + ".O", smPath + "\" & Fol & "\" + MDel.ToString + ".O")
+                    File.Move(smPath + "\Корзина\" + BinNom.ToString + ".O", smPath + "\" & Fol & "\" + NewNom.ToString + ".O")
                     WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
                     ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
-                    dr1.Item("Nomer") = MDel
+                    dr1.Item("Nomer") = NewNom
                     dr1.Item("Ext") = 0
                     dr1.Item("Tip") = 1
                     dr1.Item("Naim") = Naim
@@ -134,7 +134,7 @@ Partial Public Class frmMain
                         dr.Item("S2") = dr1.Item("S2")
                         ' Only the parent link changes. Child files are named child number dot
                         ' parent number, so the child's own Nomer stays valid.
-                        dr.Item("Ext") = MDel
+                        dr.Item("Ext") = NewNom
                         dr.Item("R") = dr1.Item("R")
                         dr.Item("G") = dr1.Item("G")
                         ds.Tables(0).Rows.Add(dr)
@@ -147,7 +147,7 @@ Partial Public Class frmMain
                     For Each tn In TreeDB.Nodes
                         If tn.Text = Fol Then
                             tn2.Text = tntn.Text
-                            tn2.Tag = "O" + MDel.ToString
+                            tn2.Tag = "O" + NewNom.ToString
                             tn2.ImageIndex = 1
                             tn2.SelectedImageIndex = 9
                             tn.Nodes.Add(tn2)
@@ -158,7 +158,7 @@ Partial Public Class frmMain
                     For Each tn In tntn.Nodes
                         ' Renames child.oldParent to child.newParent, for example 3.12 to 3.15
                         ' when 12 was already used in the target folder.
-                        System.IO.File.Move(smPath + "\Корзина\" & Mid(tn.Tag, 3) & "." & Mid(tntn.Tag, 3), smPath + "\" + Fol + "\" + Mid(tn.Tag, 3) & "." & MDel.ToString)
+                        System.IO.File.Move(smPath + "\Корзина\" & Mid(tn.Tag, 3) & "." & Mid(tntn.Tag, 3), smPath + "\" + Fol + "\" + Mid(tn.Tag, 3) & "." & NewNom.ToString)
                         tnCopy = tn.Clone
                         ' Mid from position 2 drops the leading x that marks nodes in the bin.
                         tnCopy.Tag = Mid(tnCopy.Tag, 2)
@@ -174,9 +174,9 @@ Partial Public Class frmMain
 
             ElseIf Mid(tntn.Tag, 1, 2) = "xL" And tntn.Parent.Tag = "P" Then
                 'Объект
-                MDel = Mid(tntn.Tag, 3)
-                MDel2 = MDel
-                dv.RowFilter = "Tip=0 and Nomer=" & MDel2
+                NewNom = Mid(tntn.Tag, 3)
+                BinNom = NewNom
+                dv.RowFilter = "Tip=0 and Nomer=" & BinNom
                 Fol = dv.Item(0).Item("Folder")
                 Naim = dv.Item(0).Item("Naim")
                 Nomm = dv.Item(0).Item("Nomm")
@@ -205,16 +205,16 @@ Partial Public Class frmMain
                     End If
                     ' Object files end in the digit zero, not the letter O, and only the exact
                     ' name is checked for a clash.
-                    While File.Exists(smPath + "\" & Fol & "\" + MDel.ToString + ".0")
-                        MDel = MDel + 1
+                    While File.Exists(smPath + "\" & Fol & "\" + NewNom.ToString + ".0")
+                        NewNom = NewNom + 1
                     End While
-                    File.Move(smPath + "\Корзина\" + MDel2.ToString + ".0", smPath + "\" & Fol & "\" + MDel.ToString + ".0")
+                    File.Move(smPath + "\Корзина\" + BinNom.ToString + ".0", smPath + "\" & Fol & "\" + NewNom.ToString + ".0")
                     WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
                     ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
-                    dr1.Item("Nomer") = MDel
+                    dr1.Item("Nomer") = NewNom
                     dr1.Item("Ext") = 0
                     dr1.Item("Tip") = 0
                     dr1.Item("Naim") = Naim
@@ -232,7 +232,7 @@ Partial Public Class frmMain
                     For Each tn In TreeDB.Nodes
                         If tn.Text = Fol Then
                             tn2.Text = tntn.Text
-                            tn2.Tag = "L" + MDel.ToString
+                            tn2.Tag = "L" + NewNom.ToString
                             tn2.ImageIndex = 2
                             tn2.SelectedImageIndex = 5
                             tn.Nodes.Add(tn2)
@@ -249,18 +249,18 @@ Partial Public Class frmMain
             ElseIf Mid(tntn.Tag, 1, 2) = "xS" Then
                 Try
 
-                    MDel = Mid(tntn.Tag, 3)
-                    MDel2 = MDel
+                    NewNom = Mid(tntn.Tag, 3)
+                    BinNom = NewNom
                     ' A project row is Tip=5. Its objects are Tip=4 rows whose Ext is the
                     ' project's bin number.
-                    dv.RowFilter = "Tip=5 and Nomer=" & MDel2
+                    dv.RowFilter = "Tip=5 and Nomer=" & BinNom
                     Fol = dv.Item(0).Item("Folder")
                     Naim = dv.Item(0).Item("Naim")
                     Nomm = dv.Item(0).Item("Nomm")
                     RGv = dv.Item(0).Item("R")
                     RGr = dv.Item(0).Item("G")
                     dv.Item(0).Delete()
-                    dv.RowFilter = "Tip=4 and Ext=" & MDel2
+                    dv.RowFilter = "Tip=4 and Ext=" & BinNom
                     While dv.Count > 0
                         dr1 = dt.NewRow
                         dr1.Item("Folder") = dv.Item(0).Item("Folder")
@@ -294,16 +294,16 @@ Partial Public Class frmMain
 
                     End If
 
-                    While File.Exists(smPath + "\" & Fol & "\" + MDel.ToString + ".St")
-                        MDel = MDel + 1
+                    While File.Exists(smPath + "\" & Fol & "\" + NewNom.ToString + ".St")
+                        NewNom = NewNom + 1
                     End While
-                    File.Move(smPath + "\Корзина\" + MDel2.ToString + ".St", smPath + "\" & Fol & "\" + MDel.ToString + ".St")
+                    File.Move(smPath + "\Корзина\" + BinNom.ToString + ".St", smPath + "\" & Fol & "\" + NewNom.ToString + ".St")
                     WriteXmlFile(bin, smPath + "\Корзина\info.x")
 
                     ReadXmlFile(ds, smPath + "\" + Fol + "\info.x")
                     dr1 = ds.Tables(0).NewRow
                     dr1.Item("Folder") = Fol
-                    dr1.Item("Nomer") = MDel
+                    dr1.Item("Nomer") = NewNom
                     dr1.Item("Ext") = 0
                     dr1.Item("Tip") = 5
                     dr1.Item("Naim") = Naim
@@ -323,7 +323,7 @@ Partial Public Class frmMain
                         dr.Item("Vid") = dr1.Item("Vid")
                         dr.Item("S1") = dr1.Item("S1")
                         dr.Item("S2") = dr1.Item("S2")
-                        dr.Item("Ext") = MDel
+                        dr.Item("Ext") = NewNom
                         dr.Item("R") = dr1.Item("R")
                         dr.Item("G") = dr1.Item("G")
                         ds.Tables(0).Rows.Add(dr)
@@ -334,7 +334,7 @@ Partial Public Class frmMain
                     For Each tn In TreeDB.Nodes
                         If tn.Text = Fol Then
                             tn2.Text = tntn.Text
-                            tn2.Tag = "S" + MDel.ToString
+                            tn2.Tag = "S" + NewNom.ToString
                             tn2.ImageIndex = 11
                             tn2.SelectedImageIndex = 12
                             tn.Nodes.Add(tn2)
@@ -346,7 +346,7 @@ Partial Public Class frmMain
                         ' Only direct children tagged xL are moved. Their files are named object
                         ' number .L project number.
                         If Mid(tn.Tag, 1, 2) = "xL" And Mid(tn.Parent.Tag, 1, 2) = "xS" Then
-                            System.IO.File.Move(smPath + "\Корзина\" & Mid(tn.Tag, 3) & ".L" & Mid(tntn.Tag, 3), smPath + "\" + Fol + "\" + Mid(tn.Tag, 3) & ".L" & MDel.ToString)
+                            System.IO.File.Move(smPath + "\Корзина\" & Mid(tn.Tag, 3) & ".L" & Mid(tntn.Tag, 3), smPath + "\" + Fol + "\" + Mid(tn.Tag, 3) & ".L" & NewNom.ToString)
                             tnCopy = tn.Clone
                             tnCopy.Tag = Mid(tnCopy.Tag, 2)
                             tn2.Nodes.Add(tnCopy)
@@ -357,7 +357,7 @@ Partial Public Class frmMain
                     ds.Clear()
                     ReadXmlFile(ds, smPath + "\Корзина\info.x")
                     dv = New DataView(ds.Tables(0))
-                    dv.RowFilter = "Tip=3 and Ext=" & MDel2
+                    dv.RowFilter = "Tip=3 and Ext=" & BinNom
                     'Загрузка доочистки
                     While dv.Count > 0
                         Vl = dv.Item(0).Item("Nomer")
@@ -370,7 +370,7 @@ Partial Public Class frmMain
                             sFile = Dir(smPath + "\" & Fol & "\" + Vl.ToString + ".O*", FileAttribute.Normal)
                         End While
                         ' Moved, as the entry's row leaves the bin index.
-                        File.Move(smPath + "\Корзина\" + Vl1.ToString + ".O" + MDel2.ToString, smPath + "\" & Fol & "\" + Vl.ToString + ".O" + MDel.ToString)
+                        File.Move(smPath + "\Корзина\" + Vl1.ToString + ".O" + BinNom.ToString, smPath + "\" & Fol & "\" + Vl.ToString + ".O" + NewNom.ToString)
 
                         dr1 = dt.NewRow
                         dr1.Item("Nomer") = dv.Item(0).Item("Nomer")
@@ -427,7 +427,7 @@ Partial Public Class frmMain
                         ' that Tip=2 rows get.
                         If dr1.Item("Tip") = 3 Then
                             dr.Item("Nomer") = dr1.Item("Ext")
-                            dr.Item("Ext") = MDel
+                            dr.Item("Ext") = NewNom
 
                             For Each tn In tntn.Nodes
                                 ' Matches the bin tree node by the entry's bin number, not the new

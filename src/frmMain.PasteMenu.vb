@@ -14,7 +14,7 @@ Partial Public Class frmMain
         Dim iNewShifr As Short
         Dim View As DataView
         Dim cnt As Integer
-        Dim cnt1 As Short
+        Dim nNomSrc As Short
         Dim nd As TreeNode = TreeDB.SelectedNode
         Dim Distinat As String = ""
 
@@ -495,9 +495,9 @@ Partial Public Class frmMain
                     View.RowFilter = "Tip=3 and Ext=" & iShifr
                     For i = 0 To View.Count - 1
                         nNomIn = View.Item(i).Item("Nomer")
-                        ' cnt1 keeps the source object number, because nNomIn is advanced by the
+                        ' nNomSrc keeps the source object number, because nNomIn is advanced by the
                         ' free-number search.
-                        cnt1 = nNomIn
+                        nNomSrc = nNomIn
                         sRes = Dir(smPath & "\" & Distinat & "\" & nNomIn.ToString & ".O*", FileAttribute.Normal)
                         Do Until sRes = ""
                             nNomIn = nNomIn + 1
@@ -507,7 +507,7 @@ Partial Public Class frmMain
                         ' The copy happens inside the loop so that the next Dir search sees this
                         ' file. Two objects of one construction therefore never get the same new
                         ' number.
-                        System.IO.File.Copy(smPath & "\" & CloneFolder & "\" & cnt1.ToString & ".O" & iShifr.ToString, smPath & "\" & Distinat & "\" & nNomIn.ToString & ".O" & iNewShifr.ToString)
+                        System.IO.File.Copy(smPath & "\" & CloneFolder & "\" & nNomSrc.ToString & ".O" & iShifr.ToString, smPath & "\" & Distinat & "\" & nNomIn.ToString & ".O" & iNewShifr.ToString)
 
                         NewRow = TekDT.NewRow
                         NewRow("Nomer") = View.Item(i).Item("Nomer")

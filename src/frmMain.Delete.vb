@@ -33,13 +33,13 @@ Partial Public Class frmMain
         End If
 
         If Mid(selnode.Tag, 1, 1) = "x" Then
-            If (MessageBox.Show("Вы хотите удалить - " & selnode.Text & " из корзины." & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = (System.Windows.Forms.DialogResult.Yes)) = False Then
+            If MessageBox.Show("Вы хотите удалить - " & selnode.Text & " из корзины." & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.Yes Then
                 Exit Sub
             End If
         Else
             If selnode.Tag = "P" Then
                 If selnode.FirstNode Is Nothing Then
-                    If (MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = (System.Windows.Forms.DialogResult.Yes)) = False Then
+                    If MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.Yes Then
                         Exit Sub
                     End If
                 Else
@@ -51,12 +51,12 @@ Partial Public Class frmMain
                 ' must still be held at this point.
                 If Control.ModifierKeys = Keys.Shift Then
                     shKey = True
-                    If (MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = (System.Windows.Forms.DialogResult.Yes)) = False Then
+                    If MessageBox.Show("Вы хотите удалить - " & selnode.Text & vbLf & "Продолжить?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.Yes Then
                         Exit Sub
                     End If
                 Else
                     shKey = False
-                    If (MessageBox.Show("Поместить - " & selnode.Text & " в корзину?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = (System.Windows.Forms.DialogResult.Yes)) = False Then
+                    If MessageBox.Show("Поместить - " & selnode.Text & " в корзину?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> System.Windows.Forms.DialogResult.Yes Then
                         Exit Sub
                     End If
                 End If

@@ -310,12 +310,12 @@ Partial Public Class frmMain
                     ' ".St" file in the bin. For example, 7 becomes 9 if 7.St and 8.St already
                     ' exist. The string plus 1 is evaluated numerically, so "7" becomes "8", not
                     ' "71".
-                    While File.Exists(smPath & "\Корзина\" & sKey.ToString & ".St")
+                    While File.Exists(smPath & "\Корзина\" & sKey & ".St")
                         sKey = sKey + 1
                     End While
                     ' The source file still carries the original number, and only the bin copy is
                     ' renumbered.
-                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".St", smPath & "\Корзина\" & sKey.ToString & ".St")
+                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".St", smPath & "\Корзина\" & sKey & ".St")
                     WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
                     ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
@@ -355,7 +355,7 @@ Partial Public Class frmMain
                     For Each treenode1 In TreeDB.Nodes
                         If treenode1.Text = "Корзина" Then
                             treenode.Text = selnode.Text
-                            treenode.Tag = "xS" & sKey.ToString
+                            treenode.Tag = "xS" & sKey
                             treenode.ImageIndex = 11
                             treenode.SelectedImageIndex = 12
                             treenode1.Nodes.Add(treenode)
@@ -366,7 +366,7 @@ Partial Public Class frmMain
                         If Mid(treenode1.Tag, 1, 1) = "L" And Mid(treenode1.Parent.Tag, 1, 1) = "S" Then
                             ' A local estimate file is renamed from "<n>.L<old>" to "<n>.L<new>"
                             ' to follow the estimate's new number.
-                            File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(treenode1.Tag, 2) & ".L" & Mid(selnode.Tag, 2), smPath & "\Корзина\" & Mid(treenode1.Tag, 2) & ".L" & sKey.ToString)
+                            File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(treenode1.Tag, 2) & ".L" & Mid(selnode.Tag, 2), smPath & "\Корзина\" & Mid(treenode1.Tag, 2) & ".L" & sKey)
                             treenode2 = treenode1.Clone
                             ' The "x" prefix routes the cloned nodes to the bin branches above
                             ' when they are later deleted.
@@ -398,7 +398,7 @@ Partial Public Class frmMain
                         ' key is the object's original number and shKey2 is its new number in the
                         ' bin. For example, object 2 of estimate 7 becomes "4.O9" when 2.O* and
                         ' 3.O* are taken and the estimate became 9.
-                        File.Move(smPath & "\" & selnode.Parent.Text & "\" & key.ToString & ".O" & shKey1.ToString, smPath & "\Корзина\" & shKey2.ToString & ".O" & sKey.ToString)
+                        File.Move(smPath & "\" & selnode.Parent.Text & "\" & key.ToString & ".O" & shKey1.ToString, smPath & "\Корзина\" & shKey2.ToString & ".O" & sKey)
                         row = dtTemp.NewRow
                         row("Nomer") = dvTemp(0)("Nomer")
                         ' The new object number is parked in Ext for now. Nomer keeps the original
@@ -451,7 +451,7 @@ Partial Public Class frmMain
                         ' estimate number becomes Ext.
                         If rowsrc("Tip") = 3 Then
                             row("Nomer") = rowsrc("Ext")
-                            row("Ext") = sKey.ToString
+                            row("Ext") = sKey
                             For Each treenode1 In selnode.Nodes
                                 ' The tree node is matched on the object's original number, which
                                 ' is still in rowsrc("Nomer").
@@ -529,13 +529,13 @@ Partial Public Class frmMain
                 ' Try below leaves the rows in the source with the files.
                 Try
                     'а теперь переместим папку в корзину
-                    sKey1 = Dir(smPath & "\Корзина\" & sKey.ToString & ".O*", FileAttribute.Normal)
+                    sKey1 = Dir(smPath & "\Корзина\" & sKey & ".O*", FileAttribute.Normal)
                     While sKey1 <> ""
                         sKey = sKey + 1
-                        sKey1 = Dir(smPath & "\Корзина\" & sKey.ToString & ".O*", FileAttribute.Normal)
+                        sKey1 = Dir(smPath & "\Корзина\" & sKey & ".O*", FileAttribute.Normal)
                     End While
                     ' A top-level object file has no suffix after ".O".
-                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".O", smPath & "\Корзина\" & sKey.ToString & ".O")
+                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".O", smPath & "\Корзина\" & sKey & ".O")
                     WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
                     ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
@@ -570,7 +570,7 @@ Partial Public Class frmMain
                     For Each treenode1 In TreeDB.Nodes
                         If treenode1.Text = "Корзина" Then
                             treenode.Text = selnode.Text
-                            treenode.Tag = "xO" & sKey.ToString
+                            treenode.Tag = "xO" & sKey
                             treenode.ImageIndex = 1
                             treenode.SelectedImageIndex = 9
                             treenode1.Nodes.Add(treenode)
@@ -579,7 +579,7 @@ Partial Public Class frmMain
                     Next
                     For Each treenode1 In selnode.Nodes
                         ' A child file of the object is renamed from "<j>.<old>" to "<j>.<new>".
-                        File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(treenode1.Tag, 2) & "." & Mid(selnode.Tag, 2), smPath & "\Корзина\" & Mid(treenode1.Tag, 2) & "." & sKey.ToString)
+                        File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(treenode1.Tag, 2) & "." & Mid(selnode.Tag, 2), smPath & "\Корзина\" & Mid(treenode1.Tag, 2) & "." & sKey)
                         treenode2 = treenode1.Clone
                         treenode2.Tag = "x" & treenode2.Tag
                         treenode.Nodes.Add(treenode2)
@@ -609,10 +609,10 @@ Partial Public Class frmMain
                 dsTemp.AcceptChanges()
                 Try
                     'а теперь переместим папку в корзину
-                    While File.Exists(smPath & "\Корзина\" & sKey.ToString & ".0")
+                    While File.Exists(smPath & "\Корзина\" & sKey & ".0")
                         sKey = sKey + 1
                     End While
-                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".0", smPath & "\Корзина\" & sKey.ToString & ".0")
+                    File.Move(smPath & "\" & selnode.Parent.Text & "\" & Mid(selnode.Tag, 2) & ".0", smPath & "\Корзина\" & sKey & ".0")
                     WriteXmlFile(dsTemp, smPath & "\" & selnode.Parent.Text & "\info.x")
                     dsTemp.Clear()
                     ReadXmlFile(dsTemp, smPath & "\Корзина\info.x")
@@ -634,7 +634,7 @@ Partial Public Class frmMain
                     For Each treenode1 In TreeDB.Nodes
                         If treenode1.Text = "Корзина" Then
                             treenode.Text = selnode.Text
-                            treenode.Tag = "xL" & sKey.ToString
+                            treenode.Tag = "xL" & sKey
                             treenode.ImageIndex = 2
                             treenode.SelectedImageIndex = 5
                             treenode1.Nodes.Add(treenode)

@@ -22,18 +22,18 @@ Partial Public Class frmMain
     Private Sub MUnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MUnDel.Click
         Dim ds As New DataSet, dt As New DataTable, dv As DataView, ttn As TreeNode, NewNom As Short, BinNom As Short, tn, tnp, tnCopy As TreeNode, tn2 As New TreeNode, dr1, dr As DataRow, Fol, Naim, Nomm, sFile As String, Vl, Vl1, RGv, RGr As Short, S1, S2 As Long, VIDf As Short
         Dim tntn As TreeNode = TreeDB.SelectedNode
-        Dim j As DialogResult
+        Dim mr As DialogResult
         ' The prompt names the entry at the level below the P node, so the user sees the whole
         ' unit being restored even when a child node is selected.
         If tntn.Parent.Tag = "P" Then 'Папка
-            j = MessageBox.Show("Восстановить - " + tntn.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+            mr = MessageBox.Show("Восстановить - " + tntn.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         ElseIf tntn.Parent.Parent.Tag = "P" Then
-            j = MessageBox.Show("Восстановить - " + tntn.Parent.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+            mr = MessageBox.Show("Восстановить - " + tntn.Parent.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         Else
-            j = MessageBox.Show("Восстановить - " + tntn.Parent.Parent.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+            mr = MessageBox.Show("Восстановить - " + tntn.Parent.Parent.Text + " из корзины?", "Восстановление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         End If
 
-        If j = DialogResult.Yes Then
+        If mr = DialogResult.Yes Then
 
             ds.ReadXmlSchema(sPath + "\dsFol.xsd")
             ' Clone copies the schema only. dt holds the child rows between clearing ds and

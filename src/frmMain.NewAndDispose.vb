@@ -1,7 +1,3 @@
-Imports System.Data.OleDb
-Imports Stimulsoft.Report
-
-
 Partial Public Class frmMain
 
     Inherits System.Windows.Forms.Form

@@ -1,8 +1,5 @@
 Imports System.IO
 Imports Microsoft.VisualBasic
-Imports Stimulsoft.Report.Print
-Imports System.Data.SqlClient
-Imports Microsoft.Win32
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

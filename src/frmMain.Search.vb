@@ -1,11 +1,4 @@
-Imports Stimulsoft.Report
-Imports Stimulsoft.Report.Dialogs
-Imports Stimulsoft.Report.Components
-Imports Stimulsoft.Base.Drawing
-Imports Stimulsoft.Report.Print
-Imports System.Drawing.Printing
 Imports Microsoft.VisualBasic
-Imports System.Data.OleDb
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

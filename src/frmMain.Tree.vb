@@ -1,13 +1,6 @@
 Imports System
-Imports System.IO.StringReader
 Imports System.Windows.Forms
 Imports System.Data
-Imports System.Data.OleDb
-Imports System.Data.Common
-Imports System.Security.Cryptography
-Imports System.Security.Cryptography.DES
-Imports Stimulsoft.Report
-Imports System.Data.SqlClient
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

@@ -1,14 +1,3 @@
-Imports System.Security.Cryptography
-Imports System.Data.OleDb
-Imports Microsoft.Win32
-Imports System.Globalization
-Imports Stimulsoft.Report
-Imports Stimulsoft.Report.Dictionary
-Imports Stimulsoft.Report.BarCodes
-Imports Stimulsoft.Report.Components
-Imports System.ComponentModel
-
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -38,7 +38,6 @@ Partial Public Class frmMain
     ''' frozen unless obnTree is set.
     ''' </summary>
     Private Sub TreeDB_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles TreeDB.BeforeCollapse, TreeDB.BeforeExpand, TreeDB.BeforeSelect
-        Dim SelAc As TreeViewAction = e.Action
         If PanStr.Visible Or PanSm.Visible Or PanLsm.Visible Then
             If obnTree = False Then e.Cancel = True
         Else

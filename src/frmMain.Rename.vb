@@ -3,9 +3,6 @@ Imports Microsoft.VisualBasic
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
     Private Sub IzmNaim(ByVal selnode As TreeNode)
         Dim r As DataRow, smds As New DataSet, rez As DialogResult, folderName As String
         If selnode.Tag = "P" Then

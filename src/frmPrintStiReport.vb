@@ -1,9 +1,5 @@
-Imports Stimulsoft.Base.Drawing
-Imports System.Drawing.Printing
 Imports Stimulsoft.Report
-Imports System.Security.Permissions
 Imports Stimulsoft.Report.Viewer
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 
 Public Class frmPrintStiReport
     ''' <summary>

@@ -1,9 +1,4 @@
-Imports System.ComponentModel
-Imports System.Windows.Forms.CurrencyManager
 Imports System.Data
-Imports System.Data.DataRow
-Imports System.Data.DataSet
-Imports System.Data.OleDb
 Imports System.Globalization
 
 Public Class frmSpr

@@ -14,8 +14,6 @@ Public Class frmAddKf
         End Get
         Set(ByVal Value As Object)
             moResultValue = Value
-            Exit Property
-
         End Set
     End Property
     Private Sub BtnEscAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEscAdd.Click
@@ -40,7 +38,6 @@ Public Class frmAddKf
     End Sub
 
     Private Sub frmAddKf_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim dt As New DataTable
         Dim dc As DataColumn
         dsSpr.Clear()
         dsSpr.ReadXmlSchema(sPath + "\dsSpr.xsd")
@@ -74,8 +71,8 @@ Public Class frmAddKf
         ' first matching row is deleted.
         dvm.RowFilter = "kn<21 and Gl=" & CStr(frmS.reg)
         For iNr = 0 To dvm.Count - 1
-            If Not IsDBNull((dvm(iNr))("k")) Then
-                dv.RowFilter = "Kod='" & (dvm(iNr))("k") & "'"
+            If Not IsDBNull(dvm(iNr)("k")) Then
+                dv.RowFilter = "Kod='" & dvm(iNr)("k") & "'"
                 If dv.Count > 0 Then
                     dv(0).Delete()
                 End If
@@ -109,11 +106,10 @@ Public Class frmAddKf
 
         ' For reg 8 only one item may stay marked.
         If frmS.reg = 8 And marr Then
-            Dim iu As Integer = e.Index
             For ii = 0 To ChLB.Items.Count - 1
                 ' DBNull is skipped because comparing it with "0" would throw.
                 If IsDBNull(dv(ii)("v")) Then Continue For
-                If dv(ii)("v") = "0" And ii <> iu Then dv(ii)("v") = ""
+                If dv(ii)("v") = "0" And ii <> e.Index Then dv(ii)("v") = ""
             Next
             dsSpr.AcceptChanges()
             ChLB.SelectedIndex = e.Index

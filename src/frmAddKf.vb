@@ -92,20 +92,20 @@ Public Class frmAddKf
         Dim ii As Integer
         Dim cm As BindingManagerBase
         cm = Me.ChLB.BindingContext(Me.ChLB.DataSource)
-        Dim marr As Boolean
-        marr = False
+        Dim nowChecked As Boolean
+        nowChecked = False
         Dim view1 As DataRowView = cm.Current
         view1.BeginEdit()
         If (e.NewValue = CheckState.Checked) Then
             view1("v") = "0"
-            marr = True
+            nowChecked = True
         Else
             view1("v") = ""
         End If
         view1.EndEdit()
 
         ' For reg 8 only one item may stay marked.
-        If frmS.reg = 8 And marr Then
+        If frmS.reg = 8 And nowChecked Then
             For ii = 0 To ChLB.Items.Count - 1
                 ' DBNull is skipped because comparing it with "0" would throw.
                 If IsDBNull(dv(ii)("v")) Then Continue For

@@ -25,9 +25,10 @@ Public Class frmSvod
         ip1 = CLng(frmM.StPR1.Text)
         ip2 = CLng(frmM.StPR2.Text)
 
-        Dim ai As Long
-        Dim oi, bi, bij As Long
-        Dim pi, dij As Long
+        ' The item rows' sums since the last total row (of the раздел), per column like is1 to ip2.
+        Dim rs1 As Long
+        Dim ro1, rs2, ro2 As Long
+        Dim rp1, rp2 As Long
         Dim rowref, colref, i As Integer
         ' Mono's grid rebuilds its rows when its own view is filtered, under the cell an Enter or Tab is moving to (ArgumentOutOfRange); .NET moves by index: filter a view of the same rows
         Dim dv As New DataView(Me.dv.Table, "", Me.dv.Sort, DataViewRowState.CurrentRows)
@@ -47,30 +48,30 @@ Public Class frmSvod
             If dv.Item(i)("kn") = 21 Then
                 'Проверка Предыдущие(лишние данные до смены номера раздела)
                 dv.Item(i).BeginEdit()
-                dv.Item(i)("s1") = ai
-                dv.Item(i)("s2") = bi
-                dv.Item(i)("o1") = oi
-                dv.Item(i)("o2") = bij
-                dv.Item(i)("p1") = pi
-                dv.Item(i)("p2") = dij
+                dv.Item(i)("s1") = rs1
+                dv.Item(i)("s2") = rs2
+                dv.Item(i)("o1") = ro1
+                dv.Item(i)("o2") = ro2
+                dv.Item(i)("p1") = rp1
+                dv.Item(i)("p2") = rp2
                 dv.Item(i).EndEdit()
             ElseIf dv.Item(i)("kn") = 22 Then
                 'Проверка Предыдущие + основные пункты
                 'Основное: Сменился номер раздела, новая строка "итого"
-                is1 = ai + is1
-                is2 = bi + is2
-                io1 = oi + io1
-                io2 = bij + io2
-                ip1 = pi + ip1
-                ip2 = dij + ip2
+                is1 = rs1 + is1
+                is2 = rs2 + is2
+                io1 = ro1 + io1
+                io2 = ro2 + io2
+                ip1 = rp1 + ip1
+                ip2 = rp2 + ip2
                 'Обновили основные начисления
                 'обновили показатели итог по предыдущим
-                ai = 0
-                bi = 0
-                oi = 0
-                bij = 0
-                pi = 0
-                dij = 0
+                rs1 = 0
+                rs2 = 0
+                ro1 = 0
+                ro2 = 0
+                rp1 = 0
+                rp2 = 0
                 'Обновили итоговая строка(нового номера раздела)
                 dv.Item(i).BeginEdit()
                 dv.Item(i)("s1") = is1
@@ -100,12 +101,12 @@ Public Class frmSvod
                     End If
                 End If
                 'Обновили Предыдущие: накопление
-                ai = ai + IIf(IsDBNull(dv.Item(i)("s1")), 0, dv.Item(i)("s1"))
-                bi = bi + IIf(IsDBNull(dv.Item(i)("s2")), 0, dv.Item(i)("s2"))
-                oi = oi + IIf(IsDBNull(dv.Item(i)("o1")), 0, dv.Item(i)("o1"))
-                bij = bij + IIf(IsDBNull(dv.Item(i)("o2")), 0, dv.Item(i)("o2"))
-                pi = pi + IIf(IsDBNull(dv.Item(i)("p1")), 0, dv.Item(i)("p1"))
-                dij = dij + IIf(IsDBNull(dv.Item(i)("p2")), 0, dv.Item(i)("p2"))
+                rs1 = rs1 + IIf(IsDBNull(dv.Item(i)("s1")), 0, dv.Item(i)("s1"))
+                rs2 = rs2 + IIf(IsDBNull(dv.Item(i)("s2")), 0, dv.Item(i)("s2"))
+                ro1 = ro1 + IIf(IsDBNull(dv.Item(i)("o1")), 0, dv.Item(i)("o1"))
+                ro2 = ro2 + IIf(IsDBNull(dv.Item(i)("o2")), 0, dv.Item(i)("o2"))
+                rp1 = rp1 + IIf(IsDBNull(dv.Item(i)("p1")), 0, dv.Item(i)("p1"))
+                rp2 = rp2 + IIf(IsDBNull(dv.Item(i)("p2")), 0, dv.Item(i)("p2"))
             End If
         Next i
         '---------------------------------------------------------------------------------------------------
@@ -114,38 +115,38 @@ Public Class frmSvod
         For i = 0 To dv.Count - 1
             If dv.Item(i)("kn") = 21 Then
                 dv.Item(i).BeginEdit()
-                dv.Item(i)("s1") = ai
-                dv.Item(i)("s2") = bi
-                dv.Item(i)("o1") = oi
-                dv.Item(i)("o2") = bij
-                dv.Item(i)("p1") = pi
-                dv.Item(i)("p2") = dij
+                dv.Item(i)("s1") = rs1
+                dv.Item(i)("s2") = rs2
+                dv.Item(i)("o1") = ro1
+                dv.Item(i)("o2") = ro2
+                dv.Item(i)("p1") = rp1
+                dv.Item(i)("p2") = rp2
                 dv.Item(i).EndEdit()
 
-                is1 = ai + is1
-                is2 = bi + is2
-                io1 = oi + io1
-                io2 = bij + io2
-                ip1 = pi + ip1
-                ip2 = dij + ip2
+                is1 = rs1 + is1
+                is2 = rs2 + is2
+                io1 = ro1 + io1
+                io2 = ro2 + io2
+                ip1 = rp1 + ip1
+                ip2 = rp2 + ip2
                 'Обновили основные начисления
                 'обновили показатели итог по предыдущим
-                ai = 0
-                bi = 0
-                oi = 0
-                bij = 0
-                pi = 0
-                dij = 0
+                rs1 = 0
+                rs2 = 0
+                ro1 = 0
+                ro2 = 0
+                rp1 = 0
+                rp2 = 0
             ElseIf dv.Item(i)("kn") > 0 Then
                 ' Each chapter 10 charge is pr percent of construction, equipment and other costs
-                ' together; for example, pr 2 on 1 500 000 gives 30 000. pi and dij add up the rows
+                ' together; for example, pr 2 on 1 500 000 gives 30 000. rp1 and rp2 add up the rows
                 ' for the subtotal, as in the other chapters (slip: each row replaced them).
                 dv.Item(i).BeginEdit()
                 dv.Item(i)("p1") = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
                 dv.Item(i)("p2") = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
                 dv.Item(i).EndEdit()
-                pi = pi + dv.Item(i)("p1")
-                dij = dij + dv.Item(i)("p2")
+                rp1 = rp1 + dv.Item(i)("p1")
+                rp2 = rp2 + dv.Item(i)("p2")
             End If
         Next i
         'Итоговая сумма (Глава 12 Рекламирование проекта: Итоговые начисления)
@@ -165,30 +166,30 @@ Public Class frmSvod
             If dv.Item(i)("kn") = 21 Then
                 'Проверка Предыдущие(лишние данные до смены номера раздела)
                 dv.Item(i).BeginEdit()
-                dv.Item(i)("s1") = ai
-                dv.Item(i)("s2") = bi
-                dv.Item(i)("o1") = oi
-                dv.Item(i)("o2") = bij
-                dv.Item(i)("p1") = pi
-                dv.Item(i)("p2") = dij
+                dv.Item(i)("s1") = rs1
+                dv.Item(i)("s2") = rs2
+                dv.Item(i)("o1") = ro1
+                dv.Item(i)("o2") = ro2
+                dv.Item(i)("p1") = rp1
+                dv.Item(i)("p2") = rp2
                 dv.Item(i).EndEdit()
             ElseIf dv.Item(i)("kn") = 22 Then
                 'Проверка Предыдущие + основные пункты
                 'Основное: Сменился номер раздела, новая строка "итого"
-                is1 = ai + is1
-                is2 = bi + is2
-                io1 = oi + io1
-                io2 = bij + io2
-                ip1 = pi + ip1
-                ip2 = dij + ip2
+                is1 = rs1 + is1
+                is2 = rs2 + is2
+                io1 = ro1 + io1
+                io2 = ro2 + io2
+                ip1 = rp1 + ip1
+                ip2 = rp2 + ip2
                 'Обновили основные начисления
                 'обновили показатели итог по предыдущим
-                ai = 0
-                bi = 0
-                oi = 0
-                bij = 0
-                pi = 0
-                dij = 0
+                rs1 = 0
+                rs2 = 0
+                ro1 = 0
+                ro2 = 0
+                rp1 = 0
+                rp2 = 0
                 'Обновили итоговая строка(нового номера раздела)
                 dv.Item(i).BeginEdit()
                 dv.Item(i)("s1") = is1
@@ -202,11 +203,11 @@ Public Class frmSvod
                 ' Chapter 14 charges, like those of chapter 10, take pr percent of the grand total
                 ' of all three cost groups.
                 If dv.Item(i)("Gl") = 14 Then
-                    pi = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
-                    dij = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
+                    rp1 = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
+                    rp2 = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
                     dv.Item(i).BeginEdit()
-                    dv.Item(i)("p1") = pi
-                    dv.Item(i)("p2") = dij
+                    dv.Item(i)("p1") = rp1
+                    dv.Item(i)("p2") = rp2
                     dv.Item(i).EndEdit()
                 Else
                     'Проверка Предыдущие(Поиск в накопл. итоге через "окно")
@@ -225,12 +226,12 @@ Public Class frmSvod
                         End If
                     End If
                     'Обновили Предыдущие: накопление
-                    ai = ai + IIf(IsDBNull(dv.Item(i)("s1")), 0, dv.Item(i)("s1"))
-                    bi = bi + IIf(IsDBNull(dv.Item(i)("s2")), 0, dv.Item(i)("s2"))
-                    oi = oi + IIf(IsDBNull(dv.Item(i)("o1")), 0, dv.Item(i)("o1"))
-                    bij = bij + IIf(IsDBNull(dv.Item(i)("o2")), 0, dv.Item(i)("o2"))
-                    pi = pi + IIf(IsDBNull(dv.Item(i)("p1")), 0, dv.Item(i)("p1"))
-                    dij = dij + IIf(IsDBNull(dv.Item(i)("p2")), 0, dv.Item(i)("p2"))
+                    rs1 = rs1 + IIf(IsDBNull(dv.Item(i)("s1")), 0, dv.Item(i)("s1"))
+                    rs2 = rs2 + IIf(IsDBNull(dv.Item(i)("s2")), 0, dv.Item(i)("s2"))
+                    ro1 = ro1 + IIf(IsDBNull(dv.Item(i)("o1")), 0, dv.Item(i)("o1"))
+                    ro2 = ro2 + IIf(IsDBNull(dv.Item(i)("o2")), 0, dv.Item(i)("o2"))
+                    rp1 = rp1 + IIf(IsDBNull(dv.Item(i)("p1")), 0, dv.Item(i)("p1"))
+                    rp2 = rp2 + IIf(IsDBNull(dv.Item(i)("p2")), 0, dv.Item(i)("p2"))
                 End If
             End If
         Next i

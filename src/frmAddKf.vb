@@ -128,7 +128,7 @@ Public Class frmAddKf
             Tkr.Text = Tkr.Text.Replace(".", ",")
         End If 
         If Not IsNumeric(Tkr.Text) Then
-            MessageBox.Show("Значение коэффициента неверно." & Chr(13) + Chr(10) & _
+            MessageBox.Show("Значение коэффициента неверно." & vbCrLf & _
              "Допускается использование символов '0123456789" + ss + "'" _
                                                            , "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             e.Cancel = True

@@ -627,7 +627,7 @@ prov:
 
     Private Sub dgDop_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles dgDop.DataError
         If e.Exception IsNot Nothing Then
-            MessageBox.Show("Значение неверно." & Chr(13) & Chr(10) & "Допускается использование символов '0123456789,'", "Ошибка!", _
+            MessageBox.Show("Значение неверно." & vbCrLf & "Допускается использование символов '0123456789,'", "Ошибка!", _
              MessageBoxButtons.OK, _
              MessageBoxIcon.Error)
         End If

@@ -16,7 +16,7 @@ Public Class FormattableTextBoxColumn
 
         ' This is the position among the table style's column styles, not the index of the
         ' data column.
-        iColumnIndex = DataGridTableStyle.GridColumnStyles.IndexOf(CType(Me, DataGridColumnStyle))
+        iColumnIndex = DataGridTableStyle.GridColumnStyles.IndexOf(Me)
         args = New DataGridFormatCellEventArgs(rowNum, iColumnIndex, GetColumnValueAtRow(source, rowNum), backBrush, foreBrush)
 
         RaiseEvent SetCellFormat(Me, args)
@@ -50,18 +50,17 @@ Public Class FormattableTextBoxColumn
                     ' Uses the rounded-up width of "c" as the width of every character. A 100
                     ' px cell with a 6 px "c" gives 100/6 = 16.67, which rounds to 17
                     ' characters.
-                    Dim Len As Integer = Fix(Math.Ceiling(g.MeasureString("c", args.TextFont, 20, StringFormat.GenericTypographic).Width))
+                    Dim Len As Integer = Math.Ceiling(g.MeasureString("c", args.TextFont, 20, StringFormat.GenericTypographic).Width)
                     Dim nChars As Integer = Math.Min(columnValue.Length, bounds.Width / Len)
 
-                    Dim lineFormat As New StringFormat()
                     Try
                         g.DrawString(columnValue.Substring(0, nChars), args.TextFont, foreBrush, bounds.X, bounds.Y + 2)
 
                     Catch ex As Exception
-                        Console.WriteLine(ex.Message.ToString())
+                        Console.WriteLine(ex.Message)
                     End Try
                 Catch ex As Exception
-                    Console.WriteLine(ex.Message.ToString())
+                    Console.WriteLine(ex.Message)
                 End Try
             End If
 

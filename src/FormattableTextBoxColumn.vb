@@ -50,8 +50,8 @@ Public Class FormattableTextBoxColumn
                     ' Uses the rounded-up width of "c" as the width of every character. A 100
                     ' px cell with a 6 px "c" gives 100/6 = 16.67, which rounds to 17
                     ' characters.
-                    Dim Len As Integer = Math.Ceiling(g.MeasureString("c", args.TextFont, 20, StringFormat.GenericTypographic).Width)
-                    Dim nChars As Integer = Math.Min(columnValue.Length, bounds.Width / Len)
+                    Dim charWidth As Integer = Math.Ceiling(g.MeasureString("c", args.TextFont, 20, StringFormat.GenericTypographic).Width)
+                    Dim nChars As Integer = Math.Min(columnValue.Length, bounds.Width / charWidth)
 
                     Try
                         g.DrawString(columnValue.Substring(0, nChars), args.TextFont, foreBrush, bounds.X, bounds.Y + 2)

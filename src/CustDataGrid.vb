@@ -30,7 +30,7 @@ Public Class CustDataGrid
         Dim bmgr As BindingManagerBase
         Dim CI As System.Globalization.CultureInfo
         Dim iRows As Integer
-        Dim bool_ = False
+        Dim anySelected = False
         CI = New System.Globalization.CultureInfo("ru-RU")
         ' Mono commits the cell while its text box still has the focus, before the box validates (kol_Validating turns "." into ","); .NET validates first, as a click does here: focus the grid
         If (keyData And Keys.KeyCode) = Keys.Tab Or keyData = Keys.Enter Then Me.Select()
@@ -41,11 +41,11 @@ Public Class CustDataGrid
             dr = CType(bmgr.Current, DataRowView)
             For iRows = 0 To bmgr.Count - 1
                 If Me.IsSelected(iRows) Then
-                    bool_ = True
+                    anySelected = True
                     Exit For
                 End If
             Next
-            If ((keyData = Keys.Delete) Or (keyData = (Keys.Delete Or Keys.Shift)) Or (keyData = (Keys.Delete Or Keys.Control))) And bool_ = True Then
+            If ((keyData = Keys.Delete) Or (keyData = (Keys.Delete Or Keys.Shift)) Or (keyData = (Keys.Delete Or Keys.Control))) And anySelected = True Then
                 If dr.Row.Table.TableName = "SprKoef" Then
                     For iRows = 0 To bmgr.Count - 1
                         ' Column 0 is parsed as a ru-RU date. A single selected 2010 or 2011 row

@@ -56,10 +56,8 @@ Public Class CustDataGrid
                         End If
                     Next
                 End If
-                Dim DR_ As DialogResult
                 ' No is the default button, so pressing Enter on this prompt keeps the rows.
-                DR_ = MessageBox.Show("Удалить выделенные записи?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-                If DR_ = System.Windows.Forms.DialogResult.No Then Return True
+                If MessageBox.Show("Удалить выделенные записи?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.No Then Return True
             End If
             Return MyBase.ProcessDialogKey(keyData)
         Catch ex As Exception

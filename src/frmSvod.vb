@@ -419,14 +419,12 @@ Public Class frmSvod
 
     Private Sub MDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MDel.Click, BtnDel.Click
         Dim rDel As DataGridViewRow
-        Dim d As DialogResult
         rDel = dgDop.CurrentRow
         ' Only item rows (kn 1 to 20) outside chapters 12 and 14 can be deleted; No is the default
         ' answer.
         If rDel.Cells("kn").Value > 0 And rDel.Cells("kn").Value < 21 And rDel.Cells("Gl").Value <> 12 And rDel.Cells("Gl").Value <> 14 Then
-            d = MessageBox.Show("Удалить текущую строку начислений?", "Удаление", MessageBoxButtons.YesNo, _
-                                                  MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-            If d = DialogResult.Yes Then
+            If MessageBox.Show("Удалить текущую строку начислений?", "Удаление", MessageBoxButtons.YesNo, _
+                                                  MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                 ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
                 CType(rDel.DataBoundItem, DataRowView).Delete()
                 ' udal stops StrItog from restoring the old cell position after the row is gone.

@@ -17,7 +17,7 @@ Public Class CustDGV
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
         If keyData = Keys.Enter Then
             keyData = Keys.Tab
-            msg.WParam = CType(9, IntPtr)
+            msg.WParam = CType(Keys.Tab, IntPtr)
         End If
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function

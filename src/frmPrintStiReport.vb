@@ -6,7 +6,7 @@ Public Class frmPrintStiReport
     ''' Shows one of five report templates. "protokol" prints ds1 with the comparison template;
     ''' otherwise the template is chosen by the name of the first table in ds2.
     ''' </summary>
-    Sub ShowStiReport(ByVal ds1 As DataSet, ByVal no As String)
+    Sub ShowStiReport(ByVal ds1 As DataSet, ByVal name As String)
         Dim PB1 As Stimulsoft.Report.Components.StiText
         Dim ds2 As DataSet
         ' Other reports work on a copy, so the row deletions below never reach frmM.mdsSm.
@@ -29,7 +29,7 @@ Public Class frmPrintStiReport
         viewerConfig.SaveEnabled = True
 
 
-        If no = "protokol" Then
+        If name = "protokol" Then
             Dim Rp As StiReport = StiRepProt
             Rp.RegData(ds1)
             StiConfig.LoadLocalization("ru.xml")

@@ -238,8 +238,8 @@ Partial Public Class frmBook
         Dim mNode As TreeNode
         Dim mdtA As OleDbDataAdapter
         Dim MRw As DataRow
-        Dim x_shifr As Short
-        Dim x_part, x_nomer, x_razdel As Byte
+        Dim x_n_tab As Short
+        Dim x_part, x_nomer, x_shifr As Byte
         Dim kkey, txt As String
 
         If DgP.Visible = True Then
@@ -267,9 +267,9 @@ Partial Public Class frmBook
                     ' Keys are taken from the T leaf's ancestors. Path P2/H5/S3/O1/R2/T7 gives
                     ' part 2, shifr 5, nomer 3 and n_tab 7. OLE DB parameters are positional, so
                     ' the order counts, not the variable names.
-                    x_razdel = CByte(Mid(selNode.Parent.Parent.Parent.Parent.Tag, 2))
+                    x_shifr = CByte(Mid(selNode.Parent.Parent.Parent.Parent.Tag, 2))
                     x_nomer = CByte(Mid(selNode.Parent.Parent.Parent.Tag, 2))
-                    x_shifr = CShort(Mid(selNode.Tag, 2))
+                    x_n_tab = CShort(Mid(selNode.Tag, 2))
                     x_part = CByte(Mid(selNode.Parent.Parent.Parent.Parent.Parent.Tag, 2))
                     ' Replaces the adapter's command text. The same modaBB and its parameter list
                     ' serve every query on this form.
@@ -278,9 +278,9 @@ Partial Public Class frmBook
                     & "order by kod"
                     modaBB.SelectCommand.CommandText = strSQL
                     modaBB.SelectCommand.Parameters(0).Value = x_part
-                    modaBB.SelectCommand.Parameters(1).Value = x_razdel
+                    modaBB.SelectCommand.Parameters(1).Value = x_shifr
                     modaBB.SelectCommand.Parameters(2).Value = x_nomer
-                    modaBB.SelectCommand.Parameters(3).Value = x_shifr
+                    modaBB.SelectCommand.Parameters(3).Value = x_n_tab
                     modaBB.Fill(mdtBB)
                     RC.MSmNewR_Click(mdtBB, "")
                     DgBB.Visible = True
@@ -309,12 +309,12 @@ Partial Public Class frmBook
                     x_part = 1
                     ' A T node under B is an analog object of part I; its key is the shifr. Keys
                     ' must fit in a Byte (0 to 255), or the conversion throws.
-                    x_razdel = CShort(Mid(selNode.Tag, 2))
+                    x_shifr = CShort(Mid(selNode.Tag, 2))
                     strSQL = "Select part,shifr,nomer,n_tab,kod,Obosn,namer,Ed_izm,bVsego,Vsego " _
                     & "From obosn Where (part=?) and (shifr=?) order by nomer"
                     modaBB.SelectCommand.CommandText = strSQL
                     modaBB.SelectCommand.Parameters(0).Value = x_part
-                    modaBB.SelectCommand.Parameters(1).Value = x_razdel
+                    modaBB.SelectCommand.Parameters(1).Value = x_shifr
                     modaBB.Fill(mdtBB)
                     RC.MSmNewR_Click(mdtBB, "")
                     DgBB.Visible = True
@@ -329,7 +329,7 @@ Partial Public Class frmBook
                     mdtP.Clear()
                     ' The analog's price rows are found by its shifr (kod0) and the nomer (kod1)
                     ' of the first catalogue row just loaded.
-                    modaPA.SelectCommand.Parameters(0).Value = x_razdel
+                    modaPA.SelectCommand.Parameters(0).Value = x_shifr
                     modaPA.SelectCommand.Parameters(1).Value = DgBB.Item(2, DgBB.CurrentRow.Index).Value
                     modaPA.Fill(mdtP)
                     RC.MSmNewR_Click(mdtP, "")

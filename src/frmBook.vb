@@ -232,7 +232,6 @@ Partial Public Class frmBook
     Public Sub TreeIzm(ByVal selNode As System.Windows.Forms.TreeNode)
         Dim bx As BindingManagerBase
         Dim mTD As New System.Data.DataTable
-        Dim mLD As New System.Data.DataTable
         Dim mOZm As Boolean = False
         Dim lvt As ListViewItem
         Dim mNode As TreeNode

@@ -235,7 +235,7 @@ Partial Public Class frmBook
         Dim mOZm As Boolean = False
         Dim lvt As ListViewItem
         Dim mNode As TreeNode
-        Dim mdtA As OleDbDataAdapter
+        Dim odaTree As OleDbDataAdapter
         Dim MRw As DataRow
         Dim x_n_tab As Short
         Dim x_part, x_nomer, x_shifr As Byte
@@ -417,11 +417,11 @@ Partial Public Class frmBook
                 & " and razdel=" & CByte(Mid(selNode.Tag, 2)) _
                 & " group by n_tab,naim order by n_tab"
             End If
-            mdtA = New System.Data.OleDb.OleDbDataAdapter(strSQL, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
+            odaTree = New System.Data.OleDb.OleDbDataAdapter(strSQL, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
 
             Try
                 ' A failed query leaves mTD empty and the list is shown with no items.
-                mdtA.Fill(mTD)
+                odaTree.Fill(mTD)
 
             Catch ex As Exception
 

@@ -1045,7 +1045,7 @@ Partial Public Class frmBook
         Dim nN As Short
         Dim folder As String
         Dim nam_Ob As String
-        Dim newArrayItem As New TreeNode
+        Dim newLsNode As New TreeNode
 
         ds = New DataSet()
         If Mid(t_o, 1, 2) = "ЁЁ" Then
@@ -1071,7 +1071,7 @@ Partial Public Class frmBook
             folder = nNode.Parent.Parent.Parent.Text
         End If
         ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
-        newArrayItem.Text = t_text
+        newLsNode.Text = t_text
         nN = 1
         Try
             If itog_flag Then
@@ -1093,7 +1093,7 @@ Partial Public Class frmBook
         ' Two-digit sheet number, a slash, then the object. For example, t_ls "3" and nam_Ob "12"
         ' give "03/12".
         newRow.Item("Nomer") = Format((Val(t_ls)), "00") & "/" & nam_Ob
-        newRow.Item("Naim") = newArrayItem.Text
+        newRow.Item("Naim") = newLsNode.Text
         newRow.Item("Vid") = 0
         newRow.Item("S1") = 0
         newRow.Item("S2") = 0
@@ -1102,23 +1102,23 @@ Partial Public Class frmBook
         newRow.Item("R") = Val(Mid(nGur, 5))
         newRow.Item("G") = Val(Mid(nGur, 1, 4))
         NewDs.Tables(0).Rows.Add(newRow)
-        newArrayItem.Tag = "L" & nN.ToString()
+        newLsNode.Tag = "L" & nN.ToString()
         If itog_flag Then
-            newArrayItem.ImageIndex = 2
-            newArrayItem.SelectedImageIndex = 5
+            newLsNode.ImageIndex = 2
+            newLsNode.SelectedImageIndex = 5
             If nNode.Tag = "P" Then
-                nNode.Nodes.Add(newArrayItem)
+                nNode.Nodes.Add(newLsNode)
             ElseIf nNode.Parent.Tag = "P" Then
-                nNode.Parent.Nodes.Add(newArrayItem)
+                nNode.Parent.Nodes.Add(newLsNode)
             ElseIf nNode.Parent.Parent.Tag = "P" Then
-                nNode.Parent.Parent.Nodes.Add(newArrayItem)
+                nNode.Parent.Parent.Nodes.Add(newLsNode)
             Else
-                nNode.Parent.Parent.Parent.Nodes.Add(newArrayItem)
+                nNode.Parent.Parent.Parent.Nodes.Add(newLsNode)
             End If
         Else
-            newArrayItem.ImageIndex = 3
-            newArrayItem.SelectedImageIndex = 10
-            newObNode.Nodes.Add(newArrayItem)
+            newLsNode.ImageIndex = 3
+            newLsNode.SelectedImageIndex = 10
+            newObNode.Nodes.Add(newLsNode)
         End If
         Dim j As Integer
         Dim nR As Byte
@@ -1240,7 +1240,7 @@ Partial Public Class frmBook
         wSu = NewDs.Tables("sm").Compute("Sum(S2)", "m<>6")
         NewDs.Tables(0).Rows(0).Item("S2") = IIf(wSu.ToString() <> "", wSu.ToString(), 0)
         newRow.Item("S2") = IIf(wSu.ToString() <> "", wSu.ToString(), 0)
-        newRow.Item("Naim") = newArrayItem.Text
+        newRow.Item("Naim") = newLsNode.Text
         newRow.Item("Nomm") = Format((Val(t_ls)), "00") & "/" & nam_Ob
         newRow.Item("R") = Val(Mid(nGur, 5))
         newRow.Item("G") = Val(Mid(nGur, 1, 4))

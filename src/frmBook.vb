@@ -1038,7 +1038,7 @@ Partial Public Class frmBook
     ''' </summary>
     Private Sub Create_LS(ByVal t_text As String, ByVal t_o As String, ByVal t_ls As String)
         Dim newRow As DataRow
-        Dim orgRow As DataRowView
+        Dim vRow As DataRowView
         Dim NewDs, ds As DataSet
         Dim vDv, ivDv As DataView
         Dim itog_flag As Boolean
@@ -1138,87 +1138,87 @@ Partial Public Class frmBook
             For ik = 0 To vDv.Count - 1
                 If vDv(ik)("kod3") = 0 Or kod_raz <> vDv(ik)("kod2") Then
                     If Not razd_flag Then
-                        orgRow = ivDv.AddNew
-                        orgRow.BeginEdit()
-                        orgRow("m") = 1
-                        orgRow("R") = nR
-                        orgRow("nom") = j
+                        vRow = ivDv.AddNew
+                        vRow.BeginEdit()
+                        vRow("m") = 1
+                        vRow("R") = nR
+                        vRow("nom") = j
                         j += 1
-                        orgRow("p") = Mid(vDv(ik - 1)("obosn"), 1, 9) & "01"
-                        orgRow("n") = vDv(ik - 1)("o_name")
-                        orgRow("k") = vDv(ik - 1)("objem")
-                        orgRow("izm") = vDv(ik - 1)("ed_izm")
-                        orgRow("e1") = vDv(ik - 1)("e_bVsego")
-                        orgRow("e2") = vDv(ik - 1)("e_Vsego")
-                        orgRow("s1") = CLng(Math.Round(vDv(ik - 1)("e_bVsego") * vDv(ik - 1)("objem"), 0))
-                        orgRow("s2") = CLng(Math.Round(vDv(ik - 1)("e_Vsego") * vDv(ik - 1)("objem"), 0))
-                        orgRow.EndEdit()
+                        vRow("p") = Mid(vDv(ik - 1)("obosn"), 1, 9) & "01"
+                        vRow("n") = vDv(ik - 1)("o_name")
+                        vRow("k") = vDv(ik - 1)("objem")
+                        vRow("izm") = vDv(ik - 1)("ed_izm")
+                        vRow("e1") = vDv(ik - 1)("e_bVsego")
+                        vRow("e2") = vDv(ik - 1)("e_Vsego")
+                        vRow("s1") = CLng(Math.Round(vDv(ik - 1)("e_bVsego") * vDv(ik - 1)("objem"), 0))
+                        vRow("s2") = CLng(Math.Round(vDv(ik - 1)("e_Vsego") * vDv(ik - 1)("objem"), 0))
+                        vRow.EndEdit()
                         razd_flag = True
                     End If
                     kod_raz = vDv(ik)("kod2")
                     nR += 1
-                    orgRow = ivDv.AddNew
-                    orgRow.BeginEdit()
-                    orgRow("m") = 6
-                    orgRow("R") = nR
-                    orgRow("p") = "Раздел №" & nR
-                    orgRow("n") = vDv(ik)("o_name")
-                    orgRow("izm") = ""
-                    orgRow.EndEdit()
+                    vRow = ivDv.AddNew
+                    vRow.BeginEdit()
+                    vRow("m") = 6
+                    vRow("R") = nR
+                    vRow("p") = "Раздел №" & nR
+                    vRow("n") = vDv(ik)("o_name")
+                    vRow("izm") = ""
+                    vRow.EndEdit()
                     razd_flag = False
                     If vDv(ik)("kod3") <> 0 Then
-                        orgRow = ivDv.AddNew
-                        orgRow.BeginEdit()
-                        orgRow("m") = 1
-                        orgRow("R") = nR
-                        orgRow("nom") = j
+                        vRow = ivDv.AddNew
+                        vRow.BeginEdit()
+                        vRow("m") = 1
+                        vRow("R") = nR
+                        vRow("nom") = j
                         j += 1
-                        orgRow("p") = vDv(ik)("obosn")
-                        orgRow("n") = vDv(ik)("o_name")
-                        orgRow("k") = vDv(ik)("objem")
-                        orgRow("izm") = vDv(ik)("ed_izm")
-                        orgRow("e1") = vDv(ik)("e_bVsego")
-                        orgRow("e2") = vDv(ik)("e_Vsego")
-                        orgRow("s1") = CLng(Math.Round(vDv(ik)("e_bVsego") * vDv(ik)("objem"), 0))
-                        orgRow("s2") = CLng(Math.Round(vDv(ik)("e_Vsego") * vDv(ik)("objem"), 0))
-                        orgRow.EndEdit()
+                        vRow("p") = vDv(ik)("obosn")
+                        vRow("n") = vDv(ik)("o_name")
+                        vRow("k") = vDv(ik)("objem")
+                        vRow("izm") = vDv(ik)("ed_izm")
+                        vRow("e1") = vDv(ik)("e_bVsego")
+                        vRow("e2") = vDv(ik)("e_Vsego")
+                        vRow("s1") = CLng(Math.Round(vDv(ik)("e_bVsego") * vDv(ik)("objem"), 0))
+                        vRow("s2") = CLng(Math.Round(vDv(ik)("e_Vsego") * vDv(ik)("objem"), 0))
+                        vRow.EndEdit()
                         razd_flag = True
                     End If
                 Else
-                    orgRow = ivDv.AddNew
-                    orgRow.BeginEdit()
-                    orgRow("m") = 1
-                    orgRow("R") = nR
-                    orgRow("nom") = j
+                    vRow = ivDv.AddNew
+                    vRow.BeginEdit()
+                    vRow("m") = 1
+                    vRow("R") = nR
+                    vRow("nom") = j
                     j += 1
-                    orgRow("p") = vDv(ik)("obosn")
-                    orgRow("n") = vDv(ik)("o_name")
-                    orgRow("k") = vDv(ik)("objem")
-                    orgRow("izm") = vDv(ik)("ed_izm")
-                    orgRow("e1") = vDv(ik)("e_bVsego")
-                    orgRow("e2") = vDv(ik)("e_Vsego")
-                    orgRow("s1") = CLng(Math.Round(vDv(ik)("e_bVsego") * vDv(ik)("objem"), 0))
-                    orgRow("s2") = CLng(Math.Round(vDv(ik)("e_Vsego") * vDv(ik)("objem"), 0))
-                    orgRow.EndEdit()
+                    vRow("p") = vDv(ik)("obosn")
+                    vRow("n") = vDv(ik)("o_name")
+                    vRow("k") = vDv(ik)("objem")
+                    vRow("izm") = vDv(ik)("ed_izm")
+                    vRow("e1") = vDv(ik)("e_bVsego")
+                    vRow("e2") = vDv(ik)("e_Vsego")
+                    vRow("s1") = CLng(Math.Round(vDv(ik)("e_bVsego") * vDv(ik)("objem"), 0))
+                    vRow("s2") = CLng(Math.Round(vDv(ik)("e_Vsego") * vDv(ik)("objem"), 0))
+                    vRow.EndEdit()
                     razd_flag = True
                 End If
             Next ik
             If Not razd_flag Then
-                orgRow = ivDv.AddNew
-                orgRow.BeginEdit()
-                orgRow("m") = 1
-                orgRow("R") = nR
-                orgRow("nom") = j
+                vRow = ivDv.AddNew
+                vRow.BeginEdit()
+                vRow("m") = 1
+                vRow("R") = nR
+                vRow("nom") = j
                 j += 1
-                orgRow("p") = Mid(vDv(vDv.Count - 1)("obosn"), 1, 9) & "01"
-                orgRow("n") = vDv(vDv.Count - 1)("o_name")
-                orgRow("k") = vDv(vDv.Count - 1)("objem")
-                orgRow("izm") = vDv(vDv.Count - 1)("ed_izm")
-                orgRow("e1") = vDv(vDv.Count - 1)("e_bVsego")
-                orgRow("e2") = vDv(vDv.Count - 1)("e_Vsego")
-                orgRow("s1") = CLng(Math.Round(vDv(vDv.Count - 1)("e_bVsego") * vDv(vDv.Count - 1)("objem"), 0))
-                orgRow("s2") = CLng(Math.Round(vDv(vDv.Count - 1)("e_Vsego") * vDv(vDv.Count - 1)("objem"), 0))
-                orgRow.EndEdit()
+                vRow("p") = Mid(vDv(vDv.Count - 1)("obosn"), 1, 9) & "01"
+                vRow("n") = vDv(vDv.Count - 1)("o_name")
+                vRow("k") = vDv(vDv.Count - 1)("objem")
+                vRow("izm") = vDv(vDv.Count - 1)("ed_izm")
+                vRow("e1") = vDv(vDv.Count - 1)("e_bVsego")
+                vRow("e2") = vDv(vDv.Count - 1)("e_Vsego")
+                vRow("s1") = CLng(Math.Round(vDv(vDv.Count - 1)("e_bVsego") * vDv(vDv.Count - 1)("objem"), 0))
+                vRow("s2") = CLng(Math.Round(vDv(vDv.Count - 1)("e_Vsego") * vDv(vDv.Count - 1)("objem"), 0))
+                vRow.EndEdit()
             End If
         End If
         newRow = ds.Tables(0).NewRow()

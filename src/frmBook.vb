@@ -1041,7 +1041,7 @@ Partial Public Class frmBook
         Dim vRow As DataRowView
         Dim NewDs, ds As DataSet
         Dim vDv, ivDv As DataView
-        Dim itog_flag As Boolean
+        Dim standalone As Boolean
         Dim nN As Short
         Dim folder As String
         Dim nam_Ob As String
@@ -1050,10 +1050,10 @@ Partial Public Class frmBook
         ds = New DataSet()
         If Mid(t_o, 1, 2) = "ЁЁ" Then
             nam_Ob = Mid(t_o, 3)
-            itog_flag = False
+            standalone = False
         Else
             nam_Ob = t_o
-            itog_flag = True
+            standalone = True
         End If
 
         ' The folder is the first node, at most three levels above the selection in frmM.TreeDB,
@@ -1074,7 +1074,7 @@ Partial Public Class frmBook
         newLsNode.Text = t_text
         nN = 1
         Try
-            If itog_flag Then
+            If standalone Then
                 ' Takes the first unused number. With 1.0 and 2.0 present, the new file is 3.0.
                 While System.IO.File.Exists(smPath & "\" & folder & "\" & nN.ToString() & ".0")
                     nN += 1
@@ -1103,7 +1103,7 @@ Partial Public Class frmBook
         newRow.Item("G") = Val(Mid(nGur, 1, 4))
         NewDs.Tables(0).Rows.Add(newRow)
         newLsNode.Tag = "L" & nN.ToString()
-        If itog_flag Then
+        If standalone Then
             newLsNode.ImageIndex = 2
             newLsNode.SelectedImageIndex = 5
             If nNode.Tag = "P" Then
@@ -1224,7 +1224,7 @@ Partial Public Class frmBook
         newRow = ds.Tables(0).NewRow()
         newRow.Item("Folder") = folder
         newRow.Item("Nomer") = nN
-        If itog_flag Then
+        If standalone Then
             newRow.Item("Ext") = 0
             newRow.Item("Tip") = 0
         Else
@@ -1248,7 +1248,7 @@ Partial Public Class frmBook
         WriteXmlFile(ds, smPath & "\" & folder & "\info.x")
         ' Rows are accepted before saving, so the file holds no pending changes.
         NewDs.AcceptChanges()
-        If itog_flag Then
+        If standalone Then
             WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN.ToString() & ".0")
         Else
             WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN.ToString() & "." & nam_Ob)

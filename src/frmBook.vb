@@ -1277,7 +1277,7 @@ Partial Public Class frmBook
             ' it.
             newObNode = New System.Windows.Forms.TreeNode()
             Dim X_nLs, nI As Short
-            Dim nN50 As Short
+            Dim nOb As Short
             Dim nNode As TreeNode = frmM.TreeDB.SelectedNode
             Dim ts As TreeNode = TreeBB.SelectedNode
             ds.ReadXmlSchema(sPath & "\dsFol.xsd")
@@ -1294,17 +1294,17 @@ Partial Public Class frmBook
             ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
             ' Object files are numbered from the object code upward. The first number no "n.O*"
             ' (an object, or one in a стройка) holds wins, and t_ob must be numeric.
-            nN50 = CShort(t_ob)
+            nOb = CShort(t_ob)
             Try
-                While Dir$(smPath & "\" & folder & "\" & nN50.ToString() & ".O*") <> ""
-                    nN50 += 1
+                While Dir$(smPath & "\" & folder & "\" & nOb.ToString() & ".O*") <> ""
+                    nOb += 1
                 End While
             Catch ex As Exception
                 MessageBox.Show(ex.ToString())
             End Try
             newRow = ds.Tables(0).NewRow()
             newRow.Item("Folder") = folder
-            newRow.Item("Nomer") = nN50
+            newRow.Item("Nomer") = nOb
             newRow.Item("Ext") = 0
             newRow.Item("Tip") = 1
             newRow.Item("Vid") = 0
@@ -1315,7 +1315,7 @@ Partial Public Class frmBook
             ds.Tables(0).Rows.Add(newRow)
             WriteXmlFile(ds, smPath & "\" & folder & "\info.x")
             ds.Clear()
-            newObNode.Tag = "O" & nN50.ToString()
+            newObNode.Tag = "O" & nOb.ToString()
             newObNode.Text = ts.Text
             newObNode.ImageIndex = 1
             newObNode.SelectedImageIndex = 9
@@ -1327,7 +1327,7 @@ Partial Public Class frmBook
                 modaPA.SelectCommand.Parameters(1).Value = vDv(nI)("nomer")
                 modaPA.Fill(mdtP)
                 RC.MSmNewR_Click(mdtP, "")
-                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & nN50, CStr(vDv(nI)("nomer"))) ' slip: the sheets belong to object nN50 (t_ob when that number is free)
+                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & nOb, CStr(vDv(nI)("nomer"))) ' slip: the sheets belong to object nOb (t_ob when that number is free)
                 pBar.PerformStep()
             Next nI
             If nNode.Tag = "P" Then
@@ -1366,7 +1366,7 @@ Partial Public Class frmBook
             ReadXmlFile(ds, smPath & "\" & folder & "\info.x")
             Dim ivDv As New DataView(ds.Tables(0))
             ' Selects the local estimates of this object only.
-            ivDv.RowFilter = "Tip=2 and Ext=" & nN50
+            ivDv.RowFilter = "Tip=2 and Ext=" & nOb
             nI = 1
             For X_nLs = 0 To ivDv.Count - 1
                 newRow = NewDs.Tables("OsmStroki").NewRow()
@@ -1390,7 +1390,7 @@ Partial Public Class frmBook
                 newRow.Item("Tip") = ivDv(X_nLs)("Tip")
                 NewDs.Tables("OsmStroki").Rows.Add(newRow)
             Next X_nLs
-            WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nN50.ToString() & ".O")
+            WriteXmlFile(NewDs, smPath & "\" & folder & "\" & nOb.ToString() & ".O")
             pBar.Visible = False
         End If
     End Sub

@@ -1092,7 +1092,7 @@ Partial Public Class frmBook
         newRow = NewDs.Tables(0).NewRow()
         ' Two-digit sheet number, a slash, then the object. For example, t_ls "3" and nam_Ob "12"
         ' give "03/12".
-        newRow.Item("Nomer") = Format((Val(t_ls)), "00") & "/" & nam_Ob
+        newRow.Item("Nomer") = Format(Val(t_ls), "00") & "/" & nam_Ob
         newRow.Item("Naim") = newLsNode.Text
         newRow.Item("Vid") = 0
         newRow.Item("S1") = 0
@@ -1241,7 +1241,7 @@ Partial Public Class frmBook
         NewDs.Tables(0).Rows(0).Item("S2") = IIf(wSu.ToString() <> "", wSu.ToString(), 0)
         newRow.Item("S2") = IIf(wSu.ToString() <> "", wSu.ToString(), 0)
         newRow.Item("Naim") = newLsNode.Text
-        newRow.Item("Nomm") = Format((Val(t_ls)), "00") & "/" & nam_Ob
+        newRow.Item("Nomm") = Format(Val(t_ls), "00") & "/" & nam_Ob
         newRow.Item("R") = Val(Mid(nGur, 5))
         newRow.Item("G") = Val(Mid(nGur, 1, 4))
         ds.Tables(0).Rows.Add(newRow)

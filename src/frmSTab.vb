@@ -34,7 +34,7 @@ Public Class frmSTab
 
         ' Set before DataSource so only the designer columns show, matched by DataPropertyName.
         dgSvod.AutoGenerateColumns = False
-        dgSvod.DataSource = (dt1)
+        dgSvod.DataSource = dt1
 
         dgSvod.ColumnHeadersDefaultCellStyle.Font = New Font(dgSvod.DefaultCellStyle.Font.Name, dgSvod.DefaultCellStyle.Font.Size, FontStyle.Bold)
         dgSvod.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

@@ -20,11 +20,11 @@ Public Class frmSTab
         ' row. Rows whose Vsego is not above zero are left out.
         sql1 = "Select '1.' & format(kod0,'000') & format(kod1,'00') & format(kod2,'00') & format(kod3,'00') as sh,o_name,edizm,objem,e_bVsego,e_Vsego,bVsego,Vsego,round(bVsego_P,2) as bVsego_P,round(Vsego_P,2) as Vsego_P,round(bVsego_M,2) as bVsego_M,round(Vsego_M,2) as Vsego_M,prim as namer From analogi_svod Where Vsego>0 and kod0=" & k & " Order by kod1,kod2,kod3"
 
-        Dim cn1 As OleDbDataAdapter
-        cn1 = New OleDbDataAdapter(sql1, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
+        Dim da As OleDbDataAdapter
+        da = New OleDbDataAdapter(sql1, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
 
         Try
-            cn1.Fill(dt1)
+            da.Fill(dt1)
             RC.MSmNewR_Click(dt1, "")
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -61,10 +61,10 @@ Public Class frmSrav
         Dim Nm As String
         Dim i, j As Integer
         Dim da As OleDb.OleDbDataAdapter
-        Dim sqlstr, slct As String
+        Dim sqlstr, sectionName As String
         Dim col As DataColumn
 
-        slct = ""
+        sectionName = ""
         pBar.Visible = True
         pBar.Minimum = 1
         pBar.Step = 1
@@ -132,15 +132,15 @@ Public Class frmSrav
                 ' An m=6 row only sets the name prefix for the rows sorted after it. The prefix is
                 ' not reset between files.
                 If dvLinks(j)("m") = 6 Then
-                    slct = dvLinks(j)("n")
+                    sectionName = dvLinks(j)("n")
                 ElseIf dvLinks(j)("m") <> 1 Then
                     drN = dvStr.AddNew
                     drN("L") = dsSm.Tables(0).Rows(0)("Nomer")
                     drN("R") = dvLinks(j)("R")
                     drN("nom") = dvLinks(j)("nom")
                     drN("sh") = dvLinks(j)("p")
-                    If slct <> dvLinks(j)("n") Then
-                        drN("o_name") = slct & " " & dvLinks(j)("n")
+                    If sectionName <> dvLinks(j)("n") Then
+                        drN("o_name") = sectionName & " " & dvLinks(j)("n")
                     Else
                         drN("o_name") = dvLinks(j)("n")
                     End If
@@ -167,8 +167,8 @@ Public Class frmSrav
                         drN("R") = dvLinks(j)("R")
                         drN("nom") = dvLinks(j)("nom")
                         drN("sh") = dvLinks(j)("p")
-                        If slct <> dvLinks(j)("n") Then
-                            drN("o_name") = slct & " " & dvLinks(j)("n")
+                        If sectionName <> dvLinks(j)("n") Then
+                            drN("o_name") = sectionName & " " & dvLinks(j)("n")
                         Else
                             drN("o_name") = dvLinks(j)("n")
                         End If

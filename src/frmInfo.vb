@@ -2,8 +2,6 @@ Imports System.Data
 Imports System.Data.OleDb
 
 Public Class frmInfo
-    Dim dt As New DataTable("analo")
-    Dim dtP As New DataTable("analP")
     Private Sub frmInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sh, sh_m As Int16
         Dim dt As New DataTable("analo")

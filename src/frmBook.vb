@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Data.OleDb
 Partial Public Class frmBook
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,3 @@
-Imports System.Data.OleDb
-Imports Stimulsoft.Report
-
 Public Class frmFiltr
     Dim dtF As New DataTable("filtr")
     ''' <summary>

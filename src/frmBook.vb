@@ -746,7 +746,7 @@ Partial Public Class frmBook
                 End If
                 Dim ik As Short
                 If DgP.Visible Then
-                    Dim vDv, vRDv As DataView
+                    Dim vDv As DataView
                     sam = True
                     If Not DgP.DataSource Is Nothing Then
                         vDv = DgP.DataSource
@@ -756,22 +756,21 @@ Partial Public Class frmBook
                         ' existing section, with item numbers continuing after the highest
                         ' existing nom.
                         If vDv.Count > 0 Then
-                            vRDv = vV
-                            ' vRDv is the same view as vV, the estimate grid's source. Its sort is
+                            ' vV is the estimate grid's source. Its sort is
                             ' changed twice here to read the highest R and the highest nom, and is
                             ' restored to "R,nom" below.
-                            vRDv.Sort = "R DESC"
-                            nR = vRDv(0)("R")
-                            vRDv.Sort = "nom DESC"
+                            vV.Sort = "R DESC"
+                            nR = vV(0)("R")
+                            vV.Sort = "nom DESC"
                             ' Section rows (m = 6) carry no nom. If every row is a section,
                             ' numbering starts at 1. vV must hold at least one row, or the indexer
                             ' throws.
-                            If IsDBNull(vRDv(0)("nom")) Then
+                            If IsDBNull(vV(0)("nom")) Then
                                 nP = 1
                             Else
-                                nP = vRDv(0)("nom") + 1
+                                nP = vV(0)("nom") + 1
                             End If
-                            vRDv.Sort = "R,nom"
+                            vV.Sort = "R,nom"
                             Dim itog_flag As Boolean
                             ' 101 never equals a kod2 value (written as two digits in obosn), so
                             ' the first checked row always opens a section.

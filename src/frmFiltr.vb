@@ -464,16 +464,16 @@ Public Class frmFiltr
                 ' each header above its positions.
                 dS.Sort = "R,nom"
 
-                ' This local k3 hides the field k3. It holds the kod2 of the open section.
+                ' kod_raz holds the kod2 of the open section.
                 ' Starting at 101 makes the first selected row open a section unless its kod2 is
                 ' 101.
-                Dim k3 As Int32 = 101
+                Dim kod_raz As Int32 = 101
                 first = True
                 For j = 0 To dvSel.Count - 1
 
                     sam = True 'автоброс расценок отключен!
                     'при yсловии смены раздела или подраздела создаем новую строку с заголовком раздела
-                    If dvSel.Item(j).Item("kod3") = 0 Or k3 <> dvSel.Item(j).Item("kod2") Then
+                    If dvSel.Item(j).Item("kod3") = 0 Or kod_raz <> dvSel.Item(j).Item("kod2") Then
 
                         ' first is False only after a header opened by a chapter total with no
                         ' position added yet. That total then becomes the section's single
@@ -500,7 +500,7 @@ Public Class frmFiltr
                             first = True
                         End If
 
-                        k3 = dvSel.Item(j).Item("kod2") : ind = ind + 1
+                        kod_raz = dvSel.Item(j).Item("kod2") : ind = ind + 1
                         dR = dS.AddNew
                         dR.BeginEdit()
                         dR.Item("m") = 6

@@ -386,7 +386,7 @@ Public Class frmFiltr
         Dim first As Boolean
 
         'запоминаем начальную сортировку DgvS
-        Dim str As String = dvS.Sort
+        Dim oldSort As String = dvS.Sort
 
         'подсчитываем количество выбранных пунктов ведомости
         Dim F As Short = 1
@@ -396,7 +396,7 @@ Public Class frmFiltr
             ' miss the last click.
             DgvS.EndEdit()
             dtF.AcceptChanges()
-            ' dvSel is the grid's own view, so its filter and sort show on screen until str is put
+            ' dvSel is the grid's own view, so its filter and sort show on screen until oldSort is put
             ' back, on the early exit as well.
             dvSel = DgvS.DataSource
             dvSel.RowFilter = "v<>0"
@@ -404,7 +404,7 @@ Public Class frmFiltr
             ' F is one more than the number of ticked rows, so F > 1 means something is ticked.
             If Not frmM.dgvLsm.Visible And F > 1 Then
                 MessageBox.Show("Для вставки позиций откройте смету!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                dvSel.RowFilter = "" : dvSel.Sort = str
+                dvSel.RowFilter = "" : dvSel.Sort = oldSort
                 Exit Sub
             End If
 
@@ -589,7 +589,7 @@ Public Class frmFiltr
             End If
 
             'выводим оригинальную сортировку dvS
-            dvSel.RowFilter = "" : dvSel.Sort = str
+            dvSel.RowFilter = "" : dvSel.Sort = oldSort
         End If
 
         ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind

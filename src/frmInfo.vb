@@ -6,7 +6,7 @@ Public Class frmInfo
         Dim dt As New DataTable("analo")
         Dim dtP As New DataTable("analP")
         Dim dv As DataView
-        Dim ksort As Boolean = False
+        Dim workComplex As Boolean = False
         Dim da As OleDbDataAdapter
         Dim SelectCom As String
         Dim sm As String = ""
@@ -17,7 +17,7 @@ Public Class frmInfo
             ' A value of 2 in column 0 marks a work complex. Its nomer and n_tab come from columns
             ' 2 and 3, and only its text description is shown.
             If frmBB.DgBB(0, frmBB.DgBB.CurrentRow.Index).Value = 2 Then
-                ksort = True
+                workComplex = True
                 sh_m = frmBB.DgBB(2, frmBB.DgBB.CurrentRow.Index).Value
                 sh = frmBB.DgBB(3, frmBB.DgBB.CurrentRow.Index).Value
             Else
@@ -30,7 +30,7 @@ Public Class frmInfo
             LOpisD.Visible = True
         End If
 
-        If Not ksort Then
+        If Not workComplex Then
 
             SelectCom = "Select aa.m_opis,aa.m,aa.objem,aa.objem_podz,aa.plos,aa.etazh,aa.h_etazh,ao.npp,ao.n_opis,ao.opis,aa.naim From analogi aa Left Join analogi_opis ao On  aa.kod0=ao.kod0 Where part=0 and aa.kod0=" & sh & " Order by ao.npp"
             da = New OleDbDataAdapter(SelectCom, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
@@ -119,7 +119,7 @@ Public Class frmInfo
             dsKart.Tables.Add(dt)
             dsKart.Tables.Add(dtP)
             
-        Else 'ksort
+        Else 'workComplex
             SelectCom = "Select opis From u_opis Where nomer=" & sh_m & " and n_tab=" & sh
             da = New OleDbDataAdapter(SelectCom, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mbPath)
             Try

@@ -71,38 +71,38 @@ Public Class frmInfo
             If Not IsDBNull(dv(0).Item("npp")) Then
 
 
-                Dim dg1 As New DataGridTableStyle
-                Dim cTs As FormattableTextBoxColumn
+                Dim mTS As New DataGridTableStyle
+                Dim tColumn As FormattableTextBoxColumn
                 ' This must equal dt's TableName "analo", or the DataGrid ignores the style and
                 ' the SizeChanged lookup finds nothing.
-                dg1.MappingName = "analo"
+                mTS.MappingName = "analo"
 
-                cTs = New FormattableTextBoxColumn
-                cTs.MappingName = "npp"
-                cTs.HeaderText = "№"
-                cTs.Width = 20
-                AddHandler cTs.SetCellFormat, AddressOf FormatGridRow
-                dg1.GridColumnStyles.Add(cTs)
+                tColumn = New FormattableTextBoxColumn
+                tColumn.MappingName = "npp"
+                tColumn.HeaderText = "№"
+                tColumn.Width = 20
+                AddHandler tColumn.SetCellFormat, AddressOf FormatGridRow
+                mTS.GridColumnStyles.Add(tColumn)
 
-                cTs = New FormattableTextBoxColumn
-                cTs.MappingName = "n_opis"
-                cTs.HeaderText = "Конструктивный элемент"
-                cTs.Width = 170
-                AddHandler cTs.SetCellFormat, AddressOf FormatGridRow
-                dg1.GridColumnStyles.Add(cTs)
+                tColumn = New FormattableTextBoxColumn
+                tColumn.MappingName = "n_opis"
+                tColumn.HeaderText = "Конструктивный элемент"
+                tColumn.Width = 170
+                AddHandler tColumn.SetCellFormat, AddressOf FormatGridRow
+                mTS.GridColumnStyles.Add(tColumn)
 
-                cTs = New FormattableTextBoxColumn
-                cTs.MappingName = "opis"
-                cTs.HeaderText = "Описание"
-                cTs.Width = 370
-                cTs.TextBox.ScrollBars = ScrollBars.Vertical
-                AddHandler cTs.SetCellFormat, AddressOf FormatGridRow
-                dg1.GridColumnStyles.Add(cTs)
+                tColumn = New FormattableTextBoxColumn
+                tColumn.MappingName = "opis"
+                tColumn.HeaderText = "Описание"
+                tColumn.Width = 370
+                tColumn.TextBox.ScrollBars = ScrollBars.Vertical
+                AddHandler tColumn.SetCellFormat, AddressOf FormatGridRow
+                mTS.GridColumnStyles.Add(tColumn)
 
-                dg1.HeaderForeColor = Color.SteelBlue
-                dg1.PreferredRowHeight = 35
-                dg1.HeaderFont = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold)
-                dg.TableStyles.Add(dg1)
+                mTS.HeaderForeColor = Color.SteelBlue
+                mTS.PreferredRowHeight = 35
+                mTS.HeaderFont = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold)
+                dg.TableStyles.Add(mTS)
                 ' The opis column takes the width left over by the grid. dg_SizeChanged applies
                 ' the same 245 offset, so change both together.
                 dg.TableStyles("analo").GridColumnStyles("opis").Width = dg.Width - 245

@@ -1,5 +1,3 @@
-Imports Stimulsoft.Report
-Imports Microsoft.VisualBasic.FileIO
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

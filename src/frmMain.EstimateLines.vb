@@ -1,8 +1,4 @@
 Imports System.Data.OleDb
-Imports System.Data.Odbc
-Imports System.Security.Cryptography
-Imports Stimulsoft.Report
-Imports Microsoft.VisualBasic.Interaction
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

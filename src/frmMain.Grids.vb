@@ -1,11 +1,3 @@
-Imports Stimulsoft.Report.Dialogs
-Imports Stimulsoft.Report
-Imports Stimulsoft.Report.Components
-Imports Stimulsoft.Report.Export
-Imports System.Runtime.InteropServices
-Imports System.Data.Sql
-Imports System.Data.SqlClient
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -1,6 +1,4 @@
 Imports System.ComponentModel
-Imports System.Globalization
-Imports System.Resources
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

@@ -1,10 +1,6 @@
 Option Explicit On 
 
-Imports System.Xml.XPath
 Imports System.IO
-
-Imports Stimulsoft.Report
-Imports Stimulsoft.Base
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

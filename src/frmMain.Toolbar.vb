@@ -1,7 +1,3 @@
-Imports WindowsApplication2.modMain
-Imports WindowsApplication2.modPublicVar
-Imports WindowsApplication2.modGetFromDB
-
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

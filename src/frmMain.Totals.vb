@@ -1,7 +1,3 @@
-Imports System.Data
-Imports Stimulsoft.Base.Licensing
-Imports Stimulsoft.Report
-Imports Stimulsoft.Base
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 

@@ -25,10 +25,10 @@ Partial Public Class frmMain
         Dim SmOrLs As String = CStr(selnode.Parent.Tag)
         Dim nameNode As String
 
-        If (CStr(Mid(SmOrLs, 1, 1)) = "P") Then
-            nameNode = CStr(selnode.Parent.Text)
+        If (Mid(SmOrLs, 1, 1) = "P") Then
+            nameNode = selnode.Parent.Text
         Else
-            nameNode = CStr(selnode.Parent.Parent.Text)
+            nameNode = selnode.Parent.Parent.Text
         End If
         mdsSm.AcceptChanges()
         DgSmeta.Focus()
@@ -61,7 +61,7 @@ m1:
                     ' The number goes up until "<n>.0" is free. A Short past 32767 overflows and
                     ' lands in the Catch below.
                     Do While (File.Exists(smPath & "\" & nameNode & "\" & nom2.ToString & ".0"))
-                        nom2 += CShort(1)
+                        nom2 += 1S
                     Loop
 
                     File.Move(smPath & "\" & nameNode & "\" & nomNode.ToString & "." & Mid(CStr(selnode.Tag), 2), smPath & "\" & nameNode & "\" & nom2.ToString & ".0")
@@ -112,7 +112,7 @@ m1:
                     ' The free number is searched among this estimate's files "<n>.<estimate>",
                     ' not among "<n>.0".
                     Do While (File.Exists(smPath & "\" & nameNode & "\" & nom2.ToString & "." & Mid(CStr(selnode.Tag), 2)))
-                        nom2 += CShort(1)
+                        nom2 += 1S
                     Loop
                     File.Move(smPath & "\" & nameNode & "\" & nomNode.ToString & ".0", smPath & "\" & nameNode & "\" & nom2.ToString & "." & Mid(CStr(selnode.Tag), 2))
                 Catch ex As Exception
@@ -141,7 +141,7 @@ m1:
         ' none. That value goes to R in both the index and the estimate header.
         Dim nGur0 As Short = CShort(Val(Mid(nGur, 5)))
 
-        If CStr(Mid(SmOrLs, 1, 1)) = "P" Then
+        If Mid(SmOrLs, 1, 1) = "P" Then
             ' Tip=1 is an estimate directly under the project and Tip=3 one inside a section. The
             ' matching index row must exist, because dvView1(0) is read unconditionally.
             dvView1.RowFilter = "Tip=1 and Nomer=" & Mid(CStr(selnode.Tag), 2)
@@ -160,7 +160,7 @@ m1:
         mdsSm.AcceptChanges()
 
         'сохраняем файл сметы
-        If CStr(Mid(SmOrLs, 1, 1)) = "P" Then
+        If Mid(SmOrLs, 1, 1) = "P" Then
             WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O")
         Else
             ' An estimate inside a section is stored as "<n>.O<section number>".
@@ -174,7 +174,7 @@ m1:
 
         'перечитывание в TreeView
         Dim isExp As Boolean = TreeDB.SelectedNode.IsExpanded
-        If CStr(Mid(SmOrLs, 1, 1)) <> "P" Then
+        If Mid(SmOrLs, 1, 1) <> "P" Then
             x = TreeDB.SelectedNode.Parent.Index
             TreeN = TreeDB.SelectedNode.Parent.Parent
             TreeDB.SelectedNode.Parent.Parent.Nodes.Clear()
@@ -207,7 +207,7 @@ m1:
                 node1.SelectedImageIndex = 9
                 node1.Tag = "O" & dvView1(i)("Nomer").ToString
                 TreeN.Nodes.Add(node1)
-                If CStr(Mid(SmOrLs, 1, 1)) = "P" Then
+                If Mid(SmOrLs, 1, 1) = "P" Then
                     ' Tags are compared to reselect the saved estimate among the new nodes. This
                     ' branch covers only estimates directly under the project.
                     If selnode.Tag = node1.Tag Then
@@ -254,7 +254,7 @@ m1:
                     node1.Nodes.Add(node2)
                     ' Estimates inside a section are reselected here instead of at the project
                     ' level.
-                    If CStr(Mid(SmOrLs, 1, 1)) <> "P" Then
+                    If Mid(SmOrLs, 1, 1) <> "P" Then
                         If selnode.Tag = node2.Tag Then
                             TreeDB.SelectedNode = node2
                         End If
@@ -318,17 +318,17 @@ m1:
         dgvLsm.Focus()
 
         'сохраняем смету
-        If CStr(Mid(CStr(selnode.Parent.Tag), 1, 1)) = "P" Then
-            nameNode = CStr(selnode.Parent.Text)
+        If Mid(CStr(selnode.Parent.Tag), 1, 1) = "P" Then
+            nameNode = selnode.Parent.Text
             filterLsm = ".0"
-        ElseIf CStr(Mid(CStr(selnode.Parent.Tag), 1, 1)) = "S" Then
-            nameNode = CStr(selnode.Parent.Parent.Text)
+        ElseIf Mid(CStr(selnode.Parent.Tag), 1, 1) = "S" Then
+            nameNode = selnode.Parent.Parent.Text
             filterLsm = ".L" & Mid(CStr(selnode.Parent.Tag), 2)
-        ElseIf CStr(Mid(CStr(selnode.Parent.Tag), 1, 1)) = "O" And CStr(Mid(CStr(selnode.Parent.Parent.Tag), 1, 1)) = "P" Then
-            nameNode = CStr(selnode.Parent.Parent.Text)
+        ElseIf Mid(CStr(selnode.Parent.Tag), 1, 1) = "O" And Mid(CStr(selnode.Parent.Parent.Tag), 1, 1) = "P" Then
+            nameNode = selnode.Parent.Parent.Text
             filterLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
         Else
-            nameNode = CStr(selnode.Parent.Parent.Parent.Text)
+            nameNode = selnode.Parent.Parent.Parent.Text
             filterLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
         End If
         WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & filterLsm)

@@ -222,7 +222,7 @@ Partial Public Class frmMain
             Else
                 dvLoc.RowFilter = ""  'показываем всю смету
                 stroka = "000.000"
-                MessageBox.Show("Нет исходных данных для автопоиска." & Chr(13) & Chr(10) & "Текущий раздел не содержит позиции из ТСН-2001.18", "Переход в 1 структуру!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Нет исходных данных для автопоиска." & vbCrLf & "Текущий раздел не содержит позиции из ТСН-2001.18", "Переход в 1 структуру!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         ElseIf tipStr > 0 Then
             stroka = dgvLsm.CurrentRow.Cells("p").Value
@@ -230,7 +230,7 @@ Partial Public Class frmMain
             ' "000.000".
             If Not Mid(stroka, 1, 2) = "1." Then stroka = "000.000"
         Else
-            MessageBox.Show("Нет исходных данных для автопоиска." & Chr(13) & Chr(10) & "Используйте автопоиск по позициям из ТСН-2001.18", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Нет исходных данных для автопоиска." & vbCrLf & "Используйте автопоиск по позициям из ТСН-2001.18", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         Try

@@ -66,7 +66,7 @@ m1:
 
                     File.Move(smPath & "\" & nameNode & "\" & nomNode.ToString & "." & Mid(CStr(selnode.Tag), 2), smPath & "\" & nameNode & "\" & nom2.ToString & ".0")
                 Catch ex As Exception
-                    MessageBox.Show("Сохранение объекта невозможно." & ChrW(10) & _
+                    MessageBox.Show("Сохранение объекта невозможно." & vbLf & _
                         "Необходимо восстановление данных!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     TShifr.DataBindings.Clear()
                     TNaimSm.DataBindings.Clear()
@@ -116,7 +116,7 @@ m1:
                     Loop
                     File.Move(smPath & "\" & nameNode & "\" & nomNode.ToString & ".0", smPath & "\" & nameNode & "\" & nom2.ToString & "." & Mid(CStr(selnode.Tag), 2))
                 Catch ex As Exception
-                    MessageBox.Show("Сохранение объекта невозможно." & ChrW(10) & _
+                    MessageBox.Show("Сохранение объекта невозможно." & vbLf & _
                         "Необходимо восстановление данных!", "Ошибка", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     PanSm.Visible = False
                     Exit Sub
@@ -466,7 +466,7 @@ m1:
             ProcKf.Text = CStr(Val(dvSprKf(0)("KfPr")))
         Else
             ' A key missing from SprKf gives 0 %, so both amounts become 0.
-            ProcKf.Text = CStr(0)
+            ProcKf.Text = "0"
         End If
         ' Math.Round uses banker's rounding. For example, 1500 at 2.5 % is 37.5 and rounds to 38,
         ' while 1700 at 2.5 % is 42.5 and rounds to 42. CLng throws if _Smr1 or _Smr2 is empty or

@@ -12,9 +12,9 @@ Partial Public Class frmMain
         Dim nom As Short
         Dim s1, s2 As Integer
 
-        Dim ResultValue As frmAddSmO = New frmAddSmO()
-        If ResultValue.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            dvv = DirectCast(ResultValue.ResultValue, DataView)
+        Dim frm As frmAddSmO = New frmAddSmO()
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            dvv = DirectCast(frm.ResultValue, DataView)
 
             dv.AllowNew = True
             For row = 0 To dvv.Count - 1
@@ -132,7 +132,7 @@ Partial Public Class frmMain
             dv.Sort = "Gl,nom"
             Call StrItog()
         End If
-        ResultValue.Close()
+        frm.Close()
     End Sub
     Private Sub AddSm(ByRef dv As DataView)
         Dim dr As DataRowView
@@ -140,9 +140,9 @@ Partial Public Class frmMain
         Dim row As Integer
         Dim nom As Short
 
-        Dim ResultValue As frmAddSm = New frmAddSm()
-        If ResultValue.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            dvv = DirectCast(ResultValue.ResultValue, DataView)
+        Dim frm As frmAddSm = New frmAddSm()
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            dvv = DirectCast(frm.ResultValue, DataView)
             ' New rows are numbered in Nomm order.
             dvv.Sort = "Nomm"
             dv.AllowNew = True
@@ -181,7 +181,7 @@ Partial Public Class frmMain
             Call OsmItog()
             If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
         End If
-        ResultValue.Close()
+        frm.Close()
 
     End Sub
     'Итоговая строка стройки

@@ -14,7 +14,7 @@ Partial Public Class frmMain
 
         Dim frm As frmAddSmO = New frmAddSmO()
         If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            dvv = DirectCast(frm.ResultValue, DataView)
+            dvv = frm.ResultValue
 
             dv.AllowNew = True
             For row = 0 To dvv.Count - 1
@@ -142,7 +142,7 @@ Partial Public Class frmMain
 
         Dim frm As frmAddSm = New frmAddSm()
         If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            dvv = DirectCast(frm.ResultValue, DataView)
+            dvv = frm.ResultValue
             ' New rows are numbered in Nomm order.
             dvv.Sort = "Nomm"
             dv.AllowNew = True

@@ -309,18 +309,18 @@ Partial Public Class frmMain
 
 
     Private Sub TkfL_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TkfL.KeyDown, TkfLR.KeyDown
-        Dim nr As Integer, res As DialogResult, dgr As DataGridViewRow, numr As Integer, kf As Single, sss As String
+        Dim nr As Integer, res As DialogResult, dgr As DataGridViewRow, numr As Integer, kf As Single, decSeparator As String
         If e.KeyData = Keys.Enter Then
             ' Either separator the user typed is turned into the current culture's one before
             ' IsNumeric and CSng, so "1.2" and "1,2" both parse.
-            sss = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator 'десятичный разделитель принятый в стране
-            If sss = "." Then
+            decSeparator = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator 'десятичный разделитель принятый в стране
+            If decSeparator = "." Then
                 sender.Text = sender.Text.Replace(",", ".")
-            ElseIf sss = "," Then
+            ElseIf decSeparator = "," Then
                 sender.Text = sender.Text.Replace(".", ",")
             End If
             If Not IsNumeric(sender.Text) Then
-                MessageBox.Show("Значение коэффициента не является числовым." & vbCrLf & "Допускается использование символов '0123456789" & sss & "'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Значение коэффициента не является числовым." & vbCrLf & "Допускается использование символов '0123456789" & decSeparator & "'", "Ошибка!", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 

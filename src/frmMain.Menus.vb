@@ -35,9 +35,8 @@ Partial Public Class frmMain
 
     Private Sub MExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MExp.Click
         Dim fb As New FolderBrowserDialog, DS As DataSet, res As DialogResult
-        Dim NodeY As TreeNode, stmp As String, sObmen As String
+        Dim stmp As String, sObmen As String
         DS = New DataSet
-        NodeY = TreeDB.SelectedNode
         With fb
             .Description = "Выберите каталог для экспорта"
             .RootFolder = Environment.SpecialFolder.Desktop

@@ -16,7 +16,7 @@ Partial Public Class frmMain
         Dim mdsfol As New DataSet
         Dim dvView1, dvView2, dvView3 As DataView
         Dim TreeN As TreeNode
-        Dim i, j, x, y As Integer
+        Dim i, j, y As Integer
         Dim node1 As TreeNode
         Dim nom2 As Short
         ' A parent tag starting with "P" means the estimate sits directly under the project.
@@ -175,11 +175,9 @@ m1:
         'перечитывание в TreeView
         Dim isExp As Boolean = TreeDB.SelectedNode.IsExpanded
         If Mid(SmOrLs, 1, 1) <> "P" Then
-            x = TreeDB.SelectedNode.Parent.Index
             TreeN = TreeDB.SelectedNode.Parent.Parent
             TreeDB.SelectedNode.Parent.Parent.Nodes.Clear()
         Else
-            x = TreeDB.SelectedNode.Parent.Index
             TreeN = TreeDB.SelectedNode.Parent
 
             TreeDB.SelectedNode.Parent.Nodes.Clear()

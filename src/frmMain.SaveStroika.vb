@@ -296,12 +296,10 @@ L2:     For i = 0 To dvsfol.Count - 1 Step 1
 
         Dim ndex As Integer
         Dim ffnod As Boolean
-        Dim indfnod As Integer
 
         ' The parent node and the expansion state are captured before Clear detaches the old
         ' nodes. The rebuilt project node is reselected by tag below, and if it is found, the
         ' expansion is reapplied to it.
-        indfnod = TreeDB.SelectedNode.Parent.Index
         tf = TreeDB.SelectedNode.Parent
         ffnod = TreeDB.SelectedNode.IsExpanded
         TreeDB.SelectedNode.Parent.Nodes.Clear()

@@ -199,8 +199,7 @@ Partial Public Class frmMain
             mReg.Visible = True
             ' Leaving recalculation mode refreshes the information for the tree node that is
             ' selected now.
-            Dim a As TreeNode = Me.TreeDB.SelectedNode
-            ObnInf(a)
+            ObnInf(Me.TreeDB.SelectedNode)
         End If
 
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class frmMain
 
     Private Sub MExp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MExp.Click
         Dim fb As New FolderBrowserDialog, DS As DataSet, res As DialogResult
-        Dim stmp As String, sObmen As String
+        Dim sObmen As String
         DS = New DataSet
         With fb
             .Description = "Выберите каталог для экспорта"
@@ -69,9 +69,8 @@ Partial Public Class frmMain
 
         'Сохранение смет расположенных в узле
         sObmen = chPath & "\Обмен"
-        stmp = smPath
         Me.Cursor = Cursors.WaitCursor
-        Paste(stmp, sObmen)
+        Paste(smPath, sObmen)
         Me.Cursor = Cursors.Default
 
     End Sub

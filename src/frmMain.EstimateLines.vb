@@ -369,21 +369,21 @@ Partial Public Class frmMain
         dgvLsm.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders)  'подгоняем строки по высоте для переносов
     End Sub
     Private Sub delStroki()
-        Dim drv6 As DataGridViewRow
+        Dim dgr As DataGridViewRow
         Dim dv As DataView
         Dim otv As System.Windows.Forms.DialogResult
         otv = MessageBox.Show("Удалить выделенные строки?", "Удаление", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         If otv = System.Windows.Forms.DialogResult.Yes Then
             If dgvLsm.SelectedRows.Count > 0 Then
                 dv = New DataView(mdsSm.Tables("sm"))
-                For Each drv6 In dgvLsm.SelectedRows  'удаляем все выделенные строки
-                    If Not drv6.Cells("m").Value = 6 And Not drv6.IsNewRow Then
-                        If drv6.Cells("m").Value = 1 Then
+                For Each dgr In dgvLsm.SelectedRows  'удаляем все выделенные строки
+                    If Not dgr.Cells("m").Value = 6 And Not dgr.IsNewRow Then
+                        If dgr.Cells("m").Value = 1 Then
                             ' Insertions of a type-1 position are m=2 rows in the same section
                             ' whose p starts with its p; for example p "1.005" also catches
                             ' "1.00512". They are marked 7 now and deleted after the grid rows are
                             ' removed.
-                            dv.RowFilter = ("R=" & drv6.Cells("R").Value.ToString & " and m=2 and p like '") & drv6.Cells("p").Value & "%'" 'ищем вставки
+                            dv.RowFilter = ("R=" & dgr.Cells("R").Value.ToString & " and m=2 and p like '") & dgr.Cells("p").Value & "%'" 'ищем вставки
                             ' Each pass sets m to 7, which takes the row out of this filter, so
                             ' the loop ends once no insertions are left; an edit that kept m at 2
                             ' would never finish.
@@ -394,7 +394,7 @@ Partial Public Class frmMain
                             Loop
                         End If
                         ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
-                        CType(drv6.DataBoundItem, DataRowView).Delete() 'удаляем все выделенные строки
+                        CType(dgr.DataBoundItem, DataRowView).Delete() 'удаляем все выделенные строки
                     End If
                 Next
                 dv.RowFilter = "m=7"
@@ -403,11 +403,11 @@ Partial Public Class frmMain
                 Loop
                 dv = Nothing
             Else
-                drv6 = dgvLsm.Rows(dgvLsm.CurrentRow.Index) 'удаляем текущую строку
-                If Not drv6.Cells("m").Value = 6 And Not drv6.IsNewRow Then
+                dgr = dgvLsm.Rows(dgvLsm.CurrentRow.Index) 'удаляем текущую строку
+                If Not dgr.Cells("m").Value = 6 And Not dgr.IsNewRow Then
                     dv = New DataView(mdsSm.Tables("sm"))
-                    If drv6.Cells("m").Value = 1 Then ' вставляем -ищем строки
-                        dv.RowFilter = ("R=" & drv6.Cells("R").Value.ToString & " and m=2 and p like '") & drv6.Cells("p").Value & "%'" 'ищем вставки
+                    If dgr.Cells("m").Value = 1 Then ' вставляем -ищем строки
+                        dv.RowFilter = ("R=" & dgr.Cells("R").Value.ToString & " and m=2 and p like '") & dgr.Cells("p").Value & "%'" 'ищем вставки
                         Do While dv.Count > 0
                             dv(0).BeginEdit()
                             dv(0).Item("m") = 7 'пометили на удаление 
@@ -415,7 +415,7 @@ Partial Public Class frmMain
                         Loop
                     End If
                     ' Mono's Rows.Remove leaves the bound row in the data; .NET deletes it
-                    CType(drv6.DataBoundItem, DataRowView).Delete() 'удаляем текущую строку
+                    CType(dgr.DataBoundItem, DataRowView).Delete() 'удаляем текущую строку
                     dv.RowFilter = "m=7"
                     Do While dv.Count > 0
                         dv(0).Delete()

@@ -22,10 +22,10 @@ Partial Public Class frmMain
         ' A parent tag starting with "P" means the estimate sits directly under the project.
         ' Otherwise it sits one level deeper, so the project folder name comes from the
         ' grandparent.
-        Dim SmOrLs As String = CStr(selnode.Parent.Tag)
+        Dim parentTag As String = CStr(selnode.Parent.Tag)
         Dim nameNode As String
 
-        If (Mid(SmOrLs, 1, 1) = "P") Then
+        If (Mid(parentTag, 1, 1) = "P") Then
             nameNode = selnode.Parent.Text
         Else
             nameNode = selnode.Parent.Parent.Text
@@ -141,7 +141,7 @@ m1:
         ' none. That value goes to R in both the index and the estimate header.
         Dim nGur0 As Short = CShort(Val(Mid(nGur, 5)))
 
-        If Mid(SmOrLs, 1, 1) = "P" Then
+        If Mid(parentTag, 1, 1) = "P" Then
             ' Tip=1 is an estimate directly under the project and Tip=3 one inside a section. The
             ' matching index row must exist, because dvView1(0) is read unconditionally.
             dvView1.RowFilter = "Tip=1 and Nomer=" & Mid(CStr(selnode.Tag), 2)
@@ -160,11 +160,11 @@ m1:
         mdsSm.AcceptChanges()
 
         'сохраняем файл сметы
-        If Mid(SmOrLs, 1, 1) = "P" Then
+        If Mid(parentTag, 1, 1) = "P" Then
             WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O")
         Else
             ' An estimate inside a section is stored as "<n>.O<section number>".
-            WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O" & Mid(SmOrLs, 2))
+            WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & ".O" & Mid(parentTag, 2))
         End If
         mdsfol.AcceptChanges()
         WriteXmlFile(mdsfol, smPath & "\" & nameNode & "\info.x")
@@ -174,7 +174,7 @@ m1:
 
         'перечитывание в TreeView
         Dim isExp As Boolean = TreeDB.SelectedNode.IsExpanded
-        If Mid(SmOrLs, 1, 1) <> "P" Then
+        If Mid(parentTag, 1, 1) <> "P" Then
             TreeN = TreeDB.SelectedNode.Parent.Parent
             TreeDB.SelectedNode.Parent.Parent.Nodes.Clear()
         Else
@@ -205,7 +205,7 @@ m1:
                 node1.SelectedImageIndex = 9
                 node1.Tag = "O" & dvView1(i)("Nomer").ToString
                 TreeN.Nodes.Add(node1)
-                If Mid(SmOrLs, 1, 1) = "P" Then
+                If Mid(parentTag, 1, 1) = "P" Then
                     ' Tags are compared to reselect the saved estimate among the new nodes. This
                     ' branch covers only estimates directly under the project.
                     If selnode.Tag = node1.Tag Then
@@ -252,7 +252,7 @@ m1:
                     node1.Nodes.Add(node2)
                     ' Estimates inside a section are reselected here instead of at the project
                     ' level.
-                    If Mid(SmOrLs, 1, 1) <> "P" Then
+                    If Mid(parentTag, 1, 1) <> "P" Then
                         If selnode.Tag = node2.Tag Then
                             TreeDB.SelectedNode = node2
                         End If

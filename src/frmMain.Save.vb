@@ -302,7 +302,7 @@ m1:
         Dim mdsFolLsm As New DataSet
         Dim dvlsm As DataView
         Dim nameNode As String
-        Dim filterLsm As String
+        Dim extLsm As String
 
         mdsSm.AcceptChanges()
 
@@ -318,18 +318,18 @@ m1:
         'сохраняем смету
         If Mid(CStr(selnode.Parent.Tag), 1, 1) = "P" Then
             nameNode = selnode.Parent.Text
-            filterLsm = ".0"
+            extLsm = ".0"
         ElseIf Mid(CStr(selnode.Parent.Tag), 1, 1) = "S" Then
             nameNode = selnode.Parent.Parent.Text
-            filterLsm = ".L" & Mid(CStr(selnode.Parent.Tag), 2)
+            extLsm = ".L" & Mid(CStr(selnode.Parent.Tag), 2)
         ElseIf Mid(CStr(selnode.Parent.Tag), 1, 1) = "O" And Mid(CStr(selnode.Parent.Parent.Tag), 1, 1) = "P" Then
             nameNode = selnode.Parent.Parent.Text
-            filterLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
+            extLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
         Else
             nameNode = selnode.Parent.Parent.Parent.Text
-            filterLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
+            extLsm = "." & Mid(CStr(selnode.Parent.Tag), 2)
         End If
-        WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & filterLsm)
+        WriteXmlFile(mdsSm, smPath & "\" & nameNode & "\" & Mid(CStr(selnode.Tag), 2) & extLsm)
 
         mdsFolLsm.ReadXmlSchema(sPath & "\dsFol.xsd")
         ReadXmlFile(mdsFolLsm, smPath & "\" & nameNode & "\info.x")
@@ -340,12 +340,12 @@ m1:
         dvlsm = New DataView(mdsFolLsm.Tables(0))
         ' The index row is found by the same placement. Tip 0, 4 and 2 match the three suffixes,
         ' with Ext holding the section or estimate number.
-        If filterLsm = ".0" Then
+        If extLsm = ".0" Then
             dvlsm.RowFilter = "Tip=0 and Nomer=" & Mid(CStr(selnode.Tag), 2)
-        ElseIf Mid(filterLsm, 1, 2) = ".L" Then
-            dvlsm.RowFilter = "Tip=4 and Nomer=" & Mid(CStr(selnode.Tag), 2) & " and Ext=" & Mid(filterLsm, 3)
+        ElseIf Mid(extLsm, 1, 2) = ".L" Then
+            dvlsm.RowFilter = "Tip=4 and Nomer=" & Mid(CStr(selnode.Tag), 2) & " and Ext=" & Mid(extLsm, 3)
         Else
-            dvlsm.RowFilter = "Tip=2 and Nomer=" & Mid(CStr(selnode.Tag), 2) & " and Ext=" & Mid(filterLsm, 2)
+            dvlsm.RowFilter = "Tip=2 and Nomer=" & Mid(CStr(selnode.Tag), 2) & " and Ext=" & Mid(extLsm, 2)
         End If
         ' This assumes the index row exists. An empty view throws here, after the data file has
         ' already been written.

@@ -281,7 +281,7 @@ Partial Public Class frmMain
                     ' equipment and other costs. For example, pr 2 on 1000 + 200 + 300 gives p1 =
                     ' 30. The result replaces what p1/p2 had accumulated.
                     p1 = (dv(row)("pr") * (totSmr1 + totOb1 + totPr1)) / 100
-                    p2 = ((dv(row))("pr") * (totSmr2 + totOb2 + totPr2)) / 100
+                    p2 = (dv(row)("pr") * (totSmr2 + totOb2 + totPr2)) / 100
                     dv(row).BeginEdit()
                     dv(row)("p1") = p1
                     dv(row)("p2") = p2
@@ -296,8 +296,8 @@ Partial Public Class frmMain
                             dv(row).EndEdit()
                         ElseIf dv(row)("Gl") = 9 Then
                             dv(row).BeginEdit()
-                            dv(row)("p1") = ((dv(row))("pr") * totPr1) / 100
-                            dv(row)("p2") = ((dv(row))("pr") * totPr2) / 100
+                            dv(row)("p1") = (dv(row)("pr") * totPr1) / 100
+                            dv(row)("p2") = (dv(row)("pr") * totPr2) / 100
                             dv(row).EndEdit()
                         ElseIf dv(row)("Gl") = 13 Then
                             dv(row).BeginEdit()

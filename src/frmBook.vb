@@ -883,7 +883,7 @@ Partial Public Class frmBook
                     CType(frmM.dgvLsm.BindingContext(vV), CurrencyManager).Refresh()
                     frmM.dgvLsm.CurrentCell = frmM.dgvLsm(3, CuCR + nSu)
                 End If
-                frmM.LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the inserted positions
+                frmM.LsmItog() ' the totals take in the inserted positions
 
                 Me.Focus()
                 MessageBox.Show("Вставка завершена!", "Вставка", _
@@ -1325,7 +1325,7 @@ Partial Public Class frmBook
                 modaPA.SelectCommand.Parameters(1).Value = vDv(nI)("nomer")
                 modaPA.Fill(mdtP)
                 RC.MSmNewR_Click(mdtP, "")
-                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & nOb, CStr(vDv(nI)("nomer"))) ' slip: the sheets belong to object nOb (t_ob when that number is free)
+                Create_LS(CStr(vDv(nI)("namer")), "ЁЁ" & nOb, CStr(vDv(nI)("nomer"))) ' the sheets belong to object nOb (t_ob when that number is free)
                 pBar.PerformStep()
             Next nI
             If nNode.Tag = "P" Then

@@ -595,7 +595,7 @@ Public Class frmFiltr
         ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
         CType(frmM.dgvLsm.BindingContext(frmM.dgvLsm.DataSource), CurrencyManager).Refresh()
         frmM.dgvLsm.CurrentCell = frmM.dgvLsm.Item(3, Math.Min(m + F, frmM.dgvLsm.RowCount - 1))   '14.03.14
-        frmM.LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the inserted positions
+        frmM.LsmItog() ' the totals take in the inserted positions
 
         Me.Focus()
         MessageBox.Show("Вставка завершена!", "Вставка", MessageBoxButtons.OK, MessageBoxIcon.Information)

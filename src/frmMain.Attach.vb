@@ -179,7 +179,7 @@ Partial Public Class frmMain
             Next
             dv.AllowNew = False
             Call OsmItog()
-            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
+            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' the Kf amount follows the new ΣСМР
         End If
         frm.Close()
 

@@ -113,7 +113,7 @@ Partial Public Class frmMain
             ' Mono's DataView reports a committed new row as added twice and its grid shows a blank row: rebind
             CType(dgvLsm.BindingContext(myDV), CurrencyManager).Refresh()
             dgvLsm.CurrentCell = dgvLsm.Item(2, nRow + i2)
-            LsmItog() ' slip: the totals (saved and rolled up as they stand) left out the pasted lines
+            LsmItog() ' the totals take in the pasted lines
             dgvLsm.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders)
         End If
     End Sub

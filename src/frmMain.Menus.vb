@@ -149,8 +149,8 @@ Partial Public Class frmMain
             If PanLsm.Visible Then
                 ' Editing a sorted DataView moves rows at once, so this first pass only lifts each
                 ' number by R*100 (R=2, nom 5 becomes 205), which keeps the order inside each
-                ' section. Slip mended: it goes from the last row up, where a lifted row stays in
-                ' place; from the top each lifted row jumped below the rest of its section.
+                ' section. It goes from the last row up, where a lifted row stays in place; from the
+                ' top each lifted row would jump below the rest of its section.
                 Dim drv As DataRowView = Dv(Dv.Count - 1 - j)
                 drv.BeginEdit()
                 drv.Item("nom") = drv.Item("nom") + drv.Item("R") * 100
@@ -245,7 +245,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MOsmPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MOsmPrint.Click
-        ZapGL() ' slip: the print showed the Kf amount as last saved
+        ZapGL() ' the print shows the Kf amount as it stands
         BtnPrint.Enabled = False
         Me.Cursor = Cursors.WaitCursor
         PrintSm(mdsSm, "")
@@ -416,7 +416,7 @@ Partial Public Class frmMain
 
     Private Sub FreeSmO(ByRef dv As DataView) 'удаляем на т/м объект или сметную строку глава
         Dim currencyManager1 As BindingManagerBase = Me.dgStr.BindingContext(dgStr.DataSource)
-        Dim drv As DataRowView = If(dv.Count > 0, currencyManager1.Current, Nothing), i As Integer, dtcopy As DataTable, dv2 As DataView ' slip: an empty стройка has no current row
+        Dim drv As DataRowView = If(dv.Count > 0, currencyManager1.Current, Nothing), i As Integer, dtcopy As DataTable, dv2 As DataView ' an empty стройка has no current row
         ' Chapter heading rows (Tip 6) cannot be freed directly; they go only through the cleanup
         ' below.
         If drv Is Nothing OrElse drv.Item("Tip") <> 6 Then
@@ -455,7 +455,7 @@ Partial Public Class frmMain
             drv.Delete()
             dv.AllowDelete = False
             OsmItog()
-            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' slip: the Kf amount (shown, saved, printed, rolled up) kept the old ΣСМР
+            If Kf.SelectedValue IsNot Nothing Then Kf_SelectedValueChanged(Kf, EventArgs.Empty) ' the Kf amount follows the new ΣСМР
         End If
     End Sub
 

@@ -400,8 +400,8 @@ m1:
             End If
             ' dvKf row 0 holds the chosen work-type coefficient. It is rewritten only when the
             ' selected key or its amounts differ from the stored ones.
-            If Kf.SelectedValue IsNot Nothing Then ' slip: <> Nothing is False for the key 0 ("Отсутствует"), which was never saved
-                If dvKf(0)("k") <> Kf.SelectedValue Or dvKf(0)("s1") <> SumKf1.Text Or dvKf(0)("s2") <> SumKf2.Text Then ' slip: an amount changed by attach or free was not saved
+            If Kf.SelectedValue IsNot Nothing Then ' IsNot: <> Nothing is False for the key 0 ("Отсутствует")
+                If dvKf(0)("k") <> Kf.SelectedValue Or dvKf(0)("s1") <> SumKf1.Text Or dvKf(0)("s2") <> SumKf2.Text Then ' an amount changed by attach or free is saved too
                     dvKf(0).BeginEdit()
                     dvKf(0)("k") = Kf.SelectedValue
                     dvKf(0)("n") = Kf.Text

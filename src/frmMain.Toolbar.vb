@@ -143,7 +143,7 @@ Partial Public Class frmMain
             'печать
             Dim s As String = ""
             Dim Nod As TreeNode = TreeDB.SelectedNode
-            If PanSm.Visible = True Then ZapGL() ' slip: the print of an object showed the Kf amount as last saved
+            If PanSm.Visible = True Then ZapGL() ' the print of an object shows the Kf amount as it stands
             If PanLsm.Visible = True Then
                 ZapGL()
                 ' Under a "P" parent the print gets an empty second argument; otherwise it gets
@@ -448,7 +448,7 @@ Partial Public Class frmMain
             n2 = CByte(n2)
             dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells("Gl").Value = n2
         Else : n2 = CByte(n2)
-            ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+            ' The sorted view moves a row once its number is set; on a tie a second set by index would hit the other row,
             ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
             Dim curRow As DataRowView = dgStr.CurrentRow.DataBoundItem
             dgStr.Rows(dgStr.CurrentCellAddress.Y - 1).Cells(0).Value = n1
@@ -474,7 +474,7 @@ Partial Public Class frmMain
             dgStr.Rows(dgStr.CurrentCellAddress.Y).Cells("Gl").Value = n2
             dgStr.CurrentCell = dgStr.Rows(cur + 1).Cells(0)
         Else : n2 = CByte(n2)
-            ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+            ' The sorted view moves a row once its number is set; on a tie a second set by index would hit the other row,
             ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
             Dim curRow As DataRowView = dgStr.CurrentRow.DataBoundItem
             dgStr.Rows(dgStr.CurrentCellAddress.Y + 1).Cells(0).Value = n1
@@ -493,7 +493,7 @@ Partial Public Class frmMain
 
         n1 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value
         n2 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y - 1).Cells(0).Value
-        ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+        ' The sorted view moves a row once its number is set; on a tie a second set by index would hit the other row,
         ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
         Dim curRow As DataRowView = DgSmeta.CurrentRow.DataBoundItem
         DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y - 1).Cells(0).Value = n1
@@ -508,7 +508,7 @@ Partial Public Class frmMain
 
         n1 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y).Cells(0).Value
         n2 = DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y + 1).Cells(0).Value
-        ' Slip mended: the sorted view moves a row once its number is set; on a tie the second set hit the other row,
+        ' The sorted view moves a row once its number is set; on a tie a second set by index would hit the other row,
         ' so the current row is set as a row (ended here: Mono holds the current row in an edit)
         Dim curRow As DataRowView = DgSmeta.CurrentRow.DataBoundItem
         DgSmeta.Rows(DgSmeta.CurrentCellAddress.Y + 1).Cells(0).Value = n1

@@ -140,7 +140,7 @@ Public Class frmSvod
             ElseIf dv.Item(i)("kn") > 0 Then
                 ' Each chapter 10 charge is pr percent of construction, equipment and other costs
                 ' together; for example, pr 2 on 1 500 000 gives 30 000. rp1 and rp2 add up the rows
-                ' for the subtotal, as in the other chapters (slip: each row replaced them).
+                ' for the subtotal, as in the other chapters.
                 dv.Item(i).BeginEdit()
                 dv.Item(i)("p1") = dv.Item(i)("pr") * (is1 + io1 + ip1) / 100
                 dv.Item(i)("p2") = dv.Item(i)("pr") * (is2 + io2 + ip2) / 100
